@@ -1,0 +1,33 @@
+using Melvevan.Libraries.VelviTia;
+using SOLVEREX.Libraries.GenXPlotCommon;
+using SOLVEREX.Libraries.PlotAnythingCommon.PluginBase.AxisManagement;
+
+namespace GenXPlotIV
+{
+    public class XAxisProperties : AxisPropertiesBase
+    {
+        private int? _labelRotation = null;
+        private Enums.AxisAlignmentEnum _alignment = Enums.AxisAlignmentEnum.Near;
+
+        public XAxisProperties()
+        {
+        }
+
+        public XAxisProperties(XAxisProperties oObject) : base(oObject)
+        {
+            LabelRotation     = oObject.LabelRotation;
+        }
+
+        public int? LabelRotation
+        {
+            get => _labelRotation;
+            set => SetField(ref _labelRotation, value);
+        }
+
+        public Enums.AxisAlignmentEnum Alignment
+        {
+            set => SetField(ref _alignment, value);
+            get => _alignment;
+        }
+    }
+}

@@ -1,0 +1,2 @@
+Partial Class ucCurveControl
+End Class
