@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Concurrent;
 using System.Collections.Generic;
+using System.Linq;
 
 namespace Melvevan.Libraries.VelviTia.GenericEventBus
 {
@@ -16,7 +17,8 @@ namespace Melvevan.Libraries.VelviTia.GenericEventBus
 
         public void Publish<T>(T message) where T : IBusEvent
         {
-            if (this._subscriptions.TryGetValue(typeof(T), out List<object> delegates))
+            // Subscribers to T and to any base type or interface of T get the message.
+            foreach (List<object> delegates in this._subscriptions.Where(s => s.Key.IsAssignableFrom(typeof(T))).Select(s => s.Value))
             {
                 List<object> snapshot;
 

@@ -1,0 +1,8 @@
+/*
+ * Marker for every event that travels on the EventBus.
+ */
+namespace Melvevan.Libraries.VelviTia.GenericEventBus;
+
+public interface IBusEvent
+{
+}
