@@ -16,7 +16,7 @@ using System;
 using System.IO;
 using SOLVEREX.Libraries.GenAnalysis.Statistics;
 using SOLVEREX.Libraries.GenAnalysis.TimeAnalysis;
-using SOLVEREX.Libraries.GenAnalysis.MonteCarloSimulation.Enums;
+using static SOLVEREX.Libraries.GenAnalysis.MonteCarloSimulation.Enums;
 using System.Collections;
 using System.Diagnostics;
 

@@ -5,7 +5,7 @@
  * neither input changes. Tables can also be flattened to one value series or written as a
  * three-row text table.
  */
-using SOLVEREX.Libraries.GenAnalysis.MonteCarloSimulation.Enums;
+using static SOLVEREX.Libraries.GenAnalysis.MonteCarloSimulation.Enums;
 using System.Collections.Generic;
 using System.Linq;
 using System.Text;
