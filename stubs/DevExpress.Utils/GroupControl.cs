@@ -53,7 +53,7 @@ namespace DevExpress.XtraEditors.ButtonsPanelControl
 
 namespace DevExpress.XtraEditors
 {
-    public class GroupControl : Panel
+    public class GroupControl : Panel, System.ComponentModel.ISupportInitialize
     {
         const int HeaderHeight = 22;
         readonly ToolTip tip = new ToolTip();
@@ -136,6 +136,8 @@ namespace DevExpress.XtraEditors
             base.OnMouseClick(e);
             if (e.Button == MouseButtons.Left && HitButton(e.Location) is GroupBoxButton b) PerformClick(b);
         }
+        public void BeginInit() { }
+        public void EndInit() { }
         protected override void OnResize(EventArgs e) { base.OnResize(e); Invalidate(); }
         protected override void Dispose(bool disposing) { if (disposing) tip.Dispose(); base.Dispose(disposing); }
     }

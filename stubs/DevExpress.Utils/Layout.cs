@@ -9,8 +9,10 @@ using DevExpress.Utils;
 
 namespace DevExpress.XtraLayout
 {
-    public class BaseLayoutItem : Component
+    public class BaseLayoutItem : Component, ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         public string Name { get; set; }
         public string Text { get; set; }
         public Point Location { get; set; }
@@ -20,13 +22,11 @@ namespace DevExpress.XtraLayout
     }
     public class EmptySpaceItem : BaseLayoutItem { public bool AllowHotTrack { get; set; } }
     public class LayoutControlItem : BaseLayoutItem { public Control Control { get; set; } }
-    public class LayoutControlGroup : BaseLayoutItem, ISupportInitialize
+    public class LayoutControlGroup : BaseLayoutItem
     {
         public DefaultBoolean EnableIndentsWithoutBorders { get; set; }
         public bool GroupBordersVisible { get; set; } = true;
         public List<BaseLayoutItem> Items { get; } = new List<BaseLayoutItem>();
-        public void BeginInit() { }
-        public void EndInit() { }
     }
     // Lays its controls out top to bottom.
     public class LayoutControl : FlowLayoutPanel, ISupportInitialize

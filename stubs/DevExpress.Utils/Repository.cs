@@ -70,7 +70,7 @@ namespace DevExpress.XtraEditors.Repository
     public enum TrackBarAutoSizeMode { Default, None, Horizontal, Vertical }
     public class TrackBarLabel { public TrackBarLabel() { } public TrackBarLabel(string label, int value) { Label = label; Value = value; } public string Label { get; set; } public int Value { get; set; } }
 
-    public class RepositoryItem : Component
+    public class RepositoryItem : Component, ISupportInitialize
     {
         bool readOnly;
         internal BaseEdit OwnerEdit;
@@ -82,6 +82,8 @@ namespace DevExpress.XtraEditors.Repository
         public event EventHandler EditValueChanged;
         protected void Changed() => OwnerEdit?.OnPropertiesChanged();
         public void RaiseEditValueChanged(object sender) => EditValueChanged?.Invoke(sender, EventArgs.Empty);
+        public void BeginInit() { }
+        public void EndInit() => Changed();
     }
     public class RepositoryItemCollection : List<RepositoryItem> { }
 
