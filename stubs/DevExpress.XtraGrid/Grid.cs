@@ -144,13 +144,10 @@ namespace DevExpress.XtraGrid.Views.Base
     public delegate void CustomColumnDataEventHandler(object sender, CustomColumnDataEventArgs e);
     public class CustomColumnDataEventArgs : EventArgs
     {
-        internal CustomColumnDataEventArgs(GridColumn column, int listSourceRowIndex, object row, object value, bool isGetData)
-        { Column = column; ListSourceRowIndex = listSourceRowIndex; Row = row; Value = value; IsGetData = isGetData; }
+        internal CustomColumnDataEventArgs(GridColumn column, object row) { Column = column; Row = row; }
         public GridColumn Column { get; }
-        public int ListSourceRowIndex { get; }
         public object Row { get; }
-        public bool IsGetData { get; }
-        public bool IsSetData => !IsGetData;
+        public bool IsGetData => true;
         public object Value { get; set; }
     }
 
@@ -318,7 +315,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         {
             var p = string.IsNullOrEmpty(col.FieldName) ? null : _props.Find(col.FieldName, true);
             if (p != null && col.UnboundDataType == null) return p.GetValue(row);
-            var e = new CustomColumnDataEventArgs(col, _all.IndexOf(row), row, null, true);
+            var e = new CustomColumnDataEventArgs(col, row);
             CustomUnboundColumnData?.Invoke(this, e);
             return e.Value;
         }

@@ -23,7 +23,7 @@ namespace DevExpress.XtraTreeList.Nodes
 {
     public class TreeListNode
     {
-        internal TreeListNode(TreeList tree, TreeListNode parent, int id) { TreeList = tree; ParentNode = parent; Id = id; Nodes = new TreeListNodes(this); }
+        internal TreeListNode(TreeList tree, TreeListNode parent, int id) { TreeList = tree; ParentNode = parent; Id = id; Nodes = new TreeListNodes(); }
         internal object Row;
         internal object[] Values;
         public TreeList TreeList { get; }
@@ -41,12 +41,7 @@ namespace DevExpress.XtraTreeList.Nodes
         public void ExpandAll() { Expanded = true; foreach (var n in Nodes) n.ExpandAll(); TreeList.LayoutChanged(); }
     }
 
-    public class TreeListNodes : List<TreeListNode>
-    {
-        internal TreeListNodes(TreeListNode owner) { ParentNode = owner; }
-        public TreeListNode ParentNode { get; }
-        public TreeListNode FirstNode => Count > 0 ? this[0] : null;
-    }
+    public class TreeListNodes : List<TreeListNode> { }
 }
 
 namespace DevExpress.XtraTreeList.Columns
@@ -69,7 +64,6 @@ namespace DevExpress.XtraTreeList.Columns
         public RepositoryItem ColumnEdit { get; set; }
         public DevExpress.XtraGrid.ColumnSortMode SortMode { get; set; }
         public SortOrder SortOrder { get; set; }
-        public int AbsoluteIndex => Tree?.Columns.IndexOf(this) ?? -1;
         public ImageOptionsInfo ImageOptions { get; } = new ImageOptionsInfo();
         public ColumnOptions OptionsColumn { get; } = new ColumnOptions();
         public FilterOptions OptionsFilter { get; } = new FilterOptions();
@@ -121,12 +115,11 @@ namespace DevExpress.XtraTreeList
     public delegate void FocusedNodeChangedEventHandler(object sender, FocusedNodeChangedEventArgs e);
     public class CustomColumnDataEventArgs : EventArgs
     {
-        internal CustomColumnDataEventArgs(TreeListColumn column, TreeListNode node, bool isGetData) { Column = column; Node = node; IsGetData = isGetData; }
+        internal CustomColumnDataEventArgs(TreeListColumn column, TreeListNode node) { Column = column; Node = node; }
         public TreeListColumn Column { get; }
         public TreeListNode Node { get; }
         public object Row => Node.Row;
-        public bool IsGetData { get; }
-        public bool IsSetData => !IsGetData;
+        public bool IsGetData => true;
         public object Value { get; set; }
     }
     public delegate void CustomColumnDataEventHandler(object sender, CustomColumnDataEventArgs e);
@@ -272,7 +265,6 @@ namespace DevExpress.XtraTreeList
         public void EndUnboundLoad() => EndUpdate();
         public void ForceInitialize() { if (_dirty) Rebuild(true); }
         public void ExpandAll() => _root.ExpandAll();
-        public void CollapseAll() { foreach (var n in AllNodes()) n.Expanded = false; LayoutChanged(); }
 
         public void ClearNodes()
         {
@@ -292,7 +284,6 @@ namespace DevExpress.XtraTreeList
         }
 
         public object GetRow(int nodeId) => _byId.TryGetValue(nodeId, out var n) ? n.Row : null;
-        public TreeListNode FindNodeByID(int nodeId) => _byId.TryGetValue(nodeId, out var n) ? n : null;
         public TreeListNode FindNode(Predicate<TreeListNode> match) => AllNodes().FirstOrDefault(n => match(n));
         public List<TreeListNode> FindNodes(Predicate<TreeListNode> match) => AllNodes().Where(n => match(n)).ToList();
         IEnumerable<TreeListNode> AllNodes(TreeListNode from = null)
@@ -396,7 +387,7 @@ namespace DevExpress.XtraTreeList
             }
             var p = row == null || string.IsNullOrEmpty(col.FieldName) ? null : TypeDescriptor.GetProperties(row).Find(col.FieldName, true);
             if (p != null && col.UnboundDataType == null) return p.GetValue(row);
-            var e = new CustomColumnDataEventArgs(col, node, true);
+            var e = new CustomColumnDataEventArgs(col, node);
             CustomUnboundColumnData?.Invoke(this, e);
             return e.Value;
         }
