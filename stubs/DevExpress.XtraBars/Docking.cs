@@ -46,6 +46,15 @@ namespace DevExpress.XtraBars.Docking
             base.SetVisibleCore(value);
             if (!value) visibility = DockVisibility.Hidden;
             else if (visibility == DockVisibility.Hidden) visibility = DockVisibility.Visible;
+            (Parent as DockPanel)?.Sync();
+        }
+        // A panel holding panels shows a tab per shown panel, keeps a shown one active, and hides when none is shown.
+        void Sync()
+        {
+            var shown = Controls.OfType<DockPanel>().Where(q => q.visibility != DockVisibility.Hidden).ToList();
+            foreach (ToolStripItem b in tabs.Items) b.Available = shown.Contains(b.Tag);
+            if ((active == null || active.Parent == this) && !shown.Contains(active) && shown.Count > 0) ActiveChild = shown[0];
+            Visible = shown.Count > 0;
         }
         // Of panels held by this one, the active panel is brought to the front; the others are reached by the tabs.
         public DockPanel ActiveChild
@@ -59,13 +68,13 @@ namespace DevExpress.XtraBars.Docking
             if (!(e.Control is DockPanel p)) return;
             p.Padding = Padding.Empty;
             if (tabs == null) Controls.Add(tabs = new ToolStrip { Dock = DockStyle.Bottom, GripStyle = ToolStripGripStyle.Hidden });
-            var b = new ToolStripButton(p.Text);
+            var b = new ToolStripButton(p.Text) { Tag = p };
             b.Click += (s, a) => ActiveChild = p;
             p.TextChanged += (s, a) => { b.Text = p.Text; Invalidate(); };
-            p.VisibleChanged += (s, a) => b.Available = p.Visibility != DockVisibility.Hidden;
             tabs.Items.Add(b);
             tabs.SendToBack();
             ActiveChild = active ?? p;
+            Sync();
         }
         protected override void OnTextChanged(EventArgs e) { base.OnTextChanged(e); Invalidate(); }
         protected override void OnPaint(PaintEventArgs e)
