@@ -261,7 +261,8 @@ namespace Melvevan.Libraries.VelviTia.GenericBinaryDatabase
                 return null;
 
             // Start search
-            long pos1 = startHint ?? 0;
+            // pos1 starts one before the first index, so a start search can settle on record 0.
+            long pos1 = startHint ?? -1;
             // pos2 starts one past the last index, so the final record can still be probed.
             long pos2 = TotalRecords;
             long chkPos = (pos1 + pos2) / 2;
@@ -297,7 +298,7 @@ namespace Melvevan.Libraries.VelviTia.GenericBinaryDatabase
                 chkPos = (pos1 + pos2) / 2;
                 // Check break condition
                 if ((pos2 - pos1) == 1)
-                    resultPosition = chkPos + (isEndSearch ? 0 : 1);
+                    resultPosition = isEndSearch ? pos1 : pos2;
                 // Break if result was found
                 if (resultPosition != null)
                     break;
