@@ -21,7 +21,6 @@ namespace DevExpress.XtraLayout
         public bool TextVisible { get; set; } = true;
     }
     public class EmptySpaceItem : BaseLayoutItem { public bool AllowHotTrack { get; set; } }
-    public class LayoutControlItem : BaseLayoutItem { public Control Control { get; set; } }
     public class LayoutControlGroup : BaseLayoutItem
     {
         public DefaultBoolean EnableIndentsWithoutBorders { get; set; }

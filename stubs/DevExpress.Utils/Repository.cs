@@ -55,6 +55,12 @@ namespace DevExpress.XtraEditors.Controls
         };
     }
 
+    public class CustomDisplayTextEventArgs : EventArgs
+    {
+        public CustomDisplayTextEventArgs(object value) { Value = value; DisplayText = value is Color c ? (c.IsNamedColor ? c.Name : $"{c.R},{c.G},{c.B}") : value?.ToString() ?? ""; }
+        public object Value { get; }
+        public string DisplayText { get; set; }
+    }
     public class ButtonPressedEventArgs : EventArgs { public ButtonPressedEventArgs(EditorButton button) { Button = button; } public EditorButton Button { get; } }
     public delegate void ButtonPressedEventHandler(object sender, ButtonPressedEventArgs e);
     public class ItemCheckEventArgs : EventArgs { public ItemCheckEventArgs(int index, CheckState state) { Index = index; State = state; } public int Index { get; } public CheckState State { get; } }
@@ -128,12 +134,6 @@ namespace DevExpress.XtraEditors.Repository
         public Color AutomaticColor { get; set; } = Color.Black;
         public event EventHandler<CustomDisplayTextEventArgs> CustomDisplayText;
         public string GetDisplayText(object value) { var e = new CustomDisplayTextEventArgs(value); CustomDisplayText?.Invoke(this, e); return e.DisplayText; }
-    }
-    public class CustomDisplayTextEventArgs : EventArgs
-    {
-        public CustomDisplayTextEventArgs(object value) { Value = value; DisplayText = value is Color c ? (c.IsNamedColor ? c.Name : $"{c.R},{c.G},{c.B}") : value?.ToString() ?? ""; }
-        public object Value { get; }
-        public string DisplayText { get; set; }
     }
     public class RepositoryItemCheckEdit : RepositoryItem
     {

@@ -17,7 +17,7 @@ namespace DevExpress.LookAndFeel
         internal void RaiseChanged() => StyleChanged?.Invoke(this, EventArgs.Empty);
     }
     public static class LookAndFeelHelper { public static void ForceDefaultLookAndFeelChanged() => UserLookAndFeel.Default.RaiseChanged(); }
-    public static class DXSkinColors { public static class ForeColors { public static Color Information => SystemColors.HotTrack; public static Color Warning => Color.DarkOrange; public static Color Critical => Color.Red; } }
+    public static class DXSkinColors { public static class ForeColors { public static Color Information => SystemColors.HotTrack; } }
 }
 
 namespace DevExpress.Skins

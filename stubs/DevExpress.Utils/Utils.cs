@@ -18,8 +18,7 @@ namespace DevExpress.Utils
 
     public class FormatInfo { public FormatType FormatType { get; set; } public string FormatString { get; set; } = ""; }
     public class AppearanceOptions { public bool UseFont { get; set; } public bool UseForeColor { get; set; } public bool UseBackColor { get; set; } public bool UseTextOptions { get; set; } public bool UseBorderColor { get; set; } public bool UseImage { get; set; } }
-    public class TextOptions { public HorzAlignment HAlignment { get; set; } public VertAlignment VAlignment { get; set; } public WordWrap WordWrap { get; set; } }
-    public enum WordWrap { Default, NoWrap, Wrap }
+    public class TextOptions { public HorzAlignment HAlignment { get; set; } public VertAlignment VAlignment { get; set; } }
     public class AppearanceObject
     {
         public Font Font { get; set; }
