@@ -115,30 +115,53 @@ namespace DevExpress.XtraGrid
             }
         }
 
+        // Lays the table out on A4 pages and shows them; the Print button appears when a printer is installed.
         public static void PrintPreview(string title, IList<string> head, IList<object[]> rows)
         {
             int next = 0;
-            using (var doc = new PrintDocument { DocumentName = title })
             using (var font = new Font(FontFamily.GenericSansSerif, 8))
             using (var bold = new Font(font, FontStyle.Bold))
-            using (var dlg = new PrintPreviewDialog { Document = doc, Width = 800, Height = 600 })
+            using (var form = new Form { Text = title + " - Print Preview", Width = 900, Height = 700, StartPosition = FormStartPosition.CenterScreen })
             {
-                doc.BeginPrint += (s, e) => next = 0;
-                doc.PrintPage += (s, e) =>
+                bool Page(Graphics g, Rectangle m)
                 {
-                    var m = e.MarginBounds;
-                    float w = (float)m.Width / Math.Max(1, head.Count), h = font.GetHeight(e.Graphics) + 4, y = m.Top;
+                    float w = (float)m.Width / Math.Max(1, head.Count), h = font.GetHeight(g) + 4, y = m.Top;
                     void Line(IEnumerable<string> cells, Font f)
                     {
                         int i = 0;
-                        foreach (var c in cells) e.Graphics.DrawString(c, f, Brushes.Black, new RectangleF(m.Left + w * i++, y, w - 2, h));
+                        foreach (var c in cells) g.DrawString(c, f, Brushes.Black, new RectangleF(m.Left + w * i++, y, w - 2, h));
                         y += h;
                     }
                     Line(head, bold);
                     while (next < rows.Count && y + h <= m.Bottom) Line(rows[next++].Select(Text), font);
-                    e.HasMorePages = next < rows.Count;
-                };
-                dlg.ShowDialog();
+                    return next < rows.Count;
+                }
+                var panel = new FlowLayoutPanel { Dock = DockStyle.Fill, AutoScroll = true, BackColor = SystemColors.AppWorkspace };
+                form.Controls.Add(panel);
+                for (bool more = true; more;)
+                {
+                    var page = new Bitmap(827, 1169);
+                    using (var g = Graphics.FromImage(page)) { g.Clear(Color.White); more = Page(g, new Rectangle(78, 78, 671, 1013)); }
+                    panel.Controls.Add(new PictureBox { Image = page, SizeMode = PictureBoxSizeMode.AutoSize, Margin = new Padding(10) });
+                }
+                bool printers;
+                try { printers = PrinterSettings.InstalledPrinters.Count > 0; } catch (Exception) { printers = false; }
+                if (printers)
+                {
+                    var print = new Button { Text = "Print", Dock = DockStyle.Top };
+                    print.Click += (s, e) =>
+                    {
+                        using (var doc = new PrintDocument { DocumentName = title })
+                        {
+                            doc.BeginPrint += (o, a) => next = 0;
+                            doc.PrintPage += (o, a) => a.HasMorePages = Page(a.Graphics, a.MarginBounds);
+                            doc.Print();
+                        }
+                    };
+                    form.Controls.Add(print);
+                }
+                form.ShowDialog();
+                foreach (PictureBox p in panel.Controls) p.Image.Dispose();
             }
         }
     }
