@@ -61,8 +61,6 @@ namespace DevExpress.XtraEditors
         public GroupControl() { Padding = new Padding(2, HeaderHeight + 1, 2, 2); DoubleBuffered = true; CustomHeaderButtons = new HeaderButtonCollection(this); }
         public new Controls.BorderStyles BorderStyle { get; set; }
         public ImageOptions CaptionImageOptions { get; } = new ImageOptions();
-        public AppearanceObject AppearanceCaption { get; } = new AppearanceObject();
-        public bool ShowCaption { get; set; } = true;
         public GroupElementLocation CustomHeaderButtonsLocation { get; set; }
         public HeaderButtonCollection CustomHeaderButtons { get; }
         public event BaseButtonEventHandler CustomButtonClick, CustomButtonChecked, CustomButtonUnchecked;

@@ -14,7 +14,6 @@ namespace DevExpress.XtraLayout
         public void BeginInit() { }
         public void EndInit() { }
         public string Name { get; set; }
-        public string Text { get; set; }
         public Point Location { get; set; }
         public Size Size { get; set; }
         public Size TextSize { get; set; }
@@ -43,7 +42,6 @@ namespace DevExpress.XtraNavBar
     {
         public string Name { get; set; }
         public string Caption { get; set; }
-        public bool Expanded { get; set; }
         public ImageOptions ImageOptions { get; } = new ImageOptions();
     }
 }

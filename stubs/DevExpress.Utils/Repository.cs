@@ -83,8 +83,6 @@ namespace DevExpress.XtraEditors.Repository
         public string Name { get; set; }
         public bool AutoHeight { get; set; } = true;
         public bool ReadOnly { get => readOnly; set { readOnly = value; Changed(); } }
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public object Tag { get; set; }
         public event EventHandler EditValueChanged;
         protected void Changed() => OwnerEdit?.OnPropertiesChanged();
         public void RaiseEditValueChanged(object sender) => EditValueChanged?.Invoke(sender, EventArgs.Empty);
@@ -118,7 +116,6 @@ namespace DevExpress.XtraEditors.Repository
         public RepositoryItemComboBox() { Items.Changed += Changed; }
         public ComboBoxItemCollection Items { get; } = new ComboBoxItemCollection();
         public int DropDownItemHeight { get; set; }
-        public int DropDownRows { get; set; } = 7;
     }
     public class RepositoryItemFontEdit : RepositoryItemComboBox { public AppearanceObject AppearanceDropDown { get; } = new AppearanceObject(); }
     public class RepositoryItemSpinEdit : RepositoryItemButtonEdit
@@ -127,7 +124,6 @@ namespace DevExpress.XtraEditors.Repository
         public decimal MinValue { get => min; set { min = value; Changed(); } }
         public decimal MaxValue { get => max; set { max = value; Changed(); } }
         public bool IsFloatValue { get => isFloat; set { isFloat = value; Changed(); } }
-        public decimal Increment { get; set; } = 1;
     }
     public class RepositoryItemColorPickEdit : RepositoryItemButtonEdit
     {
@@ -141,11 +137,9 @@ namespace DevExpress.XtraEditors.Repository
         public string Caption { get => caption; set { caption = value; Changed(); } }
         public CheckBoxOptions CheckBoxOptions { get; } = new CheckBoxOptions();
         public CheckEditImageOptions ImageOptions { get; } = new CheckEditImageOptions();
-        public object ValueChecked { get; set; } = true;
-        public object ValueUnchecked { get; set; } = false;
     }
     public class CheckBoxOptions { public CheckBoxStyle Style { get; set; } public Color SvgColorChecked { get; set; } public Color SvgColorUnchecked { get; set; } public Size SvgImageSize { get; set; } }
-    public class CheckEditImageOptions : ImageOptions { public Utils.Svg.SvgImage SvgImageChecked { get; set; } public Utils.Svg.SvgImage SvgImageUnchecked { get; set; } }
+    public class CheckEditImageOptions : ImageOptions { public Utils.Svg.SvgImage SvgImageChecked { get; set; } }
     public class RepositoryItemToggleSwitch : RepositoryItemCheckEdit
     {
         string on = "On", off = "Off";
@@ -168,7 +162,6 @@ namespace DevExpress.XtraEditors.Repository
     }
     public class RepositoryItemProgressBar : RepositoryItem
     {
-        public int Minimum { get; set; }
         public int Maximum { get; set; } = 100;
         public Color StartColor { get; set; }
         public Color EndColor { get; set; }

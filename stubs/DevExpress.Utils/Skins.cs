@@ -12,11 +12,8 @@ namespace DevExpress.LookAndFeel
         public static UserLookAndFeel Default { get; } = new UserLookAndFeel();
         public string SkinName { get; set; } = "Basic";
         public string ActiveSvgPaletteName { get; set; } = "DefaultSkinPalette";
-        public event EventHandler StyleChanged;
-        public void SetSkinStyle(string skinName) { SkinName = skinName; RaiseChanged(); }
-        internal void RaiseChanged() => StyleChanged?.Invoke(this, EventArgs.Empty);
     }
-    public static class LookAndFeelHelper { public static void ForceDefaultLookAndFeelChanged() => UserLookAndFeel.Default.RaiseChanged(); }
+    public static class LookAndFeelHelper { public static void ForceDefaultLookAndFeelChanged() { } }
     public static class DXSkinColors { public static class ForeColors { public static Color Information => SystemColors.HotTrack; } }
 }
 

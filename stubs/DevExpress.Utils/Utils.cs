@@ -108,16 +108,14 @@ namespace DevExpress.Utils.Menu
         public DXMenuItem(string caption, EventHandler click) : this(caption) { if (click != null) Click += click; }
         public string Caption { get; set; }
         public object Tag { get; set; }
-        public bool Enabled { get; set; } = true;
-        public bool Visible { get; set; } = true;
         public bool BeginGroup { get; set; }
         public ImageOptions ImageOptions { get; } = new ImageOptions();
         public event EventHandler Click;
-        public void PerformClick() => Click?.Invoke(this, EventArgs.Empty);
+        internal void OnClick() => Click?.Invoke(this, EventArgs.Empty);
         internal virtual ToolStripItem ToStrip()
         {
-            var i = new ToolStripMenuItem(Caption, ImageOptions.Image) { Enabled = Enabled, Visible = Visible, Tag = this };
-            i.Click += (s, e) => PerformClick();
+            var i = new ToolStripMenuItem(Caption, ImageOptions.Image) { Tag = this };
+            i.Click += (s, e) => OnClick();
             return i;
         }
     }
@@ -155,10 +153,10 @@ namespace DevExpress.Utils.Svg
 {
     public class SvgPalette { public string Name { get; set; } }
 
+    [Serializable]
     public class SvgImage
     {
         public SvgImage(Stream stream) { Text = new StreamReader(stream).ReadToEnd(); }
-        public static SvgImage FromFile(string path) { using (var s = File.OpenRead(path)) return new SvgImage(s); }
         public string Text { get; }
     }
 
