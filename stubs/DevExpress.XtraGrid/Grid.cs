@@ -42,6 +42,7 @@ namespace DevExpress.XtraGrid
         public void ForceInitialize() => (MainView as GridView)?.SyncColumns();
         public void BeginInit() { }
         public void EndInit() => ForceInitialize();
+        protected override void Dispose(bool disposing) { (MainView as GridView)?.Unwatch(); base.Dispose(disposing); }
     }
 
     public class ViewRepositoryCollection : List<BaseView> { }
@@ -236,9 +237,10 @@ namespace DevExpress.XtraGrid.Views.Grid
             Bind(GridControl.DataSource);
         }
 
+        internal void Unwatch() { if (_watched != null) _watched.ListChanged -= OnListChanged; _watched = null; }
         internal void Bind(object source)
         {
-            if (_watched != null) _watched.ListChanged -= OnListChanged;
+            Unwatch();
             _source = source;
             _watched = (source is IListSource ls ? ls.GetList() : source) as IBindingList;
             if (_watched != null) _watched.ListChanged += OnListChanged;

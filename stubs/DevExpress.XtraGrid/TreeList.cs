@@ -442,6 +442,12 @@ namespace DevExpress.XtraTreeList
         }
 
         protected override void OnResize(EventArgs e) { base.OnResize(e); LayoutChanged(); }
+        protected override void Dispose(bool disposing)
+        {
+            foreach (var l in _watched) l.ListChanged -= OnListChanged;
+            _watched.Clear();
+            base.Dispose(disposing);
+        }
 
         public void MakeNodeVisible(TreeListNode node)
         {
