@@ -84,7 +84,7 @@ namespace DevExpress.XtraEditors.Repository
         public bool AutoHeight { get; set; } = true;
         public bool ReadOnly { get => readOnly; set { readOnly = value; Changed(); } }
         public event EventHandler EditValueChanged;
-        protected void Changed() => OwnerEdit?.OnPropertiesChanged();
+        protected void Changed() => OwnerEdit?.ApplyProperties();
         public void RaiseEditValueChanged(object sender) => EditValueChanged?.Invoke(sender, EventArgs.Empty);
         public void BeginInit() { }
         public void EndInit() => Changed();
