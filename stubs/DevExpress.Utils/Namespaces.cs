@@ -5,7 +5,5 @@ namespace DevExpress.Utils.Drawing { internal class Placeholder { } }
 namespace DevExpress.Utils.Extensions { internal class Placeholder { } }
 namespace DevExpress.XtraEditors.DXErrorProvider { internal class Placeholder { } }
 namespace DevExpress.XtraEditors.Drawing { internal class Placeholder { } }
-namespace DevExpress.XtraEditors.Filtering { internal class Placeholder { } }
-namespace DevExpress.XtraEditors.Filtering.Templates { internal class Placeholder { } }
 namespace DevExpress.XtraLayout.Customization { internal class Placeholder { } }
 namespace DevExpress.XtraTab { internal class Placeholder { } }
