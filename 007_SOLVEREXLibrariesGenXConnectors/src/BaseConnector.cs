@@ -108,7 +108,7 @@ namespace SOLVEREX.Libraries.GenXConnectors
 
         public abstract System.Threading.Tasks.Task<BaseConnectorUI> GetPropertiesControlAsync();
         
-        public IEnumerable<object[]> GetData(int? rowLimit)
+        public IEnumerable<object[]> GetData(int? rowLimit = null)
         {
             // Announces the connection on the shared event bus before asking the subclass for
             // rows; if InternalGetData is an iterator, its work starts only when the caller
@@ -200,8 +200,16 @@ namespace SOLVEREX.Libraries.GenXConnectors
         /// Win32 shlwapi call that writes into pszPath the path of pszTo relative to pszFrom, and
         /// returns false when no relative path exists, such as across drives.
         /// </summary>
-        [DllImport("shlwapi.dll", CharSet = CharSet.Auto)]
-        static extern bool PathRelativePathTo(StringBuilder pszPath, string pszFrom, int dwAttrFrom, string pszTo, int dwAttrTo);
+        static bool PathRelativePathTo(StringBuilder pszPath, string pszFrom, int dwAttrFrom, string pszTo, int dwAttrTo)
+        {
+            // Managed form of the shlwapi call, which Mono lacks.
+            pszPath.Clear();
+            Uri from = new Uri(Path.GetFullPath(pszFrom).TrimEnd(Path.DirectorySeparatorChar) + Path.DirectorySeparatorChar), rel = from.MakeRelativeUri(new Uri(Path.GetFullPath(pszTo)));
+            if (rel.IsAbsoluteUri) return false;
+            string s = Uri.UnescapeDataString(rel.ToString()).Replace('/', Path.DirectorySeparatorChar);
+            pszPath.Append(s.StartsWith("..") ? s : "." + Path.DirectorySeparatorChar + s);
+            return true;
+        }
         /// <summary>
         /// Reverses MakePathRelative: tokens are expanded first, then anything that is not an
         /// absolute URI is resolved against ConfigurationFileLocation, so .\data\a.csv under

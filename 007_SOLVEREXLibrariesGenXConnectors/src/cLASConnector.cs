@@ -115,7 +115,7 @@ namespace SOLVEREX.Libraries.GenXConnectors
         {
             get
             {
-                return Properties.Resources.log;
+                return GenXConnectors.Properties.Resources.log;
             }
         }
 

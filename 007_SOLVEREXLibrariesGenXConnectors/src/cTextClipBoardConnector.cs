@@ -72,7 +72,7 @@ namespace SOLVEREX.Libraries.GenXConnectors
         {
             get
             {
-                return Properties.Resources.clipboard;
+                return GenXConnectors.Properties.Resources.clipboard;
             }
         }
 

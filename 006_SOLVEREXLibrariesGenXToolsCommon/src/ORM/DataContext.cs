@@ -1,6 +1,8 @@
 using LinqToDB;
 using LinqToDB.Configuration;
+using LinqToDB.Async;
 using LinqToDB.Data;
+using LinqToDB.DataProvider.SQLite;
 using LinqToDB.Mapping;
 using System.ComponentModel.Design;
 using System.Data.Common;
@@ -14,7 +16,7 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.ORM {
 	{
 		public DataContext() { }
 		public DataContext(string configuration) : base(configuration) { }
-		public DataContext(LinqToDBConnectionOptions<DataContext> options) : base(options) { }
+		public DataContext(DataOptions<DataContext> options) : base(options.Options) { }
 
 		public ITable<Property> Properties  { get { return this.GetTable<Property>(); } }
 		public ITable<Columnproperty> Columnproperties  { get { return this.GetTable<Columnproperty>(); } }
@@ -25,9 +27,7 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.ORM {
 		}
 
 		public static DataContext CreateFromConnection(string connectionString) {
-			var builder = new LinqToDBConnectionOptionsBuilder();
-			builder.UseSQLiteOfficial(connectionString);
-			var options = new LinqToDBConnectionOptions<DataContext>(builder);
+			var options = new DataOptions<DataContext>(new DataOptions().UseSQLite(connectionString, SQLiteProvider.System));
 			return new DataContext(options);
 		}
 	}

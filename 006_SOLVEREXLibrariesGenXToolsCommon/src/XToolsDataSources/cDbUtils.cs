@@ -603,7 +603,7 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources
         /// <summary>
         /// Returns the data table schema for specific tables.
         /// </summary>
-        public List<(string, Type)> GetDataTableSchema(string sDataSourceName)
+        public List<(string Name, Type Type)> GetDataTableSchema(string sDataSourceName)
         {
             // Returns (name, type) pairs in column order, including X_PK_ as long. An unknown
             // table gives an empty list.

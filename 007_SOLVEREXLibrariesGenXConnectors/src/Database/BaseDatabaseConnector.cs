@@ -142,7 +142,7 @@ namespace SOLVEREX.Libraries.GenXConnectors.Database
         public abstract List<(string TableName, string TableType)> GetViews();
 		public virtual  List<string> GetOwners()
         {
-            var ret = GetSchema("");
+            var ret = GetSchema("Tables");
             // This needs the returned schema table to have a TABLE_SCHEMA column; Distinct removes
             // repeated owners and keeps them in the order they first appear.
             List<string> owners = ret.DefaultView.Cast<DataRowView>().Select(x => x["TABLE_SCHEMA"].ToString()).Distinct().ToList<string>();
