@@ -45,7 +45,8 @@ namespace DevExpress.XtraCharts
             var d = SeriesPoint.ToDouble(o is string s && DateTime.TryParse(s, out var dt) && Type == ScaleType.DateTime ? dt : o);
             return Log ? (d > 0 ? Math.Log10(d) : double.NaN) : d;
         }
-        public object Raw(double v) => Type == ScaleType.DateTime ? DateTime.FromOADate(Math.Max(-657434, Math.Min(2958465, v))) : Log ? Math.Pow(10, v) : (object)v;
+        public object Raw(double v) => Type == ScaleType.DateTime ? OA(v) : Log ? Math.Pow(10, v) : (object)v;
+        public static DateTime OA(double v) => DateTime.FromOADate(Math.Max(-657434, Math.Min(2958000, v)));
     }
 
     class Renderer
@@ -67,6 +68,12 @@ namespace DevExpress.XtraCharts
         bool Drawn(Series s) => s.Visible && (!checks || s.CheckedInLegend);
 
         public void Draw(Rectangle b)
+        {
+            try { DrawChart(b); }
+            catch (Exception ex) { g.DrawString(ex.Message, SystemFonts.DefaultFont, Brushes.Red, b); }
+        }
+
+        void DrawChart(Rectangle b)
         {
             g.SmoothingMode = SmoothingMode.AntiAlias;
             g.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAlias;
@@ -544,12 +551,12 @@ namespace DevExpress.XtraCharts
             if (step >= 28)
             {
                 int months = (int)Math.Round(step / 30.4);
-                var t = DateTime.FromOADate(Math.Max(-657434, a.Min));
+                var t = AInfo.OA(a.Min);
                 var m = new DateTime(t.Year, 1, 1);
-                while (m.ToOADate() < a.Min) m = m.AddMonths(Math.Max(1, months));
-                for (; m.ToOADate() <= a.Max; m = m.AddMonths(Math.Max(1, months))) ticks.Add((m.ToOADate(), AxisText(a, m, fmt)));
+                while (m.ToOADate() < a.Min && m.Year < 9900) m = m.AddMonths(Math.Max(1, months));
+                for (; m.ToOADate() <= a.Max && m.Year < 9900; m = m.AddMonths(Math.Max(1, months))) ticks.Add((m.ToOADate(), AxisText(a, m, fmt)));
             }
-            else for (double v = Math.Ceiling(a.Min / step) * step; v <= a.Max; v += step) ticks.Add((v, AxisText(a, DateTime.FromOADate(v), fmt)));
+            else for (double v = Math.Ceiling(a.Min / step) * step; v <= a.Max; v += step) ticks.Add((v, AxisText(a, AInfo.OA(v), fmt)));
         }
 
         static string AxisText(AInfo a, object v, string defFormat)
