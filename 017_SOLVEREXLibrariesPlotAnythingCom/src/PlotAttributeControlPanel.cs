@@ -28,7 +28,6 @@ using DevExpress.XtraLayout.Customization;
 using DevExpress.Utils;
 using DevExpress.Utils.Menu;
 using Melvevan.Libraries.VelviTia;
-using GenXConnectors;
 using DevExpress.XtraVerticalGrid.Rows;
 
 namespace SOLVEREX.Libraries.PlotAnythingCommon

@@ -5,7 +5,6 @@ using Melvevan.Libraries.VelviTia.TypeInference;
 using SOLVEREX.Libraries.GenXConnectors;
 using SOLVEREX.Libraries.GenXToolsCommon;
 using SOLVEREX.Libraries.GenXToolsCommon.XToolsAttributes;
-using SOLVEREX.Libraries.GenXToolsCommon.XToolsConnections;
 using SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources;
 using LinqToDB;
 using LinqToDB.Data;

@@ -10,13 +10,6 @@ using SOLVEREX.Libraries.GenXToolsCommon.XToolsTemplates;
 
 namespace SOLVEREX.Libraries.PlotAnythingCommon.PluginBase
 {
-    public enum ePluginType
-    {
-        None,
-        Updateable,
-        Query
-    }
-
     /// <summary>
     /// Implements Required Interfaces
     /// </summary>

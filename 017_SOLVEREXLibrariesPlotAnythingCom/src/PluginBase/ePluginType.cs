@@ -9,5 +9,10 @@ namespace SOLVEREX.Libraries.PlotAnythingCommon.PluginBase
         Plot = 1,
         Map = 2,
         Table = 3,
+        Updateable,
+        Query,
+        AnalysisTool,
+        Toolbox,
+        ScriptedPlugin,
     }
 }
