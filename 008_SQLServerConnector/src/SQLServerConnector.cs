@@ -39,7 +39,7 @@ namespace SQLServerConnector
 
 		public override Image Icon
 		{
-			get { return Properties.Resources.sql_server_32; }
+			get { return global::SQLServerConnector.Properties.Resources.sql_server_32; }
 		}
 
 		public override int DisplayOrdinal
@@ -103,7 +103,7 @@ namespace SQLServerConnector
 		#endregion
 
 		#region From the original
-		public override List<(string schemaName, string name)> GetTables()
+		public override List<(string, string)> GetTables()
 		{
 			DataTable tb;
 			var lstTables = new List<(string,string)>();
@@ -125,7 +125,7 @@ namespace SQLServerConnector
 			return lstTables;
 		}
 
-		public override List<(string schemaName, string name)> GetViews()
+		public override List<(string, string)> GetViews()
 		{			
 			DataTable tb;
 			var lstTables = new List<(string, string)>();

@@ -33,7 +33,7 @@ namespace SQLServerConnector
         public override bool IsProfessional { get { return false; } }
         public override string DisplayType { get { return "SQLite Database 3+ Files"; } }
         public override string Description { get { return "Import data stored in an SQLite 3+ Database"; } }
-        public override Image Icon { get { return Properties.Resources.sqlite32; } }
+        public override Image Icon { get { return global::SQLServerConnector.Properties.Resources.sqlite32; } }
         public override int DisplayOrdinal
         {
             get { return 10; }

@@ -41,7 +41,7 @@ namespace FronuisAPI
 
         public override string Description => "Provides data stored on a Fronius Inverter System";
 
-        public override Image Icon => Properties.Resources.solar_energy_32;
+        public override Image Icon => FronuisAPI.Properties.Resources.solar_energy_32;
 
         public override int DisplayOrdinal => 13;
 

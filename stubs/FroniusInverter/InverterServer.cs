@@ -64,7 +64,7 @@ namespace FroniusInverter
                     Body = new { Data = data },
                     Head = new
                     {
-                        RequestArguments = q.AllKeys.Where(k => k != null).ToDictionary(k => k, k => q[k]),
+                        RequestArguments = q.AllKeys.Where(k => k != null).ToDictionary(k => k, k => k == "Channel" ? (object)q.GetValues(k) : q[k]),
                         Status = new { Code = data == null ? 11 : 0, Reason = data == null ? "Unknown request " + path : "", UserMessage = "" },
                         Timestamp = DateTime.Now.ToString("yyyy-MM-ddTHH:mm:ss")
                     }

@@ -77,7 +77,7 @@ namespace SQLServerConnector.UI
 			MyConnector.CustomSQL = tableViewSQLSelector.CustomSQL;
 			// The selector's table-or-view mode maps to Table import, and any other mode maps to
 			// SQL.
-			MyConnector.ImportType = tableViewSQLSelector.UseTablesOrViews ? BaseDatabaseConnector.ImportTypeEnum.Table : BaseDatabaseConnector.ImportTypeEnum.SQL;
+			MyConnector.ImportType = tableViewSQLSelector.UseTablesOrViews ? BaseDatabaseConnector.ImportTypeEnum.TablesOrViews : BaseDatabaseConnector.ImportTypeEnum.SQL;
 		}
 
 		protected override IDataConnector BuildConnector()
@@ -121,7 +121,7 @@ namespace SQLServerConnector.UI
 				var selectedConnector = new SQLServerConnector
 				{
 					ConnectionString = txtConString.Text,
-					ImportType = tableViewSQLSelector.UseTablesOrViews ? BaseDatabaseConnector.ImportTypeEnum.Table : BaseDatabaseConnector.ImportTypeEnum.SQL,
+					ImportType = tableViewSQLSelector.UseTablesOrViews ? BaseDatabaseConnector.ImportTypeEnum.TablesOrViews : BaseDatabaseConnector.ImportTypeEnum.SQL,
 					SelectedObjectName = tableViewSQLSelector.SelectedObjectName,
 				};
 

@@ -50,7 +50,7 @@ namespace SQLServerConnector.UI
             MyConnector.FileOrURL = _fileSource;
             MyConnector.SelectedObjectName = tableViewSQLSelector.SelectedObjectName;
             MyConnector.CustomSQL = tableViewSQLSelector.CustomSQL;
-            MyConnector.ImportType = tableViewSQLSelector.UseTablesOrViews ? BaseDatabaseConnector.ImportTypeEnum.TableOrView : BaseDatabaseConnector.ImportTypeEnum.CustomSQL;
+            MyConnector.ImportType = tableViewSQLSelector.UseTablesOrViews ? BaseDatabaseConnector.ImportTypeEnum.TablesOrViews : BaseDatabaseConnector.ImportTypeEnum.SQL;
             MyConnector.LegacyPre33 = chkPre33.Checked;
             MyConnector.Password = txtPassword.Text;
         }
@@ -124,7 +124,7 @@ namespace SQLServerConnector.UI
                 {
                     SQLiteConnector newConnector = new SQLiteConnector();
                     newConnector.FileOrURL = _fileSource;
-                    newConnector.ImportType = tableViewSQLSelector.UseTablesOrViews ? BaseDatabaseConnector.ImportTypeEnum.TableOrView : BaseDatabaseConnector.ImportTypeEnum.CustomSQL;
+                    newConnector.ImportType = tableViewSQLSelector.UseTablesOrViews ? BaseDatabaseConnector.ImportTypeEnum.TablesOrViews : BaseDatabaseConnector.ImportTypeEnum.SQL;
                     newConnector.SelectedObjectName = tableViewSQLSelector.SelectedObjectName;
                     //If the object name is empty, we need to get it from the connector (not the UI. That's been refreshed already
                     if (string.IsNullOrEmpty(newConnector.SelectedObjectName))
