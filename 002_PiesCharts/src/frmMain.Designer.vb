@@ -363,7 +363,7 @@ Partial Class frmMain
         Me.bbiCopyLegendToClipboard.Id = 7
         Me.bbiCopyLegendToClipboard.Name = "bbiCopyLegendToClipboard"
         Me.bbiCopyLegendToClipboard.PaintStyle = DevExpress.XtraBars.BarItemPaintStyle.CaptionGlyph
-        Me.bbiCopyLegendToClipboard.Visibility = DevExpress.XtraBars.BarItemVisibility.Never
+        Me.bbiCopyLegendToClipboard.Visibility = DevExpress.XtraBars.BarItemVisibility.Always
         '
         'bbiPrint
         '

@@ -476,9 +476,29 @@ Public Class frmMain
 
     Private Sub bbiCopyLegendToClipboard_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiCopyLegendToClipboard.ItemClick
 
+        ' Draws the legend alone: a colour box and the name of each slice of the first series.
+        If IsNothing(m_oChartCreator) OrElse chrt.Series.Count = 0 Then Exit Sub
+        Dim oPoints = chrt.Series(0).Points
+        Dim oFont As Font = chrt.Legend.Font
+        Dim iRow As Integer = oFont.Height + 4
+        Dim iWidth As Integer = oPoints.Select(Function(p) TextRenderer.MeasureText(CStr(p.Argument), oFont).Width).DefaultIfEmpty(0).Max() + iRow + 8
+        Dim oImage As New Bitmap(iWidth, oPoints.Count * iRow + 4)
+        Using g = Graphics.FromImage(oImage)
+            g.Clear(Color.White)
+            For i = 0 To oPoints.Count - 1
+                Using oBrush As New SolidBrush(m_oChartCreator.AxisDataManager.XAttribute.GetDataColor(oPoints(i).Argument, AddressOf RequestColor))
+                    g.FillRectangle(oBrush, 4, 4 + i * iRow, oFont.Height, oFont.Height)
+                End Using
+                g.DrawString(CStr(oPoints(i).Argument), oFont, Brushes.Black, 8 + oFont.Height, 4 + i * iRow)
+            Next
+        End Using
+        Clipboard.SetDataObject(oImage, True)
+
     End Sub
 
     Private Sub bbiPrint_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiPrint.ItemClick
+
+        chrt.ShowPrintPreview()
 
     End Sub
 
@@ -513,7 +533,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub pgPlotMan_PropertyValueChanged(s As Object, e As PropertyValueChangedEventArgs)
+    Private Sub pgPlotMan_PropertyValueChanged(s As Object, e As PropertyValueChangedEventArgs) Handles pgPlotMan.PropertyValueChanged
         chrt.Invalidate()
     End Sub
 
