@@ -13,9 +13,7 @@ using NLog.Config;
 using Logger = NLog.Logger;
 using NLog.Layouts;
 using NLog.Targets;
-using PlotAnythingCommon;
 using DevExpress.XtraBars;
-using GenXToolsCommon;
 using DevExpress.Utils.Extensions;
 
 

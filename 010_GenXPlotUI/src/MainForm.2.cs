@@ -34,14 +34,12 @@ using SOLVEREX.Libraries.GenXConnectors.UI;
 using SOLVEREX.Libraries.GenXToolsCommon;
 using SOLVEREX.Libraries.GenXToolsCommon.XToolsAttributes;
 using SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources;
-using SOLVEREX.Libraries.GenXPlot;
 using SOLVEREX.Libraries.PlotAnythingCommon;
 using SOLVEREX.Libraries.PlotAnythingCommon.UI;
 using Melvevan.Libraries.VelviTia;
 using Melvevan.Libraries.VelviTia.ApplicationFeedback;
 using Melvevan.Libraries.VelviTia.GenericEventBus;
 using Melvevan.Libraries.VelviTia.UI;
-using SOLVEREX.Libraries.GenXExports;
 using System.Reflection;
 
 using Microsoft.VisualBasic;
@@ -212,7 +210,7 @@ namespace GenXPlotUI
 			}
 			catch (Exception ex)
 			{
-				ex.HandleError();
+				ExceptionHelper.HandleError(ex);
 			}
 			finally
 			{
@@ -432,7 +430,7 @@ namespace GenXPlotUI
       }
       catch (Exception ex)
       {
-        ex.HandleError();
+        ExceptionHelper.HandleError(ex);
         // Any error while editing discards the global filter definition, so plots are never left
         // with a half-applied filter.
         _dataMan.GlobalProperties.GlobalFilterDefinition = null;

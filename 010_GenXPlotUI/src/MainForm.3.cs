@@ -20,17 +20,6 @@ using DevExpress.XtraTreeList;
 using DevExpress.XtraTreeList.Columns;
 using DevExpress.XtraTreeList.StyleFormatConditions;
 
-using GenXPlotUI.Plotter;
-
-using SOLVEREX.Controls.Gallery;
-using SOLVEREX.Data;
-using SOLVEREX.Libraries.GenXAnalytics.Plotting;
-using SOLVEREX.Libraries.GenXAnalytics.Plotting.Basic;
-using SOLVEREX.Libraries.GenXAnalytics.Plotting.Functions;
-using SOLVEREX.Libraries.GenXAnalytics.Plotting.InteractionServices;
-using SOLVEREX.Libraries.GenXAnalytics.Plotting.Interfaces;
-using SOLVEREX.Libraries.GenXAnalytics.Plotting.Tokens;
-using SOLVEREX.Libraries.GenXAnalytics.Plotting.Volatile;
 using SOLVEREX.Libraries.GenXConnectors;
 using SOLVEREX.Libraries.GenXConnectors.UI;
 using SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources;
@@ -57,7 +46,7 @@ public partial class MainForm
 		{
 			// The using declaration disposes the properties form when the method exits, whether it
 			// returns normally, is cancelled or throws.
-			using var oPropertiesForm = await frmConnectorProperties.CreatePropertiesFormAsync(oConnector, FormCaption: "", ShowConnectionSettings: true, ShowRefreshSettings: true);
+			using var oPropertiesForm = await frmConnectorProperties.CreatePropertiesFormAsync(oConnector, "", true, true);
 			if (oPropertiesForm.ShowDialog() == DialogResult.OK)
 			{
 				// Prompt the user for a data source name

@@ -35,11 +35,10 @@ using Melvevan.Libraries.VelviTia.GenericEventBus;
 using SOLVEREX.Controls.DevExpressExtensions.PropertyGrid;
 using SOLVEREX.Libraries.GenXConnectors;
 using SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources;
-using SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources.Entities;
-using SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources.Entities.Attributes;
 using SOLVEREX.Libraries.GenXToolsCommon.XToolsTemplates;
 using SOLVEREX.Libraries.PlotAnythingCommon;
 using SOLVEREX.Libraries.PlotAnythingCommon.UI;
+using PluginBase = SOLVEREX.Libraries.PlotAnythingCommon.PluginBase;
 
 using Microsoft.Extensions.Logging;
 using Microsoft.VisualBasic;
@@ -372,7 +371,7 @@ namespace GenXPlotUI
                 if (interfaceType != null)
                 {
                                     PluginBase.cPluginBase plugin = (PluginBase.cPluginBase)a.CreateInstance(t.FullName);
-                    bool isToolBoxPlugin = (plugin.PluginType == PluginBase.ePluginType.Toolbox || plugin.PluginType == PluginBase.ePluginType.ScriptedPlugin);
+                    bool isToolBoxPlugin = (plugin.PluginType == PluginBase.ePluginType.Toolbox || plugin.PluginType == PluginBase.ePluginType.ScriptedPlugin || plugin.PluginType == PluginBase.ePluginType.Plot || plugin.PluginType == PluginBase.ePluginType.AnalysisTool);
                   
 
 
@@ -458,20 +457,20 @@ namespace GenXPlotUI
                         _ = frm.ShowDialog(this);
                         switch (frm.LoadType)
                         {
-                            case SOLVEREX.Libraries.PlotAnythingCommon.UI.frmSpecialOpen2.eLoadType.FromScratch:
+                            case SOLVEREX.Libraries.PlotAnythingCommon.UI.frmSpecialOpen2.eLoadType.elt_New:
                                 {
                                     bbiNew.PerformClick();
                                     SetUIState();
                                     break;
                                 }
 
-                            case SOLVEREX.Libraries.PlotAnythingCommon.UI.frmSpecialOpen2.eLoadType.OpenFile:
+                            case SOLVEREX.Libraries.PlotAnythingCommon.UI.frmSpecialOpen2.eLoadType.elt_Browse:
                                 {
                                     bbiOpen.PerformClick();
                                     break;
                                 }
 
-                            case SOLVEREX.Libraries.PlotAnythingCommon.UI.frmSpecialOpen2.eLoadType.MostRecent:
+                            case SOLVEREX.Libraries.PlotAnythingCommon.UI.frmSpecialOpen2.eLoadType.elt_Recent:
                                 {
                                     // An empty or missing recent file makes OpenFile do nothing
                                     // but refresh the UI state.
@@ -479,12 +478,13 @@ namespace GenXPlotUI
                                     break;
                                 }
 
-                            case SOLVEREX.Libraries.PlotAnythingCommon.UI.frmSpecialOpen2.eLoadType.CloseProgram:
+                            case SOLVEREX.Libraries.PlotAnythingCommon.UI.frmSpecialOpen2.eLoadType.elt_Close:
                                 {
                                     // Marks the close as forced; the FormClosing prompt still runs
                                     // when the window is closed.
                                     _forcedClose = true;
                                     SetUIState();
+                                    Close();
                                     break;
                                 }
                         }
@@ -578,11 +578,11 @@ namespace GenXPlotUI
             // The auto-reload check shows the selected source's setting, and is cleared whenever
             // the set is not ready.
             bbiAutoReload.Checked = IsReady && _dataMan.AutoReload(SelectedDataSource);
-            bbiSave.Enabled = IsReady && !IsReadOnly;
+            bbiSave.Enabled = IsReady && !IsReadOnly && Globals.LicenseLevel() != Globals.LicenseLevelEnum.None;
             bbiRefresh.Enabled = IsReady && SourceSelected;
             bbiNewDatasource.Enabled = IsReady && !IsReadOnly;
             bbiGlobalFilter.Enabled = IsReady;
-            bbiSaveAs.Enabled = IsReady && !IsReadOnly;
+            bbiSaveAs.Enabled = IsReady && !IsReadOnly && Globals.LicenseLevel() != Globals.LicenseLevelEnum.None;
             bbiProps.Enabled = IsReady && !IsReadOnly;
             bbiEnterPassword.Enabled = IsReadOnly;
             barLocked.Visibility = IsReadOnly ? BarItemVisibility.Always : BarItemVisibility.Never;
@@ -744,7 +744,7 @@ namespace GenXPlotUI
         /// </summary>
         private void ShowReloadEntities()
         {
-            using (var frm = new SOLVEREX.Libraries.PlotAnythingCommon.PlotAnything.frmReloadEntities())
+            using (var frm = new frmReloadEntities())
             {
                 frm.ApplyRefresh +=async ( List<string> entities) => await ReloadEntitiesAsync(entities);
                 frm.Entities = _dataMan.DataSources();

@@ -8,7 +8,6 @@
  */
 using Melvevan.Libraries.VelviTia.ApplicationFeedback;
 using Melvevan.Libraries.VelviTia.UI.ErrorHandling;
-using SOLVEREX.Controls.DevExpressExtensions.Mvp;
 using MinoTro2.Lib;
 using System;
 using System.IO;

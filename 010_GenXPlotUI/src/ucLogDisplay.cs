@@ -76,7 +76,7 @@ namespace GenXPlotUI
         {
             if (e.Column == this.colLevel && e.IsGetData)
             {
-                LogEvent logEvent = (LogEvent)e.Row;
+                ILogEvent logEvent = (ILogEvent)e.Row;
                 switch (logEvent.Level)
                 {
                     case LogLevel.Trace:

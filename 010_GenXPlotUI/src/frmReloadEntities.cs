@@ -1,0 +1,46 @@
+/*
+ * Offers the data sources of a data set that keeps no linked data, so the user picks the ones to
+ * load again now. Reload raises ApplyRefresh with the ticked names and closes the dialog.
+ */
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Linq;
+using System.Windows.Forms;
+
+namespace GenXPlotUI
+{
+    public class frmReloadEntities : Form
+    {
+        public delegate void ApplyRefreshEventHandler(List<string> entities);
+        public event ApplyRefreshEventHandler ApplyRefresh;
+
+        internal readonly CheckedListBox lstEntities = new CheckedListBox { Name = "lstEntities", CheckOnClick = true, Location = new Point(12, 32), Size = new Size(356, 180) };
+
+        public frmReloadEntities()
+        {
+            Text = "Reload Data";
+            FormBorderStyle = FormBorderStyle.FixedDialog;
+            MinimizeBox = MaximizeBox = ShowInTaskbar = false;
+            StartPosition = FormStartPosition.CenterParent;
+            ClientSize = new Size(380, 254);
+            var cmdReload = new Button { Name = "cmdReload", Text = "&Reload", Location = new Point(212, 222), DialogResult = DialogResult.OK };
+            var cmdCancel = new Button { Name = "cmdCancel", Text = "&Cancel", Location = new Point(293, 222), DialogResult = DialogResult.Cancel };
+            cmdReload.Click += (s, e) => ApplyRefresh?.Invoke(lstEntities.CheckedItems.Cast<string>().ToList());
+            Controls.AddRange(new Control[] { new Label { Text = "This Data Set keeps no data. Choose the Data Sources to load now:", Location = new Point(12, 10), Size = new Size(356, 20) }, lstEntities, cmdReload, cmdCancel });
+            AcceptButton = cmdReload;
+            CancelButton = cmdCancel;
+        }
+
+        /// <summary>All names start ticked.</summary>
+        public List<string> Entities
+        {
+            get => lstEntities.Items.Cast<string>().ToList();
+            set
+            {
+                lstEntities.Items.Clear();
+                foreach (string s in value) lstEntities.Items.Add(s, true);
+            }
+        }
+    }
+}
