@@ -64,8 +64,7 @@ namespace Connectors.Tests
             }
         }
 
-        [Fact]
-        public async Task SqliteFileIsReadFromSftp()
+        private FileSource SftpSource(string password)
         {
             using (var probe = new TcpClient())
             {
@@ -74,8 +73,22 @@ namespace Connectors.Tests
             }
             var source = new FileSource { Path = "sftp://127.0.0.1" + MakeSqliteFile() };
             source.Headers.Add(new Header { Key = "Username", Value = SftpUser });
-            source.Headers.Add(new Header { Key = "Password", Value = SftpPassword });
-            await ImportWellsFrom(source);
+            source.Headers.Add(new Header { Key = "Password", Value = password });
+            return source;
+        }
+
+        [Fact]
+        public async Task SqliteFileIsReadFromSftp()
+        {
+            await ImportWellsFrom(SftpSource(SftpPassword));
+        }
+
+        [Fact]
+        public void RefusedSftpLoginIsAConnectorError()
+        {
+            var source = SftpSource("wrong");
+            var e = Assert.Throws<ConnectorException>(() => source.GetLocalFile());
+            Assert.Contains("denied", e.Message);
         }
     }
 }
