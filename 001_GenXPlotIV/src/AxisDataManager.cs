@@ -12,7 +12,6 @@ using SOLVEREX.Libraries.GenXPlotCommon;
 using SOLVEREX.Libraries.GenXToolsCommon.XToolsAttributes;
 using SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources;
 using SOLVEREX.Libraries.PlotAnythingCommon.PluginBase;
-using SOLVEREX.Libraries.PlotAnythingCommon.PluginBase.EnumsBase;
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -284,9 +283,9 @@ namespace GenXPlotIV
                 lstString.Add(GetSortBy("Sort", SortOrder));
             else
             {
-                if (ColorAttribute != null) lstString.Add(GetSortBy("Color", EnumsBase.SortOrderEnum.ASC));
+                if (ColorAttribute != null) lstString.Add(GetSortBy("Color", EnumsBase.SortOrderEnum.Ascending));
                 if (SymbolAttribute != null) lstString.Add("[Symbol] ASC");
-                if (m_eYSortType != EnumsBase.SortOrderEnum.NONE) lstString.Add(GetSortBy("Y", m_eYSortType));
+                if (m_eYSortType != EnumsBase.SortOrderEnum.None) lstString.Add(GetSortBy("Y", m_eYSortType));
             }
             if (!lstString.Any())
                 lstString.Add("[" + ((cDisplayAttribute)XAttribute).ColumnName + "] ASC");

@@ -10,7 +10,7 @@ using Melvevan.Libraries.VelviTia.Extensions;
 using GenXPlotIV.Trends;
 using SOLVEREX.Libraries.GenXPlotCommon;
 using SOLVEREX.Libraries.GenXToolsCommon.XToolsAttributes;
-using SOLVEREX.Libraries.PlotAnythingCommon.PluginBase.EnumsBase;
+using SOLVEREX.Libraries.PlotAnythingCommon.PluginBase;
 using Newtonsoft.Json;
 using System;
 using System.ComponentModel;
@@ -42,7 +42,7 @@ namespace GenXPlotIV
         private Enums.GraphType _graphType = Enums.GraphType.Lines;
         private EnumsBase.AggregateType _aggregateType;
         private EnumsBase.AggregateType _sizeAggregate;
-        private EnumsBase.SortOrderEnum _sortOrder = EnumsBase.SortOrderEnum.NONE;
+        private EnumsBase.SortOrderEnum _sortOrder = EnumsBase.SortOrderEnum.None;
         private BindingList<BaseLineTrend> _trends;
 
         public event OptionChangedEventHandler OptionChanged;

@@ -1,6 +1,5 @@
 using Melvevan.Libraries.VelviTia;
 using SOLVEREX.Libraries.GenXPlotCommon;
-using SOLVEREX.Libraries.PlotAnythingCommon.PluginBase.AxisManagement;
 
 namespace GenXPlotIV
 {

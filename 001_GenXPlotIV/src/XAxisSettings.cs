@@ -1,6 +1,7 @@
 using System;
 using System.Windows.Forms;
 using Melvevan.Libraries.VelviTia;
+using Melvevan.Libraries.VelviTia.Extensions;
 using SOLVEREX.Libraries.GenXPlotCommon;
 using System.Drawing.Design;
 using Newtonsoft.Json;
@@ -17,8 +18,8 @@ namespace GenXPlotIV
         private XAxisProperties _xAxisProps;
         private Enums.XAxisOptions _options;
         private EnumsBase.SortOrderEnum _sortOrder = EnumsBase.SortOrderEnum.Ascending;
-        private EnumsBase.AggregateType _sortAggregateType = EnumsBase.AggregateType.NONE;
-        private EnumsBase.AggregateType _dateAggregateType = EnumsBase.AggregateType.NONE;
+        private EnumsBase.AggregateType _sortAggregateType = EnumsBase.AggregateType.None;
+        private EnumsBase.AggregateType _dateAggregateType = EnumsBase.AggregateType.None;
         private Enums.DateGroupingType _dateGrouping = Enums.DateGroupingType.None;
         public XAxisSettings()
         {

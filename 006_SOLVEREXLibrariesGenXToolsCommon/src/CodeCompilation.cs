@@ -4,6 +4,8 @@
  * being thrown. Three cases are reported: an empty source, a source with no 'return ' text, and
  * compiler errors, each with its adjusted line number.
  */
+using Microsoft.CodeAnalysis;
+using Microsoft.CodeAnalysis.VisualBasic;
 using Microsoft.VisualBasic;
 using System;
 using System.CodeDom;
@@ -18,9 +20,6 @@ namespace SOLVEREX.Libraries.GenXToolsCommon
     {
         public static object CompileDynamicCode(string sFunction, string sTypeName, int iCustomCodeStartsAt, ref StringBuilder sbErrs)
         {
-            Microsoft.VisualBasic.VBCodeProvider CodeProvider = null;
-            System.CodeDom.Compiler.CompilerParameters CompileParams = null;
-
             object objInstance = null;
             object[] Args = null;
 
@@ -30,37 +29,36 @@ namespace SOLVEREX.Libraries.GenXToolsCommon
                 // trailing space, so a source that only uses 'Return' fails it.
                 if (sFunction.Contains("return "))
                 {
-                    CodeProvider = new VBCodeProvider();
-                    CompileParams = new System.CodeDom.Compiler.CompilerParameters();
-
-                    // Builds an x86 library that is held only in memory, with System, System.Xml
-                    // and System.Data as its references.
-                    CompileParams.CompilerOptions = "/t:library /platform:x86";
-                    CompileParams.GenerateInMemory = true;
-                    CompileParams.IncludeDebugInformation = false;
-                    CompileParams.ReferencedAssemblies.Add("system.dll");
-                    CompileParams.ReferencedAssemblies.Add("system.xml.dll");
-                    CompileParams.ReferencedAssemblies.Add("system.data.dll");
-
-                    System.CodeDom.Compiler.CompilerResults oResults = CodeProvider.CompileAssemblyFromSource(CompileParams, sFunction);
-
-                    if (oResults.Errors.Count == 0)
+                    // Mono's VBCodeProvider needs a VB compiler that is not there, so Roslyn's Visual
+                    // Basic compiler builds the library in memory, with System, System.Xml and
+                    // System.Data as its references (plus the core library and the VB runtime).
+                    var oCompilation = VisualBasicCompilation.Create("UserFunction" + Guid.NewGuid().ToString("N"),
+                        new[] { VisualBasicSyntaxTree.ParseText(sFunction) },
+                        new[] { typeof(object), typeof(Uri), typeof(System.Xml.XmlDocument), typeof(System.Data.DataTable), typeof(Microsoft.VisualBasic.Constants) }
+                            .Select(t => MetadataReference.CreateFromFile(t.Assembly.Location)),
+                        new VisualBasicCompilationOptions(OutputKind.DynamicallyLinkedLibrary));
+                    using (var oStream = new System.IO.MemoryStream())
                     {
-                        // The type name is matched case-sensitively, and a name that is not found
-                        // gives null. Args is null, so the parameterless constructor is used.
-                        objInstance = oResults.CompiledAssembly.CreateInstance(sTypeName, false,
-                                                                                System.Reflection.BindingFlags.CreateInstance,
-                                                                                null,
-                                                                                Args,
-                                                                                null,
-                                                                                null);
-                    }
-                    else
-                    {
-                        // Errors also holds warnings, so a warning alone prevents instantiation
-                        // and is reported here. Each reported line number is reduced by 10.
-                        foreach (System.CodeDom.Compiler.CompilerError cErr in oResults.Errors)
-                            sbErrs.AppendLine(string.Format("Message: {0} Line {1}", cErr.ErrorText, cErr.Line - 10));
+                        // Warnings count as errors, as they did with VBCodeProvider.
+                        var oResults = oCompilation.Emit(oStream);
+                        var oErrors = oResults.Diagnostics.Where(d => d.Severity >= DiagnosticSeverity.Warning).ToList();
+                        if (oResults.Success && oErrors.Count == 0)
+                        {
+                            // The type name is matched case-sensitively, and a name that is not found
+                            // gives null. Args is null, so the parameterless constructor is used.
+                            objInstance = Assembly.Load(oStream.ToArray()).CreateInstance(sTypeName, false,
+                                                                                    System.Reflection.BindingFlags.CreateInstance,
+                                                                                    null,
+                                                                                    Args,
+                                                                                    null,
+                                                                                    null);
+                        }
+                        else
+                        {
+                            // Each reported line number is reduced by 10.
+                            foreach (var cErr in oErrors)
+                                sbErrs.AppendLine(string.Format("Message: {0} Line {1}", cErr.GetMessage(), cErr.Location.GetLineSpan().StartLinePosition.Line + 1 - 10));
+                        }
                     }
                 }
                 else

@@ -1,7 +1,7 @@
 Imports DevExpress.XtraCharts
 
 Module Extensions
-    Public Sub ForEachMatchingSeries(chrt As ChartControl, sInternalName As String, sIgnoredPrefix As String, fMethod As Action(Of Diagram, Series))
+    <System.Runtime.CompilerServices.Extension()> Public Sub ForEachMatchingSeries(chrt As ChartControl, sInternalName As String, sIgnoredPrefix As String, fMethod As Action(Of Diagram, Series))
         ' Matches are gathered before any action runs, so fMethod may add or remove chart
         ' series without disturbing the loop over chrt.Series; every entry carries the same
         ' chrt.Diagram.
@@ -24,7 +24,7 @@ Module Extensions
     ''' Selects series whose Tag is this exact CurveProperties instance, compared by reference;
     ''' passing Nothing selects series with no Tag.
     ''' </summary>
-    Public Sub ForEachMatchingSeries(chrt As ChartControl, sourceCurve As CurveProperties, fMethod As Action(Of Diagram, Series))
+    <System.Runtime.CompilerServices.Extension()> Public Sub ForEachMatchingSeries(chrt As ChartControl, sourceCurve As CurveProperties, fMethod As Action(Of Diagram, Series))
         Dim dic As New Dictionary(Of Series, Diagram)
         For Each srs As Series In chrt.Series
             If srs.Tag Is sourceCurve Then
@@ -35,11 +35,11 @@ Module Extensions
             fMethod(kvp.Value, kvp.Key)
         Next
     End Sub
-    Private Sub ForEachSeries(chrt As ChartControl, fMethod As Action(Of Diagram, Series))
+    <System.Runtime.CompilerServices.Extension()> Private Sub ForEachSeries(chrt As ChartControl, fMethod As Action(Of Diagram, Series))
         ' Both filters are Nothing, so every series is visited.
         ForEachMatchingSeries(chrt, Nothing, Nothing, fMethod)
     End Sub
-    Public Sub ForEachSeries(chrt As ChartControl, sIgnoredPrefix As String, fMethod As Action(Of Diagram, Series))
+    <System.Runtime.CompilerServices.Extension()> Public Sub ForEachSeries(chrt As ChartControl, sIgnoredPrefix As String, fMethod As Action(Of Diagram, Series))
         ForEachMatchingSeries(chrt, Nothing, sIgnoredPrefix, fMethod)
     End Sub
 End Module

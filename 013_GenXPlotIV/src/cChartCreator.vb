@@ -243,7 +243,7 @@ Public Class cChartCreator
                             ' with that flag off still gets a manager stored in AxisDataManagers,
                             ' but no series.
                             Dim oAxisDM As AxisDataManager = GetAxisDataManager(oTrackY)
-                            If oTrackY.Options.HasFlag(Enums.CurveOptions.PlotCurve) = True Then
+                            If oTrackY.Options.HasFlag(Enums.CurveOptions.Visible) = True Then
 
                                 ' The manager prepares its plot data in these two calls before
                                 ' AddPlotData reads CurrentPlotData and ManagedData from it.
@@ -305,44 +305,44 @@ Public Class cChartCreator
         ' horizontally. An unmatched Position keeps the earlier setting, which starts as
         ' BottomOutside from SetChartOptions.
         Select Case Me.m_oPlotSettings.LegendSettings.Alignment
-            Case LegendSettings.AlignmentEnum.Top_Bottom
+            Case LegendSettings.AlignmentEnum.Top
                 m_oChart.Legend.AlignmentHorizontal = LegendAlignmentHorizontal.Center
                 Select Case m_oPlotSettings.LegendSettings.Position
-                    Case LegendSettings.PositionEnum.Left_MoreTop
+                    Case LegendSettings.PositionEnum.Inside
                         m_oChart.Legend.AlignmentVertical = LegendAlignmentVertical.Top
-                    Case LegendSettings.PositionEnum.Right_MoreBottom
+                    Case LegendSettings.PositionEnum.Outside
                         m_oChart.Legend.AlignmentVertical = LegendAlignmentVertical.TopOutside
                 End Select
 
 
 
-            Case LegendSettings.AlignmentEnum.TopLevel_BottomLevel
+            Case LegendSettings.AlignmentEnum.Bottom
                 m_oChart.Legend.AlignmentHorizontal = LegendAlignmentHorizontal.Center
                 Select Case m_oPlotSettings.LegendSettings.Position
-                    Case LegendSettings.PositionEnum.Left_MoreTop
+                    Case LegendSettings.PositionEnum.Inside
                         m_oChart.Legend.AlignmentVertical = LegendAlignmentVertical.Bottom
-                    Case LegendSettings.PositionEnum.Right_MoreBottom
+                    Case LegendSettings.PositionEnum.Outside
                         m_oChart.Legend.AlignmentVertical = LegendAlignmentVertical.BottomOutside
                 End Select
 
             ' For the side alignments the legend is centred vertically, and only the horizontal
             ' side changes.
-            Case LegendSettings.AlignmentEnum.Left_Right
+            Case LegendSettings.AlignmentEnum.Left
                 m_oChart.Legend.AlignmentVertical = LegendAlignmentVertical.Center
                 Select Case m_oPlotSettings.LegendSettings.Position
-                    Case LegendSettings.PositionEnum.Left_MoreTop
+                    Case LegendSettings.PositionEnum.Inside
                         m_oChart.Legend.AlignmentHorizontal = LegendAlignmentHorizontal.Left
-                    Case LegendSettings.PositionEnum.Right_MoreBottom
+                    Case LegendSettings.PositionEnum.Outside
                         m_oChart.Legend.AlignmentHorizontal = LegendAlignmentHorizontal.LeftOutside
                 End Select
 
 
-            Case LegendSettings.AlignmentEnum.LeftLevel_RightLevel
+            Case LegendSettings.AlignmentEnum.Right
                 m_oChart.Legend.AlignmentVertical = LegendAlignmentVertical.Center
                 Select Case m_oPlotSettings.LegendSettings.Position
-                    Case LegendSettings.PositionEnum.Left_MoreTop
+                    Case LegendSettings.PositionEnum.Inside
                         m_oChart.Legend.AlignmentHorizontal = LegendAlignmentHorizontal.Right
-                    Case LegendSettings.PositionEnum.Right_MoreBottom
+                    Case LegendSettings.PositionEnum.Outside
                         m_oChart.Legend.AlignmentHorizontal = LegendAlignmentHorizontal.RightOutside
                 End Select
         End Select
@@ -399,13 +399,13 @@ Public Class cChartCreator
                                                           End If
 
 
-                                                      Case LabelSettings.LabelPositionEnum.Right
+                                                      Case LabelSettings.LabelPositionEnum.Center
                                                           .Position = BarSeriesLabelPosition.Center
 
                                                       Case LabelSettings.LabelPositionEnum.Bottom
                                                           .Position = BarSeriesLabelPosition.BottomInside
 
-                                                      Case LabelSettings.LabelPositionEnum.TopRight
+                                                      Case LabelSettings.LabelPositionEnum.Auto
                                                           .Position = BarSeriesLabelPosition.Auto
 
                                                   End Select
@@ -415,9 +415,9 @@ Public Class cChartCreator
                                                   Select Case m_oPlotSettings.LabelSettings.Orientation
                                                       Case LabelSettings.LabelOrientationEnum.Horizontal
                                                           .TextOrientation = TextOrientation.Horizontal
-                                                      Case LabelSettings.LabelOrientationEnum.Vertical
+                                                      Case LabelSettings.LabelOrientationEnum.VerticalBottomToTop
                                                           .TextOrientation = TextOrientation.BottomToTop
-                                                      Case LabelSettings.LabelOrientationEnum.VerticalRotated
+                                                      Case LabelSettings.LabelOrientationEnum.VerticalTopToBottom
                                                           .TextOrientation = TextOrientation.TopToBottom
                                                   End Select
 
@@ -436,22 +436,22 @@ Public Class cChartCreator
                                                           .Angle = 90
 
 
-                                                      Case LabelSettings.LabelPositionEnum.Right
+                                                      Case LabelSettings.LabelPositionEnum.Center
                                                           .Angle = 0
 
                                                       Case LabelSettings.LabelPositionEnum.Bottom
                                                           .Angle = -90
 
-                                                      Case LabelSettings.LabelPositionEnum.TopRight
+                                                      Case LabelSettings.LabelPositionEnum.Auto
                                                           .Angle = 45
                                                   End Select
 
                                                   Select Case m_oPlotSettings.LabelSettings.Orientation
                                                       Case LabelSettings.LabelOrientationEnum.Horizontal
                                                           .TextOrientation = TextOrientation.Horizontal
-                                                      Case LabelSettings.LabelOrientationEnum.Vertical
+                                                      Case LabelSettings.LabelOrientationEnum.VerticalBottomToTop
                                                           .TextOrientation = TextOrientation.BottomToTop
-                                                      Case LabelSettings.LabelOrientationEnum.VerticalRotated
+                                                      Case LabelSettings.LabelOrientationEnum.VerticalTopToBottom
                                                           .TextOrientation = TextOrientation.TopToBottom
                                                   End Select
                                               End With
@@ -483,7 +483,7 @@ Public Class cChartCreator
                                                                                               If oSeries.Points.Count > 1000 Then
                                                                                                   oSeries.Label.ResolveOverlappingMode = ResolveOverlappingMode.Default
                                                                                               Else
-                                                                                                  If curveSettings.GraphType = Enums.GraphType.Bar_misc Then
+                                                                                                  If curveSettings.GraphType = Enums.GraphType.Bars Then
                                                                                                       oSeries.Label.ResolveOverlappingMode = ResolveOverlappingMode.None
                                                                                                   Else
                                                                                                       oSeries.Label.ResolveOverlappingMode = ResolveOverlappingMode.Default
@@ -571,11 +571,11 @@ Public Class cChartCreator
                     oChartDiagram.AxisX.DateTimeScaleOptions.AggregateFunction = DevExpress.XtraCharts.AggregateFunction.Average
                 Case PluginBase.EnumsBase.AggregateType.Count
                     oChartDiagram.AxisX.DateTimeScaleOptions.AggregateFunction = DevExpress.XtraCharts.AggregateFunction.Count
-                Case PluginBase.EnumsBase.AggregateType.Minimum
+                Case PluginBase.EnumsBase.AggregateType.Min
                     oChartDiagram.AxisX.DateTimeScaleOptions.AggregateFunction = DevExpress.XtraCharts.AggregateFunction.Minimum
                 Case PluginBase.EnumsBase.AggregateType.Sum
                     oChartDiagram.AxisX.DateTimeScaleOptions.AggregateFunction = DevExpress.XtraCharts.AggregateFunction.Sum
-                Case PluginBase.EnumsBase.AggregateType.Maximum
+                Case PluginBase.EnumsBase.AggregateType.Max
                     oChartDiagram.AxisX.DateTimeScaleOptions.AggregateFunction = DevExpress.XtraCharts.AggregateFunction.Maximum
             End Select
 
@@ -590,28 +590,28 @@ Public Class cChartCreator
         Select Case Me.m_oPlotSettings.XAxis.DateGrouping
             Case Enums.DateGroupingType.None
 
-            Case Enums.DateGroupingType.Second
+            Case Enums.DateGroupingType.Seconds
                 oChartDiagram.AxisX.DateTimeScaleOptions.MeasureUnit = DateTimeMeasureUnit.Second
                 oChartDiagram.AxisX.DateTimeScaleOptions.GridAlignment = DateTimeGridAlignment.Second
-            Case Enums.DateGroupingType.Minute
+            Case Enums.DateGroupingType.Minutes
                 oChartDiagram.AxisX.DateTimeScaleOptions.MeasureUnit = DateTimeMeasureUnit.Minute
                 oChartDiagram.AxisX.DateTimeScaleOptions.GridAlignment = DateTimeGridAlignment.Minute
-            Case Enums.DateGroupingType.Hour
+            Case Enums.DateGroupingType.Hours
                 oChartDiagram.AxisX.DateTimeScaleOptions.MeasureUnit = DateTimeMeasureUnit.Hour
                 oChartDiagram.AxisX.DateTimeScaleOptions.GridAlignment = DateTimeGridAlignment.Hour
-            Case Enums.DateGroupingType.Day
+            Case Enums.DateGroupingType.Days
                 oChartDiagram.AxisX.DateTimeScaleOptions.MeasureUnit = DateTimeMeasureUnit.Day
                 oChartDiagram.AxisX.DateTimeScaleOptions.GridAlignment = DateTimeGridAlignment.Day
-            Case Enums.DateGroupingType.Week
+            Case Enums.DateGroupingType.Weeks
                 oChartDiagram.AxisX.DateTimeScaleOptions.MeasureUnit = DateTimeMeasureUnit.Week
                 oChartDiagram.AxisX.DateTimeScaleOptions.GridAlignment = DateTimeGridAlignment.Week
-            Case Enums.DateGroupingType.Month
+            Case Enums.DateGroupingType.Months
                 oChartDiagram.AxisX.DateTimeScaleOptions.MeasureUnit = DateTimeMeasureUnit.Month
                 oChartDiagram.AxisX.DateTimeScaleOptions.GridAlignment = DateTimeGridAlignment.Month
-            Case Enums.DateGroupingType.Quarter
+            Case Enums.DateGroupingType.Quarters
                 oChartDiagram.AxisX.DateTimeScaleOptions.MeasureUnit = DateTimeMeasureUnit.Quarter
                 oChartDiagram.AxisX.DateTimeScaleOptions.GridAlignment = DateTimeGridAlignment.Quarter
-            Case Enums.DateGroupingType.Year
+            Case Enums.DateGroupingType.Years
                 oChartDiagram.AxisX.DateTimeScaleOptions.MeasureUnit = DateTimeMeasureUnit.Year
                 oChartDiagram.AxisX.DateTimeScaleOptions.GridAlignment = DateTimeGridAlignment.Year
         End Select
@@ -707,9 +707,9 @@ Public Class cChartCreator
             ' Min labels the first added point and Max labels the last. Any other labelling adds
             ' no annotation.
             Select Case oTrend.LineLabelling
-                Case Trends.BaseLineTrend.eLineLabelling.Min
+                Case Trends.BaseLineTrend.eLineLabelling.FirstElement
                     oLabelledPoint = oSer.Points.First
-                Case Trends.BaseLineTrend.eLineLabelling.Max
+                Case Trends.BaseLineTrend.eLineLabelling.LastElement
                     oLabelledPoint = oSer.Points.Last
             End Select
 
@@ -862,7 +862,7 @@ Public Class cChartCreator
 
                     ' The trend goes into whichever pane holds its source series, read from the
                     ' view through the GetProperty extension.
-                    Dim pane As XYDiagramPaneBase = oSer.View.GetProperty(Of XYDiagramPaneBase)("Pane", False)
+                    Dim pane As XYDiagramPaneBase = TryCast(oSer.View, XYDiagramSeriesViewBase)?.Pane
                     ' The series name becomes the legend prefix: "RATE_Red" becomes "RATE | Red".
                     Dim oTrendSer = CreateTrendSeries(yAxis, oT, oY, color, pane, oSer.Name.Replace("_", " | "))
 
@@ -886,8 +886,8 @@ Public Class cChartCreator
             Dim oVisibility As cDisplayAttribute.DataVisibilityOption = curveSetting.Symbol.Attribute.GetDataVisibility(symbolData)
 
             Select Case oVisibility
-                Case cDisplayAttribute.DataVisibilityOption.Marker
-                Case cDisplayAttribute.DataVisibilityOption.Omit
+                Case cDisplayAttribute.DataVisibilityOption.Disabled
+                Case cDisplayAttribute.DataVisibilityOption.Invisible
                     oSymbol = MarkerKind.Square
             End Select
         End If
@@ -909,9 +909,9 @@ Public Class cChartCreator
             Dim oVisibility As cDisplayAttribute.DataVisibilityOption = curveSetting.Color.Attribute.GetDataVisibility(colorData)
 
             Select Case oVisibility
-                Case cDisplayAttribute.DataVisibilityOption.Marker
+                Case cDisplayAttribute.DataVisibilityOption.Disabled
                     oColor = Constants.DisabledColor
-                Case cDisplayAttribute.DataVisibilityOption.Omit
+                Case cDisplayAttribute.DataVisibilityOption.Invisible
                     oColor = Color.Transparent
             End Select
         End If
@@ -1075,7 +1075,7 @@ Public Class cChartCreator
             Return True
         Else
             Select Case yAxisSettings.GraphType
-                Case Enums.GraphType.Scatter, Enums.GraphType.Bar_misc, Enums.GraphType.HistogramVertical, Enums.GraphType.BarStacked_misc
+                Case Enums.GraphType.Scatter, Enums.GraphType.Bars, Enums.GraphType.HorizontalBars
                     Return False
             End Select
             Return Not yAxisSettings.Color.Attribute Is Nothing
@@ -1160,7 +1160,7 @@ Public Class cChartCreator
         oSer.CheckedInLegend = bShowInLegend
         oSer.Visible = True
         oSer.View.Color = Color.FromArgb(200, oColor)
-        If curve.Main.Attribute.DisplayDataType <> AttributeDataTypeEnum.String_ Then
+        If curve.Main.Attribute.DisplayDataType <> AttributeDataTypeEnum.[String] Then
             oSer.Label.TextPattern = "{V:" & curve.Main.Attribute.DisplayFormat & "}"
         Else
             oSer.Label.TextPattern = "{HINT}"
@@ -1170,7 +1170,7 @@ Public Class cChartCreator
         oSer.CrosshairLabelPattern = "{HINT}"
         oSer.ToolTipPointPattern = "{HINT}"
 
-        If curve.GraphType = Enums.GraphType.Bar_misc Then
+        If curve.GraphType = Enums.GraphType.Bars Then
             oSer.Label.ResolveOverlappingMode = ResolveOverlappingMode.None
         Else
             oSer.Label.ResolveOverlappingMode = ResolveOverlappingMode.Default
@@ -1261,11 +1261,11 @@ Public Class cChartCreator
     ''' </summary>
     Private Function GetXArgumentTypes(oAttribute As cBaseAttribute) As ScaleType
         Select Case oAttribute.DisplayDataType
-            Case AttributeDataTypeEnum.String_, AttributeDataTypeEnum.Time_
+            Case AttributeDataTypeEnum.[String]
                 Return ScaleType.Qualitative
-            Case AttributeDataTypeEnum.Numeric_, AttributeDataTypeEnum.Interval_
+            Case AttributeDataTypeEnum.Float, AttributeDataTypeEnum.Integer
                 Return ScaleType.Numerical
-            Case AttributeDataTypeEnum.DateTime_
+            Case AttributeDataTypeEnum.[Date]
                 Return ScaleType.DateTime
             Case Else
                 Return ScaleType.Qualitative
@@ -1294,23 +1294,23 @@ Public Class cChartCreator
                 ConfigureAreaSeries(oSer, yAxisSettings, oSymbol, False)
                 Me.SetRotation(Me.m_oPlotSettings.Rotated)
 
-            Case Enums.GraphType.AreaSpline
+            Case Enums.GraphType.CurvedArea
                 ConfigureAreaSeries(oSer, yAxisSettings, oSymbol, True)
                 Me.SetRotation(Me.m_oPlotSettings.Rotated)
 
-            Case Enums.GraphType.Bar_misc
+            Case Enums.GraphType.Bars
                 ConfigureBarSeries(oSer, yAxisSettings)
                 Me.SetRotation(Me.m_oPlotSettings.Rotated)
 
-            Case Enums.GraphType.HistogramVertical
+            Case Enums.GraphType.HorizontalBars
                 ConfigureBarSeries(oSer, yAxisSettings)
                 Me.SetRotation(True)
 
-            Case Enums.GraphType.Line
+            Case Enums.GraphType.Lines
                 ConfigureLineSeries(oSer, yAxisSettings, oSymbol)
                 Me.SetRotation(Me.m_oPlotSettings.Rotated)
 
-            Case Enums.GraphType.Spline
+            Case Enums.GraphType.Curves
                 ConfigureSplineSeries(oSer, yAxisSettings, oSymbol)
                 Me.SetRotation(Me.m_oPlotSettings.Rotated)
 
@@ -1562,7 +1562,7 @@ Public Class cChartCreator
             oX.WholeRange.Auto = False
         End If
 
-        oX.Reverse = m_oPlotSettings.XAxis.HasFlag(Enums.XAxisOptions.Reverse)
+        oX.Reverse = m_oPlotSettings.XAxis.HasFlag(Enums.XAxisOptions.Inverted)
         oX.Alignment = xAxisProps.Alignment
 
         If Not IsNothing(oMin) Then
@@ -1580,7 +1580,7 @@ Public Class cChartCreator
         End If
 
         ' Numeric, Identity, Time, File Paths, URL, dbread/write 
-        If XAttribute.DisplayDataType = AttributeDataTypeEnum.String_ Then
+        If XAttribute.DisplayDataType = AttributeDataTypeEnum.[String] Then
             oX.Tickmarks.MinorVisible = False
             oX.NumericScaleOptions.GridSpacing = 1
             oX.QualitativeScaleOptions.AutoGrid = False
@@ -1640,11 +1640,11 @@ Public Class cChartCreator
     ''' behind the series, hidden from the legend.
     ''' </summary>
     Private Sub ApplyYAxisOptions(oAxisY As AxisYBase, oY As YAxisProperties)
-        oAxisY.WholeRange.AlwaysShowZeroLevel = oY.Options.HasFlag(Enums.YAxisOptions.ZeroLevel)
-        oAxisY.AutoScaleBreaks.Enabled = oY.Options.HasFlag(Enums.YAxisOptions.AutoScaleBreaks)
-        oAxisY.Logarithmic = oY.Options.HasFlag(Enums.YAxisOptions.Logarithmic)
-        oAxisY.Reverse = oY.Options.HasFlag(Enums.YAxisOptions.Reverse)
-        oAxisY.GridLines.Visible = oY.Options.HasFlag(Enums.YAxisOptions.GridLines)
+        oAxisY.WholeRange.AlwaysShowZeroLevel = oY.Options.HasFlag(Enums.YAxisOptions.ZeroBased)
+        oAxisY.AutoScaleBreaks.Enabled = oY.Options.HasFlag(Enums.YAxisOptions.ScaleBreaks)
+        oAxisY.Logarithmic = oY.Options.HasFlag(Enums.YAxisOptions.UseLogarithmicScale)
+        oAxisY.Reverse = oY.Options.HasFlag(Enums.YAxisOptions.Inverted)
+        oAxisY.GridLines.Visible = oY.Options.HasFlag(Enums.YAxisOptions.HorizontalGrid)
         oAxisY.Tickmarks.MinorVisible = False
         If oY.Options.HasFlag(Enums.YAxisOptions.Visible) Then
             oAxisY.Visibility = DevExpress.Utils.DefaultBoolean.[True]
@@ -1653,7 +1653,7 @@ Public Class cChartCreator
         End If
 
 
-        If oY.Options.HasFlag(Enums.YAxisOptions.OnRight) Then
+        If oY.Options.HasFlag(Enums.YAxisOptions.RightAligned) Then
             oAxisY.Alignment = AxisAlignment.Far
         Else
             oAxisY.Alignment = AxisAlignment.Near

@@ -54,7 +54,7 @@ Partial Public Class frmPlot : Inherits frmPlotAnythingBase
 
         bsiDataSource.Caption = "Data Source : " & m_sDataSourceName
 
-        ShowEmptyChart(chrt)
+        cChartCreator.ShowEmptyChart(chrt)
         chrt.EnableChartExtensions(Nothing, Function(s As String) True, AddressOf ChartTitleChanged, Nothing, True)
         m_bLoading = False
     End Sub
@@ -145,7 +145,7 @@ Partial Public Class frmPlot : Inherits frmPlotAnythingBase
         bbiAutoRefresh.Checked = False
         PlotSettingsBase.AttributeGetter = AddressOf AttributeGetter
         If Not String.IsNullOrEmpty(sTemplateData) Then
-            Dim oConfig As New JsonSerializerSettings With {.TypeNameHandling = TypeNameHandling.Auto}
+            Dim oConfig As New JsonSerializerSettings With {.TypeNameHandling = TypeNameHandling.Auto, .SerializationBinder = New PluginTypeBinder}
             sTemplateData = UpgradeJSONData(sTemplateData)
             _plotSettings = JsonConvert.DeserializeObject(Of PlotSettings)(sTemplateData, oConfig)
         End If

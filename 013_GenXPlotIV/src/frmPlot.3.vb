@@ -230,8 +230,7 @@ Partial Public Class frmPlot
             ElseIf TypeOf e.HitInfo.Axis Is AxisBase Then
                 ' Y axes are matched by reference against both the text and the numeric axis that
                 ' each YAxisProperties keeps.
-                Dim selectedAxisProps = _plotSettings.YAxes.FirstOrDefault(Function(x) ReferenceEquals(x.TextAxis, e.HitInfo.Axis) OrElse
-                                                                           ReferenceEquals(x.NumericAxis, e.HitInfo.Axis))
+                Dim selectedAxisProps = _plotSettings.YAxes.FirstOrDefault(Function(x) x.UUID = DirectCast(e.HitInfo.Axis, AxisBase).Name)
                 If selectedAxisProps IsNot Nothing Then
                     tlAxisStructure.FocusedNode = GetAssociatedNode(selectedAxisProps)
                     dmDockMan.ActivePanel = dpAxesCurves
@@ -265,9 +264,9 @@ Partial Public Class frmPlot
         Dim eState As cDisplayAttribute.DataVisibilityOption
 
         If e.NewCheckState Then
-            eState = cDisplayAttribute.DataVisibilityOption.Show
+            eState = cDisplayAttribute.DataVisibilityOption.Visible
         Else
-            eState = cDisplayAttribute.DataVisibilityOption.Hide
+            eState = cDisplayAttribute.DataVisibilityOption.Invisible
         End If
 
         If oCurveProperties.Color.Attribute IsNot Nothing Then

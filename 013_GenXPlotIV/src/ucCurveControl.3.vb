@@ -310,6 +310,10 @@ Partial Public Class ucCurveControl
         SetAggregate(pacSizeAttr, SOLVEREX.Libraries.PlotAnythingCommon.PluginBase.EnumsBase.AggregateType.None)
     End Sub
 
+    Private Sub kcmSizeAggCount_Execute(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bciSizeCount.ItemClick
+        SetAggregate(pacSizeAttr, SOLVEREX.Libraries.PlotAnythingCommon.PluginBase.EnumsBase.AggregateType.Count)
+    End Sub
+
     Private Sub kcmSizeAggSum_Execute(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bciSizeSum.ItemClick
         SetAggregate(pacSizeAttr, SOLVEREX.Libraries.PlotAnythingCommon.PluginBase.EnumsBase.AggregateType.Sum)
     End Sub
@@ -370,7 +374,7 @@ Partial Public Class ucCurveControl
         bciYAggMin.Checked = _curveSettings.AggregateType = SOLVEREX.Libraries.PlotAnythingCommon.PluginBase.EnumsBase.AggregateType.Min
         bciYAggMax.Checked = _curveSettings.AggregateType = SOLVEREX.Libraries.PlotAnythingCommon.PluginBase.EnumsBase.AggregateType.Max
         bciYAggAverage.Checked = _curveSettings.AggregateType = SOLVEREX.Libraries.PlotAnythingCommon.PluginBase.EnumsBase.AggregateType.Average
-        bciYAggAccum.Checked = _curveSettings.AggregateType = SOLVEREX.Libraries.PlotAnythingCommon.PluginBase.EnumsBase.AggregateType.Accum
+        bciYAggAccum.Checked = _curveSettings.AggregateType = SOLVEREX.Libraries.PlotAnythingCommon.PluginBase.EnumsBase.AggregateType.Accumulate
 
         bciYAggNone.Enabled = True
         bciYAggCount.Enabled = True
@@ -407,7 +411,7 @@ Partial Public Class ucCurveControl
     End Sub
 
     Private Sub kcmAggAccum_Execute(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bciYAggAccum.ItemClick
-        SetAggregate(ddbAgg, SOLVEREX.Libraries.PlotAnythingCommon.PluginBase.EnumsBase.AggregateType.Accum)
+        SetAggregate(ddbAgg, SOLVEREX.Libraries.PlotAnythingCommon.PluginBase.EnumsBase.AggregateType.Accumulate)
     End Sub
 
     ''' <summary>
@@ -430,11 +434,11 @@ Partial Public Class ucCurveControl
     Private Sub kcmScatterPlot_Execute(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiPlotScatter.ItemClick
         ' Only writes GraphType. The caption and the symbol and size enable states follow through
         ' the "GraphType" case in YAxisSettingsPropertyChanged.
-        _curveSettings.GraphType = GraphType.ScatterPlot
+        _curveSettings.GraphType = GraphType.Scatter
     End Sub
 
     Private Sub kcmLine_Execute(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiPlotLine.ItemClick
-        _curveSettings.GraphType = GraphType.Line
+        _curveSettings.GraphType = GraphType.Lines
     End Sub
 
     Private Sub kcmCurves_Execute(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiPlotCurves.ItemClick
@@ -466,9 +470,9 @@ Partial Public Class ucCurveControl
         Select Case _curveSettings.GraphType
             ' This branch is left empty on purpose so that both buttons stay disabled for bars.
             Case GraphType.Bars
-            Case GraphType.Line, GraphType.Curves
+            Case GraphType.Lines, GraphType.Curves
                 acbSymbol.Enabled = True
-            Case GraphType.ScatterPlot
+            Case GraphType.Scatter
                 acbSymbol.Enabled = True
                 pacSizeAttr.Enabled = True
             Case Else
@@ -490,29 +494,7 @@ Partial Public Class ucCurveControl
         Select Case e
             Case Enums.CurveOptions.None
                 Return False
-            Case Enums.CurveOptions.ShowConnectionLines
-                If _curveSettings Is Nothing Then Return True 'for designer
-                Select Case _curveSettings.GraphType
-                    Case Enums.GraphType.Line, Enums.GraphType.Curves
-                        Return True
-                    Case Else
-                        Return False
-                End Select
-            Case Enums.CurveOptions.UseAggregateSize
-                If _curveSettings Is Nothing Then Return True 'for designer
-                If _curveSettings.Size.Attribute Is Nothing Then Return False
-                Select Case _curveSettings.GraphType
-                    Case Enums.GraphType.ScatterPlot, Enums.GraphType.Line, Enums.GraphType.Curves
-                        Return True
-                    Case Else
-                        Return False
-                End Select
-            Case Enums.CurveOptions.ShowAverage
-                If _curveSettings Is Nothing Then Return True 'for designer
-                ' Reads acbY.Attribute rather than Main.Attribute. After acbY_AttributeChanged the
-                ' two hold the same attribute.
-                Return TypeOf acbY.Attribute Is SOLVEREX.Libraries.GenXToolsCommon.XToolsAttributes.cNumericAttribute
-            Case Enums.CurveOptions.DisplayStackCumulative
+            Case Enums.CurveOptions.ShowStackedTotals
                 If _curveSettings Is Nothing Then Return True 'for designer
                 Return (_curveSettings.Stacked AndAlso TypeOf acbY.Attribute Is SOLVEREX.Libraries.GenXToolsCommon.XToolsAttributes.cNumericAttribute)
             Case Else
@@ -570,7 +552,9 @@ Partial Public Class ucCurveControl
     End Sub
 
     Private Sub kcmAnalysis_Execute(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiStatAnalysis.ItemClick
-
+        ' The data of the curve lives with the plot form that hosts this control.
+        Dim axisDataMan = TryCast(FindForm(), frmPlot)?.GetAxisDataManager(_curveSettings.UUID)
+        If axisDataMan IsNot Nothing Then RaiseEvent ShowStatisticalAnalysis(DataDescription.CreateBasic(_curveSettings), axisDataMan.CurrentPlotData)
     End Sub
 
 #End Region

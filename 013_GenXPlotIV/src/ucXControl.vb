@@ -60,7 +60,7 @@ Public Class ucXControl
             _xAxisSettings = value
             AddHandler _xAxisSettings.PropertyChanged, AddressOf XAxisPropertyChanged
             pacXAttr.InitializeButton(_xAxisSettings.Main.Attribute, _xAxisSettings.Main.FilterDefinition, _xAxisSettings.Main.ApplyLocalFilter)
-            bciInvertX.Checked = _xAxisSettings.Options.HasFlag(Enums.XAxisOptions.Invert)
+            bciInvertX.Checked = _xAxisSettings.Options.HasFlag(Enums.XAxisOptions.Inverted)
             pacSortAttr.InitializeButton(_xAxisSettings.Sort.Attribute, _xAxisSettings.Sort.FilterDefinition, _xAxisSettings.Sort.ApplyLocalFilter)
             SetGroupingButtonCaption()
         End Set
@@ -108,7 +108,7 @@ Public Class ucXControl
     ''' Copies the check item's current Checked state into the Invert option flag through SetFlag.
     ''' </summary>
     Private Sub bciInvertX_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bciInvertX.ItemClick
-        _xAxisSettings.SetFlag(Enums.XAxisOptions.Invert, bciInvertX.Checked)
+        _xAxisSettings.SetFlag(Enums.XAxisOptions.Inverted, bciInvertX.Checked)
     End Sub
 
     ''' <summary>
@@ -151,9 +151,9 @@ Public Class ucXControl
     ''' </summary>
     Private Sub kcmSortDescending_Execute(sender As Object, e As EventArgs) Handles bciSortXDesc.ItemClick
         If bciSortXDesc.Checked Then
-            _xAxisSettings.SortOrder = SortOrderEnum.Desc
+            _xAxisSettings.SortOrder = SortOrderEnum.Descending
         Else
-            _xAxisSettings.SortOrder = SortOrderEnum.Asc
+            _xAxisSettings.SortOrder = SortOrderEnum.Ascending
         End If
     End Sub
 
@@ -172,7 +172,7 @@ Public Class ucXControl
                 sXAgg = " (" & _xAxisSettings.SortAggregateType.ToString & ")"
         End Select
 
-        sText += sXAgg & " (" & CStr(IIf(_xAxisSettings.SortOrder = SortOrderEnum.Asc, "Asc", "Desc")) & ")"
+        sText += sXAgg & " (" & CStr(IIf(_xAxisSettings.SortOrder = SortOrderEnum.Ascending, "Asc", "Desc")) & ")"
     End Sub
 
     ''' <summary>
@@ -341,5 +341,18 @@ Public Class ucXControl
         bbiMax.Checked = _xAxisSettings.DateAggregateType = AggregateType.Max
         bbiMin.Checked = _xAxisSettings.DateAggregateType = AggregateType.Min
         bbiSum.Checked = _xAxisSettings.DateAggregateType = AggregateType.Sum
+    End Sub
+    ''' <summary>
+    ''' Keeps the invert check, the date grouping caption and the sort caption in step with the settings.
+    ''' </summary>
+    Private Sub XAxisPropertyChanged(sender As Object, e As PropertyChangedEventArgs)
+        Select Case e.PropertyName
+            Case "Options"
+                bciInvertX.Checked = _xAxisSettings.Options.HasFlag(Enums.XAxisOptions.Inverted)
+            Case "DateGrouping", "DateAggregateType"
+                SetGroupingButtonCaption()
+            Case "SortOrder", "SortAggregateType"
+                pacSortAttr.SetButtonState()
+        End Select
     End Sub
 End Class

@@ -16,11 +16,7 @@ using System.ComponentModel.Design.Serialization;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.Linq;
-using PlotAnything.LookAndFeel;
-using PlotAnything.LookAndFeel.Attributes;
-using PlotAnything.UIElements;
 using System.Security.Cryptography;
-using PlotAnything;
 using Melvevan.Libraries.VelviTia;
 using Newtonsoft.Json;
 
