@@ -9,7 +9,6 @@
 using DevExpress.XtraCharts;
 using SOLVEREX.Controls.DevExpressExtensions.Properties;
 using SOLVEREX.Controls.DevExpressExtensions.Utils;
-using SOLVEREX.Controls.DevExpressExtensions.Utils.Office;
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -78,7 +77,7 @@ namespace SOLVEREX.Controls.DevExpressExtensions.Chart
     /// ask: the chart's own size is offered in the GetSize dialog and kept if that dialog is not
     /// confirmed.
     /// </summary>
-    public static Image GetChartVectorImage(this DevExpress.XtraCharts.ChartControl chrt, Size size)
+    public static Image GetChartVectorImage(this DevExpress.XtraCharts.ChartControl chrt, Size size = default)
     {
       if (size.IsEmpty)
       {
@@ -108,7 +107,7 @@ namespace SOLVEREX.Controls.DevExpressExtensions.Chart
     /// Clones the chart, then attaches its subscribed handlers to the clone by reading the
     /// control's non-public event store through reflection.
     /// </summary>
-    public static DevExpress.XtraCharts.ChartControl CloneWithHandlers(ChartControl chrt)
+    public static DevExpress.XtraCharts.ChartControl CloneWithHandlers(this ChartControl chrt)
     {
       DevExpress.XtraCharts.ChartControl chartClone = (DevExpress.XtraCharts.ChartControl)chrt.Clone();
 
@@ -701,7 +700,7 @@ namespace SOLVEREX.Controls.DevExpressExtensions.Chart
   /// </summary>
   public class ChartProperties : Form
   {
-    internal PropertyGrid propertyGrid;
+    internal System.Windows.Forms.PropertyGrid propertyGrid;
     /// <summary>
     /// Required designer variable.
     /// </summary>
@@ -737,7 +736,7 @@ namespace SOLVEREX.Controls.DevExpressExtensions.Chart
     /// </summary>
     private void InitializeComponent()
     {
-      this.propertyGrid = new PropertyGrid();
+      this.propertyGrid = new System.Windows.Forms.PropertyGrid();
       this.SuspendLayout();
       // 
       // propertyGrid
