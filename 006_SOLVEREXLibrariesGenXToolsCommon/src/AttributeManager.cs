@@ -102,7 +102,7 @@ namespace SOLVEREX.Libraries.GenXToolsCommon
                                     cNumericAttribute attr = (cNumericAttribute)oAttr;
                                     attr.UnitTypeId = UnitHelper.GetGroupFromUnit((int)unit.Code);
                                     attr.InternalUnitId = unit.Code;
-                                    attr.DisplayUnitId = unit.Code;
+                                    if (!columnProperties.ContainsKey("DisplayUnitId")) attr.DisplayUnitId = unit.Code;
                                 }
                             }
                         }

@@ -736,6 +736,8 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources
             foreach (ColumnDefinition header in headers)
             {
                 Dictionary<string, object> props = _columnProps.GetColumnProperties(sDataSourceName, header.ColumnName);
+                // The connector's column properties (units, descriptions) apply until saved ones replace them.
+                foreach (var p in header.ExtendedProperties) if (!props.ContainsKey(p.Key)) props.Add(p.Key, p.Value);
 
                 _attrMan.AddAttribute(
                   sDataSourceName,
