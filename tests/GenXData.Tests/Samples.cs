@@ -91,6 +91,9 @@ namespace GenXData.Tests
     /// <summary>Drives the modal dialogs the code opens: a timer on the dialog's message loop finds the form and acts on it.</summary>
     internal static class Ui
     {
+        /// <summary>The title of the dialog last acted on.</summary>
+        public static string LastTitle;
+
         public static void WhenShown(Func<Form, bool> isIt, Func<Form, bool> act)
         {
             var timer = new Timer { Interval = 50 };
@@ -98,6 +101,7 @@ namespace GenXData.Tests
             timer.Tick += (s, e) =>
             {
                 Form f = Application.OpenForms.Cast<Form>().LastOrDefault(x => x.Visible && isIt(x));
+                if (f != null) LastTitle = f.Text;
                 if ((f != null && act(f)) || ++ticks > 200)
                 {
                     timer.Stop();
