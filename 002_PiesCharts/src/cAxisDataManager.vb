@@ -68,7 +68,6 @@ Public Class cAxisDataManager
     End Sub
 
     Protected Overrides Function CreatePlotDataResult(rowData As Dictionary(Of String, Object)) As IPlotDataResult
-        Dim lQty As Long = If(IsDBNull(rowData("Qty")), 0, CLng(rowData("Qty")))
-        Return New PlotDataResult(CLng(rowData("PK")), rowData("X"), rowData("Y"), lQty, rowData("Sort"), rowData(Constants.DATA_GROUP))
+        Return New PlotDataResult(CLng(rowData("PK")), rowData("X"), rowData("Y"), CLng(rowData("Qty")), rowData("Sort"), rowData(Constants.DATA_GROUP))
     End Function
 End Class
