@@ -58,7 +58,7 @@ Public MustInherit Class PieTestBase
     End Function
 
     Protected Function Open(oTemplate As cTemplate, Optional bDemoMode As Boolean = False) As frmMain
-        ' The main window is made after the data set: a form on this thread makes the data set's waits deadlock.
+        ' The main window comes after the data set: with a form on this thread, awaits resume on a message loop that no test runs.
         If Host Is Nothing Then
             Host = New Form With {.IsMdiContainer = True, .Size = New Size(1000, 700)}
             Host.Show()
