@@ -227,4 +227,28 @@ Public Class PieChartJobsTests
         Dim oPlot = Await OpenRegionSales(True)
         Assert.Equal("**DEMO** Region vs Sales **DEMO**", oPlot.chrt.Titles(0).Text)
     End Function
+
+    <Fact>
+    Public Async Function RemovingTheGroupGivesOnePieWithoutRingTitles() As Task
+        Dim oPlot = Await OpenRegionSales()
+        Drop(oPlot.ucControlPanel.pacGroup, Attr("Year"))
+        Assert.Equal(DefaultBoolean.True, CType(oPlot.chrt.SeriesTemplate.View, DoughnutSeriesView).Titles(0).Visibility)
+
+        oPlot.ucControlPanel.pacGroup.InitializeButton(Nothing, Nothing, False)
+        Assert.Equal({"East=3", "North=15", "South=27"}, Slices(oPlot))
+        Assert.Single(oPlot.chrt.Series)
+        Assert.Equal(DefaultBoolean.False, CType(oPlot.chrt.SeriesTemplate.View, DoughnutSeriesView).Titles(0).Visibility)
+        Assert.Equal("Region vs Sales", oPlot.chrt.Titles(0).Text)
+    End Function
+
+    <Fact>
+    Public Async Function LabelsSetToNoneAreHidden() As Task
+        Dim oPlot = Await OpenRegionSales()
+        WhenShown(Of frmDataLabels)(Sub(f)
+                                        f.cboLabelPos.SelectedIndex = LabelSettings.SliceLabelModeEnum.None
+                                        f.btnOK.PerformClick()
+                                    End Sub)
+        oPlot.bbiLabels.PerformClick()
+        Assert.Equal(DefaultBoolean.False, oPlot.chrt.SeriesTemplate.LabelsVisibility)
+    End Function
 End Class
