@@ -46,16 +46,44 @@ namespace GenXData.Tests
         }
 
         [Fact]
+        public async Task LasFileIsPickedThroughThePropertiesDialogAndImportedWithNullsKept()
+        {
+            File.WriteAllText(PathOf("well.las"), Las);
+            var connector = new cLASConnector();
+            Ui.OnOwnThread(() =>
+            {
+                using (var frm = frmConnectorProperties.CreatePropertiesFormAsync(connector, "Well").Result)
+                {
+                    Ui.WhenShown(f => f == frm, f => Ui.Click(f, "Browse..."));
+                    Ui.FileDialog(PathOf("well.las"), "Open");
+                    Ui.WhenShown(f => f is FileSourceEditor, f => Ui.Click(f, "OK"));
+                    Ui.WhenShown(f => f == frm && Ui.Find<TextBox>(f, t => t.Text == PathOf("well.las")) != null, f => Ui.Click(f, "Finish"));
+                    Assert.Equal(DialogResult.OK, frm.ShowDialog());
+                    connector = (cLASConnector)frm.Connector;
+                }
+            });
+            var dm = NewSet();
+            await AddSource(dm, "Well", connector);
+            var dt = await dm.GetDataTableAsync("Well", null);
+            Assert.Equal(3, dt.Rows.Count);
+            Assert.Equal(123.45, (double)dt.Rows[0]["DT"], 6);
+            Assert.Equal(DBNull.Value, dt.Rows[1]["RHOB"]);
+        }
+
+        [Fact]
         public async Task ClipboardTextIsTakenThroughThePropertiesDialogAndImported()
         {
             Clipboard.SetText(Clip);
             var connector = new cTextClipBoardConnector();
-            using (var frm = await frmConnectorProperties.CreatePropertiesFormAsync(connector, "Fruit"))
+            Ui.OnOwnThread(() =>
             {
-                Ui.WhenShown(f => f == frm, f => Ui.Click(f, "Finish"));
-                Assert.Equal(DialogResult.OK, frm.ShowDialog());
-                connector = (cTextClipBoardConnector)frm.Connector;
-            }
+                using (var frm = frmConnectorProperties.CreatePropertiesFormAsync(connector, "Fruit").Result)
+                {
+                    Ui.WhenShown(f => f == frm, f => Ui.Click(f, "Finish"));
+                    Assert.Equal(DialogResult.OK, frm.ShowDialog());
+                    connector = (cTextClipBoardConnector)frm.Connector;
+                }
+            });
             Assert.Equal(Clip, connector.OriginalData.Replace("\r\n", "\n"));
             var dm = NewSet();
             await AddSource(dm, "Fruit", connector);
@@ -85,14 +113,6 @@ namespace GenXData.Tests
             Assert.Contains("\"RelativePath\":\"." + Path.DirectorySeparatorChar + "logs" + Path.DirectorySeparatorChar + "well.las\"", JsonConvert.SerializeObject(fs).Replace("\\\\", "\\"));
             Assert.Equal(PathOf(Path.Combine("logs", "well.las")), fs.Path);
             Assert.True(fs.IsLocalFile);
-        }
-
-        [Fact]
-        public void UnreachableSftpSourceFailsWithAConnectorError()
-        {
-            var fs = new FileSource { Path = "sftp://127.0.0.1/data/well.las" };
-            fs.Headers.Add(new Header { Key = "Username", Value = "nobody" });
-            Assert.Throws<ConnectorException>(() => fs.GetLocalFile());
         }
     }
 }

@@ -14,17 +14,6 @@ namespace GenXData.Tests
     public class DataSetTests : DataSetTestBase
     {
         [Fact]
-        public async Task LasFileImportsAsASourceAndNullStaysNull()
-        {
-            var dm = NewSet();
-            await AddLas(dm);
-            var dt = await dm.GetDataTableAsync("Well", null);
-            Assert.Equal(3, dt.Rows.Count);
-            Assert.Equal(123.45, (double)dt.Rows[0]["DT"], 6);
-            Assert.Equal(DBNull.Value, dt.Rows[1]["RHOB"]);
-        }
-
-        [Fact]
         public async Task ClipboardTextImportsWithInferredColumnTypes()
         {
             var dm = NewSet();

@@ -111,6 +111,18 @@ namespace GenXData.Tests
             timer.Start();
         }
 
+        /// <summary>Runs nested dialogs on a thread of their own: Mono leaves its WinForms synchronization context
+        /// behind on the thread after nested modal loops, and later awaits there would never resume.</summary>
+        public static void OnOwnThread(Action act)
+        {
+            Exception error = null;
+            var thread = new System.Threading.Thread(() => { try { act(); } catch (Exception e) { error = e; } });
+            thread.SetApartmentState(System.Threading.ApartmentState.STA);
+            thread.Start();
+            thread.Join();
+            if (error != null) System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(error).Throw();
+        }
+
         public static T Find<T>(Control root, Func<T, bool> match = null) where T : Control
         {
             if (root is T t && (match == null || match(t))) return t;
