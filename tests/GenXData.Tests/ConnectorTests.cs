@@ -73,13 +73,13 @@ namespace GenXData.Tests
         [Fact]
         public async Task ClipboardTextIsTakenThroughThePropertiesDialogAndImported()
         {
-            Clipboard.SetText(Clip);
             var connector = new cTextClipBoardConnector();
             Ui.OnOwnThread(() =>
             {
                 using (var frm = frmConnectorProperties.CreatePropertiesFormAsync(connector, "Fruit").Result)
                 {
                     Ui.WhenShown(f => f == frm, f => Ui.Click(f, "Finish"));
+                    Clipboard.SetText(Clip);
                     Assert.Equal(DialogResult.OK, frm.ShowDialog());
                     connector = (cTextClipBoardConnector)frm.Connector;
                 }
