@@ -208,12 +208,11 @@ Partial Public Class frmPlot
     End Sub
 
     ''' <summary>
-    ''' A trend edited in place redraws; added and removed trends are redrawn by whoever changed
-    ''' the list.
+    ''' Whoever changes the trends redraws (the trend dialogs, the remove button); a rebuild itself
+    ''' writes results into the trends, so item changes must not start another one.
     ''' </summary>
     Private Sub TrendsChanged(sender As Object, e As ListChangedEventArgs)
         m_bIsDirty = True
-        If e.ListChangedType = ListChangedType.ItemChanged AndAlso bbiAutoRefresh.Checked Then RebuildChart(False)
     End Sub
 
 #End Region
