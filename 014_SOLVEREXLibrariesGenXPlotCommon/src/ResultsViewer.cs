@@ -189,8 +189,9 @@ namespace SOLVEREX.Libraries.GenXPlotCommon
                 saveFileDialog.RestoreDirectory = true;
                 if (saveFileDialog.ShowDialog() == DialogResult.OK)
                 {
-                    var dataView = (DataView)grdResults.DataSource;
-                    var output = JsonConvert.SerializeObject(dataView.ToTable(), Formatting.Indented);
+                    // The grid is bound to the server-mode source, not a DataView: the loaded rows are written.
+                    var rows = Enumerable.Range(0, grvResults.DataRowCount).Select(grvResults.GetRow).ToList();
+                    var output = JsonConvert.SerializeObject(rows, Formatting.Indented);
                     File.WriteAllText(saveFileDialog.FileName, output);
                 }
             }
