@@ -40,6 +40,8 @@ Public Class PlotJobTests
         Dim bubbles = DataSeries(f).Single()
         Assert.IsType(Of BubbleSeriesView)(bubbles.View)
         Assert.Equal(20.0, bubbles.Points.Cast(Of SeriesPoint).First(Function(p) CDbl(p.Argument) = 100).Values(1))
+        FocusCurve(f).bciSizeCount.PerformClick()
+        Assert.Equal(EnumsBase.AggregateType.Count, Curve(f).SizeAggregate)
     End Sub
 
     <Fact>
@@ -88,6 +90,10 @@ Public Class PlotJobTests
         Assert.Equal(3, DataSeries(f).Count)
         Dim secondary = Diagram(f).SecondaryAxesY.Cast(Of SecondaryAxisY).Single()
         Assert.Same(secondary, DirectCast(DataSeries(f).Last().View, XYDiagramSeriesViewBase).AxisY)
+        ' A curve assigned to track 2 gets a pane of its own.
+        Curve(f, 1).AssignedTrackIndex = 2
+        Assert.Equal("Track 2", Diagram(f).Panes.Cast(Of XYDiagramPane).Single().Name)
+        Assert.Same(Diagram(f).Panes(0), DirectCast(DataSeries(f).Last().View, XYDiagramSeriesViewBase).Pane)
     End Sub
 
     <Fact>
@@ -114,6 +120,12 @@ Public Class PlotJobTests
                   End Sub)
         f.bbiTitle.PerformClick()
         Assert.Equal("Well test", f.chrt.Titles(0).Text)
+
+        Settings(f).YAxes(0).SetFlag(Enums.YAxisOptions.UseLogarithmicScale, True)
+        Assert.True(Diagram(f).AxisY.Logarithmic)
+        Diagram(f).AxisX.VisualRange.Auto = False
+        f.bbiResetZoom.PerformClick()
+        Assert.True(Diagram(f).AxisX.VisualRange.Auto)
     End Sub
 
     <Fact>
