@@ -71,7 +71,7 @@ namespace GenXPlotUI.Tests
         {
             string file = MakeSet("fruit.xdb", "Fruit", Fruit);
             string output = Run("Plugin", file);
-            Assert.Contains("menu: Pie Charts", output);
+            Assert.Contains("menu: Multi-axis Plotting, Pie Charts", output);
             Assert.Contains("plot: Fruit demo=True", output);
         }
     }
