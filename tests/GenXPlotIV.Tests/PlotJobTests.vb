@@ -191,6 +191,19 @@ Public Class PlotJobTests
     <Fact>
     Public Sub EveryTrendIsDrawn()
         Dim f = OpenCrossPlot("Rate")
+        ' A mean line applied in the trends dialog of the curve editor.
+        WhenShown(Function(x) TypeOf x Is frmAppliedTrends,
+                  Sub(frm)
+                      With DirectCast(frm, frmAppliedTrends)
+                          .klstTrends.SelectedIndex = .klstTrends.Items.Cast(Of Krypton.Toolkit.KryptonListItem).ToList().FindIndex(Function(i) i.ShortText = "Mean")
+                          .kbtnApply.PerformClick()
+                          .cmdOk.PerformClick()
+                      End With
+                  End Sub)
+        FocusCurve(f).bbiTrends.PerformClick()
+        Dim mean = Curve(f).Trends.OfType(Of MeanTrend).Single()
+        Assert.Single(f.chrt.Series.Cast(Of Series), Function(x) x.Name = mean.UniqueName)
+        Curve(f).Trends.Clear()
         Dim trends = Melvevan.Libraries.VelviTia.Extensions.ReflectiveEnumerator.GetEnumerableOfType(Of BaseLineTrend)(False).ToList()
         Assert.Equal(16, trends.Count)
         DirectCast(trends.OfType(Of UserFunctionTrend).Single(), UserFunctionTrend).Expression = "Y * 2"
@@ -210,6 +223,22 @@ Public Class PlotJobTests
         Assert.Equal({5.0, 12, 18, 27, 35, 47}, values(GetType(RunningSumTrend)))
         Assert.All(values(GetType(MeanTrend)), Sub(v) Assert.Equal(47 / 6, v, 6))
         Assert.All(values(GetType(UserLineTrend)), Sub(v) Assert.Equal(7.0, v))
+    End Sub
+
+    <Fact>
+    Public Sub UserFunctionEditorAcceptsOnlyATestedExpression()
+        Using frm As New frmExpressionEditor
+            frm.Show()
+            frm.txtExpression.Text = "Y *"
+            frm.cmdTest.PerformClick()
+            Assert.StartsWith("The following errors occured", frm.txtResults.Text)
+            Assert.False(frm.cmdOk.Enabled)
+            frm.txtExpression.Text = "Sqrt(X * X)"
+            frm.cmdTest.PerformClick()
+            Assert.Contains("5.00|", frm.txtResults.Text)
+            Assert.True(frm.cmdOk.Enabled)
+        End Using
+        Assert.Empty(New UserFunctionTrend With {.Expression = "Y *"}.CalculateTrend({1.0, 2.0}))
     End Sub
 
     <Fact>
