@@ -57,5 +57,43 @@ namespace GenXPlotUI.Tests
             yes();
             Assert.True(Main.IsDisposed || !Main.Visible);
         }
+
+        [Fact]
+        public void AFileThatIsNoDataSetLeavesTheOpenSetAsItIs()
+        {
+            string file = MakeSet("fruit.xdb", "Fruit", Fruit);
+            System.IO.File.WriteAllText(PathOf("notes.xdb"), "not a data set");
+            Start(file);
+            var dialog = Ui.FileDialog(PathOf("notes.xdb"), "Open");
+            Main.bbiOpen.PerformClick();
+            dialog();
+            Assert.Contains("does not appear to be a valid", LastError);
+            Assert.Equal(file, Data.Filename);
+            Assert.Equal(new[] { "Fruit" }, Sources);
+        }
+
+        [Fact]
+        public void ASetKeepingNoDataDropsItAtCloseAndOffersToReloadItWhenOpened()
+        {
+            string file = MakeSet("fruit.xdb", "Fruit", Fruit);
+            Start(file);
+            Data.GlobalProperties.NoLinkedData = true;
+            var yes = Ui.Message("Yes");
+            Main.Close();
+            yes();
+            using (var cn = new System.Data.SQLite.SQLiteConnection("Data Source=" + file))
+            {
+                cn.Open();
+                Assert.Equal(0L, new System.Data.SQLite.SQLiteCommand("SELECT COUNT(*) FROM [Fruit]", cn).ExecuteScalar());
+            }
+            bool reloaded = false;
+            Melvevan.Libraries.VelviTia.GenericEventBus.EventBus.Instance.Subscribe<Melvevan.Libraries.VelviTia.GenericEventBus.LogEvent>(e => reloaded |= e.Message.StartsWith("Finished Importing data for Fruit"));
+            var reload = Ui.When<frmReloadEntities>(f => { Assert.Equal(new[] { "Fruit" }, f.Entities); return Ui.Click(f, "Reload"); });
+            Start(file);
+            reload();
+            Ui.Pump(() => reloaded);
+            Application.DoEvents();
+            Assert.Equal(3, Ui.Wait(Data.GetDataTableAsync("Fruit", "")).Rows.Count);
+        }
     }
 }
