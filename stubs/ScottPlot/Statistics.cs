@@ -10,7 +10,7 @@ namespace ScottPlot.Statistics
     {
         public double[] values, sortedValues;
         public int count;
-        public double min, max, mean, stDev, median, Q1, Q3;
+        public double min, max, mean, median, Q1, Q3;
 
         public Population(double[] values)
         {
@@ -22,7 +22,6 @@ namespace ScottPlot.Statistics
             min = sortedValues[0];
             max = sortedValues[count - 1];
             mean = values.Average();
-            stDev = count > 1 ? Math.Sqrt(values.Sum(v => (v - mean) * (v - mean)) / (count - 1)) : 0;
             median = Percentile(50);
             Q1 = Percentile(25);
             Q3 = Percentile(75);
@@ -43,11 +42,11 @@ namespace ScottPlot.Statistics
         public string seriesLabel;
         public Color color;
 
-        public PopulationSeries(Population[] populations, string seriesLabel = null, Color? color = null)
+        public PopulationSeries(Population[] populations, string seriesLabel = null)
         {
             this.populations = populations;
             this.seriesLabel = seriesLabel;
-            this.color = color ?? Color.LightGray;
+            color = Color.LightGray;
         }
     }
 
