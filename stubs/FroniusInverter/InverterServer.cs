@@ -5,7 +5,6 @@
 using System;
 using System.Collections.Generic;
 using System.Globalization;
-using System.Linq;
 using System.Net;
 using System.Text;
 using System.Threading;
@@ -62,12 +61,7 @@ namespace FroniusInverter
                 var body = JsonConvert.SerializeObject(new
                 {
                     Body = new { Data = data },
-                    Head = new
-                    {
-                        RequestArguments = q.AllKeys.Where(k => k != null).ToDictionary(k => k, k => k == "Channel" ? (object)q.GetValues(k) : q[k]),
-                        Status = new { Code = data == null ? 11 : 0, Reason = data == null ? "Unknown request " + path : "", UserMessage = "" },
-                        Timestamp = DateTime.Now.ToString("yyyy-MM-ddTHH:mm:ss")
-                    }
+                    Head = new { Timestamp = DateTime.Now.ToString("yyyy-MM-ddTHH:mm:ss") }
                 });
                 var bytes = Encoding.UTF8.GetBytes(body);
                 ctx.Response.StatusCode = data == null ? 404 : 200;
@@ -124,15 +118,13 @@ namespace FroniusInverter
                     double v = channel == "TimeSpanInSec" ? 300 : Channel(channel, start.AddSeconds(secs));
                     if (!double.IsNaN(v)) values[secs] = v;
                 }
-                if (values.Count > 0) data[channel] = new { Unit = "", Values = values };
+                if (values.Count > 0) data[channel] = new { Values = values };
             }
             return new Dictionary<string, object>
             {
                 ["inverter/1"] = new
                 {
                     Data = data,
-                    DeviceType = 232,
-                    NodeType = 97,
                     Start = start.ToString("yyyy-MM-ddTHH:mm:ss"),
                     End = end.AddSeconds(-1).ToString("yyyy-MM-ddTHH:mm:ss")
                 }
@@ -152,27 +144,25 @@ namespace FroniusInverter
                     P_Grid = Math.Round(load - p, 1), P_Load = -Math.Round(load, 1), P_PV = p,
                     rel_Autonomy = Math.Round(Math.Min(100, 100 * p / load), 1),
                     rel_SelfConsumption = p > 0 ? Math.Round(Math.Min(100, 100 * load / p), 1) : (double?)null
-                },
-                Version = "12"
+                }
             };
         }
 
         private static object InverterRealtime(DateTime t)
         {
             double p = Power(t);
-            Func<string, double, object> v = (unit, value) => new { Unit = unit, Value = value };
+            Func<double, object> v = value => new { Value = value };
             return new
             {
-                DAY_ENERGY = v("Wh", EnergySinceMidnight(t)),
-                FAC = v("Hz", p > 0 ? 50 : 0),
-                IAC = v("A", Math.Round(p / 230, 2)),
-                IDC = v("A", p > 0 ? Math.Round(p / (400 + p / 50), 2) : 0),
-                PAC = v("W", p),
-                TOTAL_ENERGY = v("Wh", 1000000 + YearEnergy(t)),
-                UAC = v("V", p > 0 ? 230 : 0),
-                UDC = v("V", p > 0 ? Math.Round(400 + p / 50, 1) : 0),
-                YEAR_ENERGY = v("Wh", YearEnergy(t)),
-                DeviceStatus = new { ErrorCode = 0, LEDColor = 2, LEDState = 0, MgmtTimerRemainingTime = -1, StateToReset = false, StatusCode = p > 0 ? 7 : 3 }
+                DAY_ENERGY = v(EnergySinceMidnight(t)),
+                FAC = v(p > 0 ? 50 : 0),
+                IAC = v(Math.Round(p / 230, 2)),
+                IDC = v(p > 0 ? Math.Round(p / (400 + p / 50), 2) : 0),
+                PAC = v(p),
+                TOTAL_ENERGY = v(1000000 + YearEnergy(t)),
+                UAC = v(p > 0 ? 230 : 0),
+                UDC = v(p > 0 ? Math.Round(400 + p / 50, 1) : 0),
+                YEAR_ENERGY = v(YearEnergy(t))
             };
         }
     }
