@@ -67,9 +67,9 @@ namespace Connectors.Tests
         }
 
         /// <summary>A SQLite file with a table and a view over it.</summary>
-        protected string MakeSqliteFile(string name = "plant.db")
+        protected string MakeSqliteFile()
         {
-            string file = PathOf(name);
+            string file = PathOf("plant.db");
             using (var cn = new SQLiteConnection("Data Source=" + file))
             {
                 cn.Open();
