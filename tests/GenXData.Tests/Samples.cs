@@ -63,10 +63,10 @@ namespace GenXData.Tests
 
         protected string PathOf(string name) => Path.Combine(Dir, name);
 
-        protected DataSourceManager NewSet(string name = "set.xdb")
+        protected DataSourceManager NewSet()
         {
             var dm = new DataSourceManager();
-            dm.CreateNewDataSet(PathOf(name));
+            dm.CreateNewDataSet(PathOf("set.xdb"));
             return dm;
         }
 
@@ -78,10 +78,10 @@ namespace GenXData.Tests
             await dm.RefreshDataSourceAsync(name);
         }
 
-        protected Task AddLas(DataSourceManager dm, string name = "Well")
+        protected Task AddLas(DataSourceManager dm)
         {
             File.WriteAllText(PathOf("well.las"), Las);
-            return AddSource(dm, name, new cLASConnector { FileOrURL = new FileSource { Path = PathOf("well.las") } });
+            return AddSource(dm, "Well", new cLASConnector { FileOrURL = new FileSource { Path = PathOf("well.las") } });
         }
 
         protected static Task AddClip(DataSourceManager dm, string name = "Fruit", string text = Clip)
