@@ -20,11 +20,8 @@ namespace FungusLic2.Lib
 
     public class LicensingManager
     {
-        private readonly ProxyInfo _proxy;
-
         public LicensingManager(ProxyInfo proxy)
         {
-            _proxy = proxy;
         }
 
         private static Result<T> Refused<T>(T value) => new Result<T>
