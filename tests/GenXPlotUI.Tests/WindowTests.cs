@@ -152,7 +152,7 @@ namespace GenXPlotUI.Tests
                 }
                 Ui.Field<Control>(f, "txtSerNo").Text = "SN-1";
                 Ui.Field<DevExpress.XtraEditors.CheckEdit>(f, "chkManual").Checked = true;
-                var manual = Ui.When<frmLicResponseForm>(r => { Ui.Type(r, "txtProductCode", "elrevio-plot"); Ui.Type(r, "txtResponseCode", "FORGED"); return Ui.Click(r, "OK"); });
+                var manual = Ui.When<frmLicResponseForm>(r => { Ui.Type(r, "txtProductCode", Program.ProductCode); Ui.Type(r, "txtResponseCode", "FORGED"); return Ui.Click(r, "OK"); });
                 Ui.Call(Ui.Field<Control>(f, "lnkActivate"), "OnClick", EventArgs.Empty);
                 manual();
                 Assert.Equal("", Ui.Field<Control>(f, "txtLicenseName").Text);
