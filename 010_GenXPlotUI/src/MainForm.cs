@@ -338,7 +338,7 @@ namespace GenXPlotUI
         /// Rebuilds the plugin menu and registry from every *.plugin.dll in the startup folder. A
         /// type is taken when it is public, not abstract, and has an interface named
         /// IPlotAnythingPlugin (name matched ignoring case); its instance is cast to cPluginBase.
-        /// Only Toolbox and ScriptedPlugin types are kept. Any exception in a file is swallowed,
+        /// Only Toolbox, ScriptedPlugin, Plot and AnalysisTool types are kept. Any exception in a file is swallowed,
         /// which skips the rest of that file while keeping plugins already added from it. A
         /// repeated PluginId makes Dictionary.Add throw, so this skipping also happens then.
         /// </summary>
