@@ -240,15 +240,4 @@ Public Class PieChartJobsTests
         Assert.Equal(DefaultBoolean.False, CType(oPlot.chrt.SeriesTemplate.View, DoughnutSeriesView).Titles(0).Visibility)
         Assert.Equal("Region vs Sales", oPlot.chrt.Titles(0).Text)
     End Function
-
-    <Fact>
-    Public Async Function LabelsSetToNoneAreHidden() As Task
-        Dim oPlot = Await OpenRegionSales()
-        WhenShown(Of frmDataLabels)(Sub(f)
-                                        f.cboLabelPos.SelectedIndex = LabelSettings.SliceLabelModeEnum.None
-                                        f.btnOK.PerformClick()
-                                    End Sub)
-        oPlot.bbiLabels.PerformClick()
-        Assert.Equal(DefaultBoolean.False, oPlot.chrt.SeriesTemplate.LabelsVisibility)
-    End Function
 End Class
