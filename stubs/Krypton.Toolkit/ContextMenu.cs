@@ -1,5 +1,5 @@
 // Stand-in for the Krypton.Toolkit context menu items: items that keep their texts and check
-// state, with Click (CheckOnClick toggles Checked) and nested item lists.
+// state, with Click events and nested item lists.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -26,19 +26,12 @@ namespace Krypton.Toolkit
     {
         public bool CheckOnClick { get; set; }
         public bool Checked { get; set; }
-        public KryptonContextMenuCollection Items { get; } = new KryptonContextMenuCollection();
         public event EventHandler Click;
-        public void PerformClick()
-        {
-            if (CheckOnClick) Checked = !Checked;
-            Click?.Invoke(this, EventArgs.Empty);
-        }
     }
 
     public class KryptonContextMenuLinkLabel : KryptonContextMenuItemBase
     {
         public event EventHandler Click;
-        public void PerformClick() => Click?.Invoke(this, EventArgs.Empty);
     }
 
     public class KryptonContextMenuCheckBox : KryptonContextMenuItemBase

@@ -138,12 +138,10 @@ namespace Krypton.Toolkit
     /// <summary>An entry of a KryptonListBox, shown by its ShortText.</summary>
     public class KryptonListItem
     {
-        public KryptonListItem() : this("") { }
         public KryptonListItem(string shortText) : this(shortText, "") { }
         public KryptonListItem(string shortText, string longText) { ShortText = shortText; LongText = longText; }
         public string ShortText { get; set; }
         public string LongText { get; set; }
-        public Image Image { get; set; }
         public object Tag { get; set; }
         public override string ToString() => ShortText;
     }
