@@ -245,7 +245,7 @@ Partial Public Class frmPlot
 #End Region
 
     ''' <summary>
-    ''' UpgradeJSONData names every saved type after GenXPlotIV.Lib; the types this plug-in holds
+    ''' UpgradeJSONData names every saved type after the C# library; the types this plug-in holds
     ''' itself (the user function trend) are found here first.
     ''' </summary>
     Private Class PluginTypeBinder

@@ -1,7 +1,7 @@
 Namespace My.Resources
 
     ''' <summary>
-    ''' The project's strongly typed resources, read from the embedded GenXPlotIV.Resources.
+    ''' The project's strongly typed resources, read from the embedded Resources.resx.
     ''' </summary>
     Friend Module Resources
 
