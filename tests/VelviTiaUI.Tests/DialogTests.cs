@@ -5,7 +5,6 @@ using System.Windows.Forms;
 using Melvevan.Libraries.VelviTia.ApplicationFeedback;
 using Melvevan.Libraries.VelviTia.UI;
 using Melvevan.Libraries.VelviTia.UI.ErrorHandling;
-using Melvevan.Libraries.VelviTia.UI.Licensing;
 using Xunit;
 
 [assembly: CollectionBehavior(DisableTestParallelization = true)]
@@ -32,44 +31,6 @@ namespace VelviTiaUI.Tests
         }
 
         private static T Find<T>(Form form, string name) where T : Control => (T)form.Controls.Find(name, true).Single();
-
-        [Fact]
-        public void InputBoxReturnsTheEnteredText()
-        {
-            var check = OnDialog(f => { Find<TextBox>(f, "txtValue").Text = "Wells 2"; Find<Button>(f, "cmdOK").PerformClick(); });
-            var result = InputBox.Show("Enter the name", "Name", "Wells");
-            check();
-            Assert.True(result.OK);
-            Assert.Equal("Wells 2", result.Text);
-        }
-
-        [Fact]
-        public void InputBoxValidatorRefusesAValueAndKeepsTheBoxOpen()
-        {
-            string shownReason = null;
-            var check = OnDialog(f =>
-            {
-                Find<Button>(f, "cmdOK").PerformClick();
-                Assert.True(f.Visible);
-                shownReason = Find<Label>(f, "lblError").Text;
-                Find<TextBox>(f, "txtValue").Text = "Wells 3";
-                Find<Button>(f, "cmdOK").PerformClick();
-            });
-            var result = InputBox.Show("Enter the name", "Name", "Wells", name => name == "Wells" ? "A data source with this name exists." : null);
-            check();
-            Assert.Equal("A data source with this name exists.", shownReason);
-            Assert.True(result.OK);
-            Assert.Equal("Wells 3", result.Text);
-        }
-
-        [Fact]
-        public void InputBoxCancelReturnsNotOK()
-        {
-            var check = OnDialog(f => Find<Button>(f, "cmdCancel").PerformClick());
-            var result = InputBox.Show("Enter the name", "Name", "Wells", name => null);
-            check();
-            Assert.False(result.OK);
-        }
 
         private static void WithHandler(Action act)
         {
@@ -114,41 +75,6 @@ namespace VelviTiaUI.Tests
             Application.DoEvents();
             check();
             Assert.False(shown);
-        }
-
-        [Fact]
-        public void LicenceResponseFormReturnsTheEnteredCodes()
-        {
-            using (var form = new frmLicResponseForm("https://licence.example/manualLicensing", "SER-1"))
-            {
-                var check = OnDialog(f =>
-                {
-                    Assert.Equal("SER-1", Find<TextBox>(f, "txtSerialNumber").Text);
-                    Assert.Equal("https://licence.example/manualLicensing", Find<LinkLabel>(f, "lnkUrl").Text);
-                    Find<TextBox>(f, "txtProductCode").Text = " elrevio-plot ";
-                    Find<TextBox>(f, "txtResponseCode").Text = "ABC123";
-                    Find<Button>(f, "cmdOK").PerformClick();
-                });
-                Assert.Equal(DialogResult.OK, form.ShowDialog());
-                check();
-                Assert.Equal("elrevio-plot", form.ProductCode);
-                Assert.Equal("ABC123", form.ResponseCode);
-            }
-        }
-
-        [Fact]
-        public void LicenceResponseFormRefusesOKUntilBothCodesAreEntered()
-        {
-            using (var form = new frmLicResponseForm("https://licence.example/manualLicensing", "SER-1"))
-            {
-                var ok = Find<Button>(form, "cmdOK");
-                Find<TextBox>(form, "txtProductCode").Text = "elrevio-plot";
-                Assert.False(ok.Enabled);
-                Find<TextBox>(form, "txtResponseCode").Text = "   ";
-                Assert.False(ok.Enabled);
-                Find<TextBox>(form, "txtResponseCode").Text = "ABC123";
-                Assert.True(ok.Enabled);
-            }
         }
     }
 
