@@ -35,7 +35,7 @@ namespace DevExpress.XtraCharts
 
     class AInfo
     {
-        public AxisBase A; public ScaleType Type; public bool Log, IsX; public double Min = 0, Max = 1, Step;
+        public AxisBase A; public ScaleType Type; public bool Log, IsX; public double Min = 0, Max = 1, Step, WMin, WMax;
         public List<object> Cats = new List<object>(); public Dictionary<string, int> CatIndex = new Dictionary<string, int>();
         public double T(double v) { var t = Max == Min ? 0.5 : (v - Min) / (Max - Min); return A.Reverse ? 1 - t : t; }
         public double Value(object o)
@@ -491,6 +491,7 @@ namespace DevExpress.XtraCharts
                 min -= (w.StartSideMargin != 0 ? w.StartSideMargin : w.SideMarginsValue) * f; max += (w.EndSideMargin != 0 ? w.EndSideMargin : w.SideMarginsValue) * f;
             }
             if (!w.Auto) { var lo = a.Value(w.MinValue); var hi = a.Value(w.MaxValue); if (IsNum(lo)) min = lo; if (IsNum(hi)) max = hi; }
+            a.WMin = min; a.WMax = Math.Max(max, min + 1);
             var v = a.A.VisualRange;
             if (!v.Auto) { var lo = a.Value(v.MinValue); var hi = a.Value(v.MaxValue); if (IsNum(lo)) min = lo; if (IsNum(hi)) max = hi; }
             if (max <= min) max = min + 1;

@@ -536,7 +536,7 @@ namespace DevExpress.XtraTreeList
 
         void DrawCell(Graphics g, Rectangle r, TreeListColumn col, object v, Color fore)
         {
-            if (col.ColumnEdit is RepositoryItemButtonEdit be)
+            if (col.ColumnEdit is RepositoryItemButtonEdit be && !(be is RepositoryItemColorPickEdit))
             {
                 var b = new Rectangle(r.Right - Math.Min(r.Width, RowHeight) + 1, r.Y + 1, Math.Min(r.Width, RowHeight) - 2, r.Height - 2);
                 var btn = be.Buttons.FirstOrDefault();

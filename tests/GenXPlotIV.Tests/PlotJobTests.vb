@@ -171,6 +171,18 @@ Public Class PlotJobTests
         f.bciRotated.PerformClick()
         Assert.True(Diagram(f).Rotated)
         Assert.True(f.rngMain.Visible)
+        ' Dragging the selection's left edge to the middle of the strip narrows the chart's X range (Depth 100 to 150);
+        ' a zoom reset widens the selection again.
+        Dim rng = f.rngMain, x = Diagram(f).AxisX.VisualRange
+        Dim at = Function(px As Integer) New MouseEventArgs(MouseButtons.Left, 1, px, rng.Height \ 2, 0)
+        Invoke(rng, "OnMouseDown", at(4))
+        Invoke(rng, "OnMouseMove", at(rng.Width \ 2))
+        Invoke(rng, "OnMouseUp", at(rng.Width \ 2))
+        Assert.False(x.Auto)
+        Assert.InRange(CDbl(x.MinValue), 120.0, 130.0)
+        f.bbiResetZoom.PerformClick()
+        f.chrt.Refresh()
+        Assert.InRange(CDbl(rng.SelectedRange.Minimum), 90.0, 100.0)
         f.bciRange.PerformClick()
         Assert.False(f.rngMain.Visible)
         Assert.False(Settings(f).ShowRange)
