@@ -3,6 +3,7 @@
  * legend name, and the colour, marker and track used to draw it. Instances come only from the
  * static factories. Every factory except Create passes the default marker and no track index.
  */
+using DevExpress.XtraCharts;
 using SOLVEREX.Libraries.PlotAnythingCommon.PluginBase;
 using System.Drawing;
 
