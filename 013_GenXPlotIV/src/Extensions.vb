@@ -35,7 +35,7 @@ Module Extensions
             fMethod(kvp.Value, kvp.Key)
         Next
     End Sub
-    <System.Runtime.CompilerServices.Extension()> Private Sub ForEachSeries(chrt As ChartControl, fMethod As Action(Of Diagram, Series))
+    Private Sub ForEachSeries(chrt As ChartControl, fMethod As Action(Of Diagram, Series))
         ' Both filters are Nothing, so every series is visited.
         ForEachMatchingSeries(chrt, Nothing, Nothing, fMethod)
     End Sub
