@@ -2,7 +2,7 @@
 // A list source whose rows come from the handlers' tasks. Refresh asks ConfigurationChanged for the
 // first batch under the current Filter and SortInfo, then MoreRows until a batch says no more rows
 // follow, and keeps all rows (the stand-in loads everything at once instead of paging on scroll).
-// A bound view sets Filter/SortInfo and calls Refresh; RequestUniqueValues serves value lists.
+// A bound view sets Filter/SortInfo and calls Refresh.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -107,14 +107,6 @@ namespace DevExpress.Data
                 result = Wait(e.RowsTask);
             }
             _rows.Replace(rows);
-        }
-
-        /// <summary>The distinct values of one field under the current filter, from the GetUniqueValues handler.</summary>
-        public object[] RequestUniqueValues(string propertyName)
-        {
-            var e = new VirtualServerModeGetUniqueValuesEventArgs(Configuration, propertyName, CancellationToken.None);
-            GetUniqueValues?.Invoke(this, e);
-            return Wait(e.UniqueValuesTask) ?? new object[0];
         }
 
         static T Wait<T>(Task<T> task) where T : class

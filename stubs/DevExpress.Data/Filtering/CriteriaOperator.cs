@@ -33,16 +33,11 @@ namespace DevExpress.Data.Filtering
         public override string ToString() => CriteriaWriter.Write(this);
     }
 
-    public class CriteriaOperatorCollection : List<CriteriaOperator>
-    {
-        public CriteriaOperatorCollection() { }
-        public CriteriaOperatorCollection(IEnumerable<CriteriaOperator> items) : base(items) { }
-    }
+    public class CriteriaOperatorCollection : List<CriteriaOperator> { }
 
     public class CriteriaParserException : Exception
     {
-        public CriteriaParserException(string message, int position) : base(message + " (at position " + position + ")") { Position = position; }
-        public int Position { get; }
+        public CriteriaParserException(string message, int position) : base(message + " (at position " + position + ")") { }
     }
 
     public enum BinaryOperatorType { Equal, NotEqual, Greater, Less, LessOrEqual, GreaterOrEqual, Like, BitwiseAnd, BitwiseOr, BitwiseXor, Divide, Modulo, Multiply, Plus, Minus }
@@ -56,7 +51,6 @@ namespace DevExpress.Data.Filtering
 
     public class OperandProperty : CriteriaOperator
     {
-        public OperandProperty() { }
         public OperandProperty(string propertyName) { PropertyName = propertyName; }
         public string PropertyName { get; set; }
         public override T Accept<T>(ICriteriaVisitor<T> visitor) => visitor.Visit(this);
@@ -64,7 +58,6 @@ namespace DevExpress.Data.Filtering
 
     public class OperandValue : CriteriaOperator
     {
-        public OperandValue() { }
         public OperandValue(object value) { Value = value; }
         public object Value { get; set; }
         public override T Accept<T>(ICriteriaVisitor<T> visitor) => visitor.Visit(this);
@@ -72,13 +65,10 @@ namespace DevExpress.Data.Filtering
 
     public class BinaryOperator : CriteriaOperator
     {
-        public BinaryOperator() { }
         public BinaryOperator(CriteriaOperator leftOperand, CriteriaOperator rightOperand, BinaryOperatorType type)
         {
             LeftOperand = leftOperand; RightOperand = rightOperand; OperatorType = type;
         }
-        public BinaryOperator(string propertyName, object value, BinaryOperatorType type = BinaryOperatorType.Equal)
-            : this(new OperandProperty(propertyName), new OperandValue(value), type) { }
         public CriteriaOperator LeftOperand { get; set; }
         public CriteriaOperator RightOperand { get; set; }
         public BinaryOperatorType OperatorType { get; set; }
@@ -87,7 +77,6 @@ namespace DevExpress.Data.Filtering
 
     public class UnaryOperator : CriteriaOperator
     {
-        public UnaryOperator() { }
         public UnaryOperator(UnaryOperatorType type, CriteriaOperator operand) { OperatorType = type; Operand = operand; }
         public CriteriaOperator Operand { get; set; }
         public UnaryOperatorType OperatorType { get; set; }
@@ -96,13 +85,11 @@ namespace DevExpress.Data.Filtering
 
     public class GroupOperator : CriteriaOperator
     {
-        public GroupOperator() { }
         public GroupOperator(GroupOperatorType type, IEnumerable<CriteriaOperator> operands)
         {
             OperatorType = type;
             foreach (var op in operands) if (!ReferenceEquals(op, null)) Operands.Add(op);
         }
-        public GroupOperator(GroupOperatorType type, params CriteriaOperator[] operands) : this(type, (IEnumerable<CriteriaOperator>)operands) { }
         public GroupOperatorType OperatorType { get; set; }
         public CriteriaOperatorCollection Operands { get; } = new CriteriaOperatorCollection();
         public override T Accept<T>(ICriteriaVisitor<T> visitor) => visitor.Visit(this);
@@ -110,7 +97,6 @@ namespace DevExpress.Data.Filtering
 
     public class InOperator : CriteriaOperator
     {
-        public InOperator() { }
         public InOperator(CriteriaOperator leftOperand, IEnumerable<CriteriaOperator> operands)
         {
             LeftOperand = leftOperand; Operands.AddRange(operands);
@@ -122,7 +108,6 @@ namespace DevExpress.Data.Filtering
 
     public class BetweenOperator : CriteriaOperator
     {
-        public BetweenOperator() { }
         public BetweenOperator(CriteriaOperator testExpression, CriteriaOperator beginExpression, CriteriaOperator endExpression)
         {
             TestExpression = testExpression; BeginExpression = beginExpression; EndExpression = endExpression;
@@ -135,9 +120,7 @@ namespace DevExpress.Data.Filtering
 
     public class FunctionOperator : CriteriaOperator
     {
-        public FunctionOperator() { }
         public FunctionOperator(FunctionOperatorType type, IEnumerable<CriteriaOperator> operands) { OperatorType = type; Operands.AddRange(operands); }
-        public FunctionOperator(FunctionOperatorType type, params CriteriaOperator[] operands) : this(type, (IEnumerable<CriteriaOperator>)operands) { }
         public FunctionOperatorType OperatorType { get; set; }
         public CriteriaOperatorCollection Operands { get; } = new CriteriaOperatorCollection();
         public override T Accept<T>(ICriteriaVisitor<T> visitor) => visitor.Visit(this);

@@ -9,11 +9,7 @@ using DevExpress.Data.Filtering;
 
 namespace DevExpress.XtraEditors
 {
-    public class FilterChangedEventArgs : EventArgs
-    {
-        public FilterChangedEventArgs(CriteriaOperator criteria) { Criteria = criteria; }
-        public CriteriaOperator Criteria { get; }
-    }
+    public class FilterChangedEventArgs : EventArgs { }
 
     public delegate void FilterChangedEventHandler(object sender, FilterChangedEventArgs e);
 
@@ -77,7 +73,7 @@ namespace DevExpress.XtraEditors
             MarkError(null);
             if (CriteriaOperator.ToString(parsed) == FilterString) return;
             _criteria = parsed;
-            FilterChanged?.Invoke(this, new FilterChangedEventArgs(parsed));
+            FilterChanged?.Invoke(this, new FilterChangedEventArgs());
         }
 
         protected override void Dispose(bool disposing)

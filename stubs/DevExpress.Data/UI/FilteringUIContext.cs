@@ -45,7 +45,6 @@ namespace DevExpress.Utils.Filtering
         readonly List<FilterUIEditorContainerEdit> _editors = new List<FilterUIEditorContainerEdit>();
         CriteriaOperator _criteria;
 
-        public FilteringUIContext() { }
         public FilteringUIContext(IContainer container) { container?.Add(this); }
 
         public event FilterCriteriaChangedEventHandler FilterCriteriaChanged;
