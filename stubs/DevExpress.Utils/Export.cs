@@ -3,16 +3,12 @@ using System;
 
 namespace DevExpress.Export
 {
-    public enum ExportType { Default, DataAware, WYSIWYG }
-    public enum SheetAreaType { DataArea, Header, GroupHeader, GroupFooter, TotalFooter }
+    public enum ExportType { Default, DataAware }
+    public enum SheetAreaType { DataArea }
     public class CustomizeCellEventArgs : EventArgs
     {
         public SheetAreaType AreaType { get; set; }
-        public string ColumnFieldName { get; set; }
-        public int RowHandle { get; set; }
-        public object Row { get; set; }
         public object Value { get; set; }
-        public bool Handled { get; set; }
     }
     public delegate void CustomizeCellEventHandler(CustomizeCellEventArgs e);
 }

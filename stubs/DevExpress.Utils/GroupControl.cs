@@ -31,7 +31,6 @@ namespace DevExpress.XtraEditors.ButtonsPanelControl
         bool? isChecked; bool enabled = true, visible = true;
         internal GroupControl Owner;
         internal Rectangle Bounds;
-        public GroupBoxButton() { }
         public GroupBoxButton(string caption, bool useCaption, ButtonImageOptions imageOptions, ButtonStyle style, string toolTip, int width, bool enabled,
             object superTip, bool visible, bool isChecked, bool isEnabled, object tag, int groupIndex)
         { Caption = caption; UseCaption = useCaption; ImageOptions = imageOptions ?? new ButtonImageOptions(); Style = style; ToolTip = toolTip; Width = width; this.enabled = enabled; this.visible = visible; this.isChecked = isChecked; Tag = tag; GroupIndex = groupIndex; }

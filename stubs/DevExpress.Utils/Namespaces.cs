@@ -2,7 +2,6 @@
 namespace DevExpress.ClipboardSource.SpreadsheetML { internal class Placeholder { } }
 namespace DevExpress.Utils.CodedUISupport { internal class Placeholder { } }
 namespace DevExpress.Utils.Drawing { internal class Placeholder { } }
-namespace DevExpress.Utils.Extensions { internal class Placeholder { } }
 namespace DevExpress.XtraEditors.DXErrorProvider { internal class Placeholder { } }
 namespace DevExpress.XtraEditors.Drawing { internal class Placeholder { } }
 namespace DevExpress.XtraLayout.Customization { internal class Placeholder { } }

@@ -9,9 +9,9 @@ using DevExpress.Utils;
 
 namespace DevExpress.XtraEditors.Controls
 {
-    public enum BorderStyles { Default, NoBorder, Simple, Flat, HotFlat, UltraFlat, Style3D, Office2003 }
-    public enum ButtonPredefines { Glyph, Close, Right, Left, Up, Down, Ellipsis, Combo, DropDown, OK, Delete, Plus, Minus, Search, Clear }
-    public enum CheckBoxStyle { Default, CheckBox, Radio, SvgCheckBox1, SvgToggle1, SvgToggle3 }
+    public enum BorderStyles { Default, NoBorder, Simple }
+    public enum ButtonPredefines { Glyph, Close, Right, Left, Up, Down, Ellipsis, Combo, DropDown, OK, Delete, Plus, Minus, Clear }
+    public enum CheckBoxStyle { Default, SvgToggle3 }
     public enum EditValueChangedFiringMode { Default, Buffered }
     public enum PaintStyles { Default, Light }
     public enum TextEditStyles { Standard, DisableTextEditor, HideTextEditor }
@@ -37,13 +37,12 @@ namespace DevExpress.XtraEditors.Controls
         public EditorButton(ButtonPredefines kind, string caption, int width, bool enabled, bool visible, bool isLeft, EditorButtonImageOptions imageOptions,
             KeyShortcut shortcut, AppearanceObject appearance, AppearanceObject appearanceHovered, AppearanceObject appearancePressed, AppearanceObject appearanceDisabled,
             string toolTip, object tag, object superTip, ToolTipAnchor toolTipAnchor) : this(kind)
-        { Caption = caption; Width = width; Enabled = enabled; Visible = visible; IsLeft = isLeft; ImageOptions = imageOptions ?? new EditorButtonImageOptions(); ToolTip = toolTip; Tag = tag; }
+        { Caption = caption; Width = width; Enabled = enabled; Visible = visible; ImageOptions = imageOptions ?? new EditorButtonImageOptions(); ToolTip = toolTip; Tag = tag; }
         public ButtonPredefines Kind { get; set; }
         public string Caption { get; set; } = "";
         public int Width { get; set; } = -1;
         public bool Enabled { get; set; } = true;
         public bool Visible { get; set; } = true;
-        public bool IsLeft { get; set; }
         public string ToolTip { get; set; }
         public object Tag { get; set; }
         public EditorButtonImageOptions ImageOptions { get; set; } = new EditorButtonImageOptions();
@@ -55,12 +54,7 @@ namespace DevExpress.XtraEditors.Controls
         };
     }
 
-    public class CustomDisplayTextEventArgs : EventArgs
-    {
-        public CustomDisplayTextEventArgs(object value) { Value = value; DisplayText = value is Color c ? (c.IsNamedColor ? c.Name : $"{c.R},{c.G},{c.B}") : value?.ToString() ?? ""; }
-        public object Value { get; }
-        public string DisplayText { get; set; }
-    }
+    public class CustomDisplayTextEventArgs : EventArgs { public string DisplayText { get; set; } }
     public class ButtonPressedEventArgs : EventArgs { public ButtonPressedEventArgs(EditorButton button) { Button = button; } public EditorButton Button { get; } }
     public delegate void ButtonPressedEventHandler(object sender, ButtonPressedEventArgs e);
     public class ItemCheckEventArgs : EventArgs { public ItemCheckEventArgs(int index, CheckState state) { Index = index; State = state; } public int Index { get; } public CheckState State { get; } }
@@ -73,8 +67,8 @@ namespace DevExpress.XtraEditors.Repository
 {
     using DevExpress.XtraEditors.Controls;
 
-    public enum TrackBarAutoSizeMode { Default, None, Horizontal, Vertical }
-    public class TrackBarLabel { public TrackBarLabel() { } public TrackBarLabel(string label, int value) { Label = label; Value = value; } public string Label { get; set; } public int Value { get; set; } }
+    public enum TrackBarAutoSizeMode { Default, Horizontal }
+    public class TrackBarLabel { public string Label { get; set; } public int Value { get; set; } }
 
     public class RepositoryItem : Component, ISupportInitialize
     {
@@ -91,7 +85,7 @@ namespace DevExpress.XtraEditors.Repository
     }
     public class RepositoryItemCollection : List<RepositoryItem> { }
 
-    public class MaskSettings { public string MaskExpression { get; private set; } public void Set(string name, object value) { if (name == "mask") MaskExpression = value?.ToString(); } }
+    public class MaskSettings { public void Set(string name, object value) { } }
     public class RepositoryItemTextEdit : RepositoryItem
     {
         public DefaultBoolean AllowNullInput { get; set; }
@@ -129,7 +123,6 @@ namespace DevExpress.XtraEditors.Repository
     {
         public Color AutomaticColor { get; set; } = Color.Black;
         public event EventHandler<CustomDisplayTextEventArgs> CustomDisplayText;
-        public string GetDisplayText(object value) { var e = new CustomDisplayTextEventArgs(value); CustomDisplayText?.Invoke(this, e); return e.DisplayText; }
     }
     public class RepositoryItemCheckEdit : RepositoryItem
     {

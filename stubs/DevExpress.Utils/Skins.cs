@@ -37,8 +37,7 @@ namespace DevExpress.Skins
     }
     public class SvgPaletteSlot : SvgPalette
     {
-        public SvgPalette CustomPalette { get; private set; }
-        public void SetCustomPalette(SvgPalette palette, bool update = true) => CustomPalette = palette;
+        public void SetCustomPalette(SvgPalette palette, bool update = true) { }
     }
     public static class CommonSkins
     {

@@ -9,22 +9,20 @@ using System.Windows.Forms;
 namespace DevExpress.Utils
 {
     public enum DefaultBoolean { True, False, Default }
-    public enum EditorShowMode { Default, MouseDown, MouseUp, Click, MouseDownFocused }
-    public enum FormatType { None, Numeric, DateTime, Custom }
-    public enum GroupElementLocation { Default, BeforeText, AfterText }
+    public enum EditorShowMode { Default, Click }
+    public enum FormatType { None, Numeric, DateTime }
+    public enum GroupElementLocation { Default, AfterText }
     public enum HorzAlignment { Default, Near, Center, Far }
-    public enum VertAlignment { Default, Top, Center, Bottom }
-    public enum ToolTipAnchor { Default, BottomRight, Cursor, Object }
+    public enum ToolTipAnchor { Default }
 
     public class FormatInfo { public FormatType FormatType { get; set; } public string FormatString { get; set; } = ""; }
-    public class AppearanceOptions { public bool UseFont { get; set; } public bool UseForeColor { get; set; } public bool UseBackColor { get; set; } public bool UseTextOptions { get; set; } public bool UseBorderColor { get; set; } public bool UseImage { get; set; } }
-    public class TextOptions { public HorzAlignment HAlignment { get; set; } public VertAlignment VAlignment { get; set; } }
+    public class AppearanceOptions { public bool UseFont { get; set; } public bool UseForeColor { get; set; } public bool UseBackColor { get; set; } public bool UseTextOptions { get; set; } }
+    public class TextOptions { public HorzAlignment HAlignment { get; set; } }
     public class AppearanceObject
     {
         public Font Font { get; set; }
         public Color ForeColor { get; set; }
         public Color BackColor { get; set; }
-        public Color BorderColor { get; set; }
         public int FontSizeDelta { get; set; }
         public FontStyle FontStyleDelta { get; set; }
         public AppearanceOptions Options { get; } = new AppearanceOptions();
@@ -75,19 +73,16 @@ namespace DevExpress.Utils
     public class ToolTipController : Component
     {
         ToolTip tip;
-        public ToolTipController() { }
         public ToolTipController(IContainer container) { container?.Add(this); }
-        public string ActiveHint { get; private set; }
         public bool Active { get; set; } = true;
         public void ShowHint(string text)
         {
-            ActiveHint = text;
             var f = Form.ActiveForm;
             if (!Active || f == null) return;
             tip ??= new ToolTip();
             tip.Show(text, f, f.PointToClient(Cursor.Position + new Size(16, 16)));
         }
-        public void HideHint() { ActiveHint = null; var f = Form.ActiveForm; if (tip != null && f != null) tip.Hide(f); }
+        public void HideHint() { var f = Form.ActiveForm; if (tip != null && f != null) tip.Hide(f); }
         protected override void Dispose(bool disposing) { if (disposing) tip?.Dispose(); base.Dispose(disposing); }
     }
 
