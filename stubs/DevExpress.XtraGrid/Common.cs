@@ -24,7 +24,7 @@ namespace DevExpress.XtraVerticalGrid.ViewInfo { internal class Placeholder { } 
 
 namespace DevExpress.XtraGrid
 {
-    public enum ColumnSortMode { Default, Value, DisplayText, Custom }
+    public enum ColumnSortMode { Default, Value, DisplayText }
 
     // Orders cell values: nulls first, numbers (enums too) by value, then IComparable, else by text.
     internal sealed class ValueComparer : IComparer<object>
@@ -53,7 +53,7 @@ namespace DevExpress.XtraGrid
             for (int r = 0; r < rows.Count; r++)
                 for (int c = 0; c < fields.Count; c++)
                 {
-                    var e = new DevExpress.Export.CustomizeCellEventArgs { AreaType = DevExpress.Export.SheetAreaType.DataArea, ColumnFieldName = fields[c], RowHandle = r, Value = rows[r][c] };
+                    var e = new DevExpress.Export.CustomizeCellEventArgs { AreaType = DevExpress.Export.SheetAreaType.DataArea, Value = rows[r][c] };
                     options.RaiseCustomizeCell(e);
                     rows[r][c] = e.Value;
                 }

@@ -152,7 +152,7 @@ namespace DevExpress.XtraGrid.Views.Base
         public object Value { get; set; }
     }
 
-    public enum ShowFilterPanelMode { Default, ShowAlways, Never }
+    public enum ShowFilterPanelMode { Default, Never }
 }
 
 namespace DevExpress.XtraGrid.Views.Grid
@@ -160,9 +160,8 @@ namespace DevExpress.XtraGrid.Views.Grid
     public delegate void PopupMenuShowingEventHandler(object sender, PopupMenuShowingEventArgs e);
     public class PopupMenuShowingEventArgs : EventArgs
     {
-        internal PopupMenuShowingEventArgs(DXPopupMenu menu, int rowHandle) { Menu = menu; RowHandle = rowHandle; }
+        internal PopupMenuShowingEventArgs(DXPopupMenu menu) { Menu = menu; }
         public DXPopupMenu Menu { get; }
-        public int RowHandle { get; }
         public bool Allow { get; set; } = true;
     }
 
@@ -229,7 +228,7 @@ namespace DevExpress.XtraGrid.Views.Grid
             {
                 if (e.Button != MouseButtons.Right) return;
                 var menu = new DXPopupMenu();
-                var args = new PopupMenuShowingEventArgs(menu, g.HitTest(e.X, e.Y).RowIndex);
+                var args = new PopupMenuShowingEventArgs(menu);
                 PopupMenuShowing?.Invoke(this, args);
                 if (args.Allow && menu.Items.Count > 0) menu.ShowPopup(g, e.Location);
             };
