@@ -128,7 +128,6 @@ namespace DevExpress.XtraBars.Docking
     public class DockManager : Component, ISupportInitialize
     {
         DockPanel active;
-        public DockManager() { }
         public DockManager(IContainer container) { container?.Add(this); }
         public DockingOptions DockingOptions { get; } = new DockingOptions();
         public RootPanelCollection RootPanels { get; } = new RootPanelCollection();
