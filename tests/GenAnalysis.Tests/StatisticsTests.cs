@@ -39,6 +39,8 @@ namespace GenAnalysis.Tests
             Assert.Equal(1, stats.Sigma, 9);
             Assert.Equal(Math.Exp(2), stats.PValue(50), 6);
             Assert.Equal(Math.Exp(2.5), stats.Mean, 6);         // e^(mu + sigma^2 / 2)
+            Assert.Equal(6.184877, stats.Skewness, 6);          // (e^s2 + 2) sqrt(e^s2 - 1), s2 = sigma^2 = 1
+            Assert.Equal(110.936392, stats.Kurtosis, 6);        // e^4s2 + 2 e^3s2 + 3 e^2s2 - 6
         }
 
         [Fact]

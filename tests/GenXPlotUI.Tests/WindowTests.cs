@@ -33,14 +33,14 @@ namespace GenXPlotUI.Tests
         [Fact]
         public void ViewDataShowsTheRowsExportsThemAndAppliesItsFilterToTheSource()
         {
-            Start(MakeSet("fruit.xdb", "Fruit", Fruit));
+            Start(MakeSet("fruit.xdb", "Fruit", Fruit.Replace("2024-03-01", "2024-03-01 13:05:00")));
             var view = ViewData();
             Assert.Equal(3, Ui.Field<DevExpress.XtraGrid.Views.Grid.GridView>(view, "grvResults").DataRowCount);
             Ui.Field<DevExpress.XtraEditors.FilterControl>(view, "fcMain").FilterString = "[Name] = 'apple'";
             var save = Ui.FileDialog(PathOf("apples.csv"), "Save");
             Ui.Field<DevExpress.XtraBars.BarItem>(view, "bbiCSV").PerformClick();
             save();
-            Assert.Contains("apple", File.ReadAllText(PathOf("apples.csv")));
+            Assert.Contains("apple,1.5,01/03/2024 13:05:00", File.ReadAllText(PathOf("apples.csv")));
             Ui.Field<DevExpress.XtraBars.BarItem>(view, "bbiApplyFilter").PerformClick();
             Assert.Equal("[Name] = 'apple'", Data.DataSourceLevelFilter("Fruit"));
             Assert.Contains("Name", Data.get_DataSourceLevelSQLFilter("Fruit"));

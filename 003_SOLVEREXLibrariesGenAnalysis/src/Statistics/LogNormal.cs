@@ -147,7 +147,7 @@ namespace SOLVEREX.Libraries.GenAnalysis.Statistics
             double dSigma = Sigma(values);
             double result = Math.Exp(Math.Pow(dSigma, 2));
 
-            return Math.Sqrt(Math.Exp(result) - 1) * Math.Exp(result);
+            return Math.Sqrt(result - 1) * (result + 2);
         }
 
         /// <summary>
@@ -187,9 +187,9 @@ namespace SOLVEREX.Libraries.GenAnalysis.Statistics
         public override double Kurtosis(double[] values)
         {
             double dSigma = Sigma(values);
-            double dExpSigma2 = Math.Exp(Math.Pow(dSigma, 2));
+            double dSigma2 = Math.Pow(dSigma, 2);
 
-            return Math.Exp(4 + dExpSigma2) + 2 * Math.Exp(3 + dExpSigma2) + 3 * Math.Exp(2 + dExpSigma2) - 6;
+            return Math.Exp(4 * dSigma2) + 2 * Math.Exp(3 * dSigma2) + 3 * Math.Exp(2 * dSigma2) - 6;
         }
 
         #endregion

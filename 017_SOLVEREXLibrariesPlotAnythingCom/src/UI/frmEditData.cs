@@ -168,7 +168,7 @@ namespace SOLVEREX.Libraries.PlotAnythingCommon.UI
                     if (row.DataType == typeof(DateTime))
                     {
                         gridCol.DisplayFormat.FormatType = DevExpress.Utils.FormatType.DateTime;
-                        gridCol.DisplayFormat.FormatString = "dd/MM/yyyy hh:mm:ss";
+                        gridCol.DisplayFormat.FormatString = "dd/MM/yyyy HH:mm:ss";
                     }
 
                     grvResults.Columns.Add(gridCol);
