@@ -353,8 +353,8 @@ namespace GenXPlotUI
     private void bbiAutoReload_CheckedChanged(object sender, ItemClickEventArgs e)
     {
       // Stores the button's checked state for the selected source and re-arms its timer; with no
-      // selection nothing changes.
-      if (kkcboTables.SelectedIndex != -1)
+      // selection, or while the set is busy (SetUIState then clears the check), nothing changes.
+      if (kkcboTables.SelectedIndex != -1 && IsReady)
       {
         string sName = Conversions.ToString(kkcboTables.SelectedItem);
         _dataMan.AutoReload(sName, bbiAutoReload.Checked);

@@ -49,6 +49,8 @@ namespace GenXPlotUI
             _dataMan.CreateNewDataSet(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".tmp.xdb"));
             ucTemplates.InitializeTemplates(_dataMan, TemplateChangeHandler);
             RefreshTables();
+            // The old set's selection is dropped, so that a new source of the same name is selected anew.
+            SelectedDataSource = null;
             ucTemplates.RefreshTemplates();
             SetUIState();
         }
@@ -429,7 +431,7 @@ namespace GenXPlotUI
                 var oAttr = AttributeOfNode(_dragStartHitInfo.Node);
                 _dragStartHitInfo = null;
                 if (oAttr != null)
-                    tlvAttributes.DoDragDrop(oAttr, DragDropEffects.Copy);
+                    tlvAttributes.DoDragDrop(oAttr, DragDropEffects.Copy | DragDropEffects.Move);
             }
         }
 

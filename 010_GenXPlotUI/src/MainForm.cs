@@ -312,7 +312,7 @@ namespace GenXPlotUI
  
             // The continuation runs even if LoadPlugins throws. In that case _pluginsReady stays
             // false and the menu stays disabled.
-            _ = Task.Run(LoadPlugins).ContinueWith((t) => bsiNewMenu.Enabled = _pluginsReady);
+            _ = Task.Run(LoadPlugins).ContinueWith((t) => bsiNewMenu.Enabled = _pluginsReady, TaskScheduler.FromCurrentSynchronizationContext());
 
             pg.ApplyDefaultOptions();
 
@@ -329,7 +329,7 @@ namespace GenXPlotUI
                 bbiDSProps.Enabled = bbiNewDatasource.Enabled;
                 bbiReloadAllFromDB.Enabled = bbiNewDatasource.Enabled;
                 bbiReloadFromDB.Enabled = bbiNewDatasource.Enabled;
-            });
+            }, TaskScheduler.FromCurrentSynchronizationContext());
 
         }
 

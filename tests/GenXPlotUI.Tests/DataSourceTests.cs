@@ -114,6 +114,7 @@ namespace GenXPlotUI.Tests
             Assert.True(Data.AutoReload("Fruit"));
             Ui.Pump(() => reloaded && !Field<bool>("_iAmBusy"));
             Assert.Equal(4, Rows("Fruit"));
+            Assert.True(Data.AutoReload("Fruit"));
         }
 
         [Fact]

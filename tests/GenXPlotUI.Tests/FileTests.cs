@@ -1,6 +1,7 @@
 using System.IO;
 using System.Linq;
 using System.Windows.Forms;
+using SOLVEREX.Libraries.GenXConnectors.UI;
 using Xunit;
 
 namespace GenXPlotUI.Tests
@@ -8,14 +9,28 @@ namespace GenXPlotUI.Tests
     public class FileTests : MainFormTestBase
     {
         [Fact]
-        public void NewStartsAnUntitledDataSet()
+        public void NewStartsAnUntitledDataSetThatTakesSources()
         {
-            Start();
+            Start(MakeSet("sales.xdb", "Sales", Sales));
             Main.bbiNew.PerformClick();
             Assert.True(Data.DataSetIsReady());
             Assert.Equal("", Data.Filename);
             Assert.True(Main.bbiNewDatasource.Enabled);
             Assert.Empty(Sources);
+
+            Clipboard.SetText(Sales);
+            var picker = Ui.When<frmCreateConnector>(f =>
+            {
+                Ui.Field<ListView>(f, "lvConnectors").Items.Cast<ListViewItem>().Single(i => i.Text == "Clipboard").Selected = true;
+                return Ui.Click(f, "OK");
+            });
+            var settings = Ui.When<frmConnectorProperties>(f => Ui.Click(f, "Finish"));
+            var name = Ui.Name("Data Source Name", null, "Sales");
+            Main.bbiNewDatasource.PerformClick();
+            Ui.Pump(() => Sources.Contains("Sales"));
+            picker(); settings(); name();
+            Assert.True(Main.bbiViewData.Enabled);
+            Assert.True(Main.bbiRefresh.Enabled);
         }
 
         [Fact]
