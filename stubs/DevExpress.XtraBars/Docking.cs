@@ -138,7 +138,13 @@ namespace DevExpress.XtraBars.Docking
         public string LayoutVersion { get; set; }
         public DockingViewStyle Style { get; set; }
         public void BeginInit() { }
-        public void EndInit() { }
+        // Root panels dock in the list's order, the first outermost (WinForms docks the last-added control first).
+        public void EndInit()
+        {
+            var roots = RootPanels.Where(p => p.Parent != null).ToList();
+            var slots = roots.Select(p => p.Parent.Controls.GetChildIndex(p)).OrderByDescending(i => i).ToList();
+            for (int i = 0; i < roots.Count; i++) roots[i].Parent.Controls.SetChildIndex(roots[i], slots[i]);
+        }
 
         // Activating a panel shows it and, inside a panel of tabs, brings it to the front.
         public DockPanel ActivePanel

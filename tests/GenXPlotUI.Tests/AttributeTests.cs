@@ -27,6 +27,7 @@ namespace GenXPlotUI.Tests
             ClickCell(1, 200);
             var pg = Field<DevExpress.XtraVerticalGrid.PropertyGridControl>("pg");
             Assert.Same(Attribute(1), pg.SelectedObject);
+            Assert.True(pg.Height > 100, $"the grid is squeezed to {pg.Height} px");
             System.ComponentModel.TypeDescriptor.GetProperties(pg.SelectedObject)["DisplayName"].SetValue(pg.SelectedObject, "Mass");
             Ui.Call(Ui.Find<PropertyGrid>(pg), "OnPropertyValueChanged", new PropertyValueChangedEventArgs(null, "Weight"));
             Assert.Contains("Mass", Main.tlvAttributes.Nodes.Select(n => n.GetValue(Main.tlcName)));
