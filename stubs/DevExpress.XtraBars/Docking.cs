@@ -98,7 +98,7 @@ namespace DevExpress.XtraBars.Docking
         {
             var p = Controls.OfType<DockPanel>().FirstOrDefault(q => q.Visibility != DockVisibility.Hidden);
             Padding = base.Dock == DockStyle.Left ? new Padding(Strip, 0, 0, 0) : new Padding(0, 0, Strip, 0);
-            Width = Strip + (open && p != null ? Math.Max(p.OriginalSize.Width, 200) : 0);
+            Width = Strip + (open && p != null ? Math.Max(p.Width, 200) : 0);
             Invalidate();
         }
         protected override void OnPaint(PaintEventArgs e)
