@@ -73,6 +73,14 @@ Public Class PlotJobTests
         DropOnTree(f, "Rate")
         Curve(f).AggregateType = EnumsBase.AggregateType.Average
         Assert.Equal({6.0, 7.5, 10}, DataSeries(f).Single().Points.Cast(Of SeriesPoint).OrderBy(Function(p) CDate(p.Argument)).Select(Function(p) p.NumericalValue))
+        ' The Date Grouping button (its arrow hidden) opens its menu when clicked.
+        Dim opened As Boolean = False
+        AddHandler f.ucXControl.pmDateGrouping.BeforePopup, Sub(s, e)
+                                                                opened = True
+                                                                e.Cancel = True
+                                                            End Sub
+        f.ucXControl.ddbDateGrouping.PerformClick()
+        Assert.True(opened)
         f.ucXControl.bbiDays.PerformClick()
         Dim scale = Diagram(f).AxisX.DateTimeScaleOptions
         Assert.Equal(DateTimeMeasureUnit.Day, scale.MeasureUnit)
