@@ -525,8 +525,15 @@ namespace DevExpress.XtraCharts
                 double step = a.Log ? Math.Max(1, Math.Ceiling((a.Max - a.Min) / Math.Max(2, length / 40))) : Nice((a.Max - a.Min) / Math.Max(2, length / (a.IsX ? 90 : 45)));
                 if (!a.Log && !ns.AutoGrid && ns.GridSpacing > 0 && (a.Max - a.Min) / ns.GridSpacing < 500) step = ns.GridSpacing;
                 a.Step = step;
-                for (double v = Math.Ceiling(a.Min / step - 1e-9) * step; v <= a.Max + step * 1e-9; v += step)
-                    ticks.Add((Math.Abs(v) < step * 1e-9 ? 0 : v, AxisText(a, a.Log ? Math.Pow(10, v) : Math.Round(v, 10), null)));
+                // A log axis spanning less than a decade is ticked at round values between its ends, spaced for its dense top end.
+                if (a.Log && a.Max - a.Min < 1)
+                {
+                    double lo = Math.Pow(10, a.Min), hi = Math.Pow(10, a.Max), s = Nice(hi * (a.Max - a.Min) * Math.Log(10) / Math.Max(2, length / (a.IsX ? 90 : 45)));
+                    for (double r = Math.Ceiling(lo / s) * s; r <= hi; r += s) ticks.Add((Math.Log10(r), AxisText(a, Math.Round(r, 10), null)));
+                }
+                else
+                    for (double v = Math.Ceiling(a.Min / step - 1e-9) * step; v <= a.Max + step * 1e-9; v += step)
+                        ticks.Add((Math.Abs(v) < step * 1e-9 ? 0 : v, AxisText(a, a.Log ? Math.Pow(10, v) : Math.Round(v, 10), null)));
             }
             tickCache[a] = ticks;
             return ticks;
