@@ -326,14 +326,24 @@ Public Class PlotJobTests
     <Fact>
     Public Sub ImageVectorClipboardAndPrint()
         Dim f = OpenCrossPlot("Rate")
-        Dim png = Path.Combine(Dir, "plot.png")
+        Dim jpg = Path.Combine(Dir, "plot.jpg")
         ' The picture's size is asked first, then the file.
         WhenShown(Function(x) x.GetType().Name = "GetSize", Sub(frm)
-                                                              AnswerFileDialog(png, "Save")
+                                                              Find(Of RadioButton)(frm, Function(r) r.Name = "optCustom").Checked = True
+                                                              Find(Of NumericUpDown)(frm, Function(n) n.Name = "knudWidth").Value = 800
+                                                              Find(Of NumericUpDown)(frm, Function(n) n.Name = "knudHeight").Value = 500
+                                                              AnswerFileDialog(jpg, "Save")
                                                               Click(frm, "OK")
                                                           End Sub)
         f.bbiSaveToFile.PerformClick()
-        Assert.True(File.Exists(png))
+        Using img As New Bitmap(jpg)
+            Assert.Equal(New Size(800, 500), img.Size)
+            ' The chart's shape differs from the asked size: the corners are its white background, not black.
+            For Each at In {New Point(0, 0), New Point(799, 0), New Point(0, 499), New Point(799, 499)}
+                Dim c = img.GetPixel(at.X, at.Y)
+                Assert.True(c.R > 240 AndAlso c.G > 240 AndAlso c.B > 240, c.ToString())
+            Next
+        End Using
         Dim svg = Path.Combine(Dir, "plot.svg")
         AnswerFileDialog(svg, "Save")
         f.bbiSaveVector.PerformClick()

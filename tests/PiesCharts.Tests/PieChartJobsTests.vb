@@ -158,16 +158,22 @@ Public Class PieChartJobsTests
     <Fact>
     Public Async Function SaveImageCopyCopyLegendAndPrint() As Task
         Dim oPlot = Await OpenRegionSales()
-        Dim sFile = Path.Combine(Dir, "pie.png")
-        Dim oSize As Size
+        Dim sFile = Path.Combine(Dir, "pie.jpg")
         WhenShown(Of GetSize)(Sub(f)
+                                  Find(Of RadioButton)(f, "optCustom").Checked = True
+                                  Find(Of NumericUpDown)(f, "knudWidth").Value = 800
+                                  Find(Of NumericUpDown)(f, "knudHeight").Value = 500
                                   Find(Of Button)(f, "OK_Button").PerformClick()
-                                  oSize = f.CustomSize
                               End Sub)
         WhenFileDialog(sFile, "Save")
         oPlot.bbiSaveToFile.PerformClick()
-        Using oImage = Image.FromFile(sFile)
-            Assert.Equal(oSize, oImage.Size)
+        Using oImage As New Bitmap(sFile)
+            Assert.Equal(New Size(800, 500), oImage.Size)
+            ' The chart's shape differs from the asked size: the corners are its white background, not black.
+            For Each oAt In {New Point(0, 0), New Point(799, 0), New Point(0, 499), New Point(799, 499)}
+                Dim c = oImage.GetPixel(oAt.X, oAt.Y)
+                Assert.True(c.R > 240 AndAlso c.G > 240 AndAlso c.B > 240, c.ToString())
+            Next
         End Using
 
         Dim bAsked As Boolean
