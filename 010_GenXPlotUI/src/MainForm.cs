@@ -329,6 +329,8 @@ namespace GenXPlotUI
                 bbiDSProps.Enabled = bbiNewDatasource.Enabled;
                 bbiReloadAllFromDB.Enabled = bbiNewDatasource.Enabled;
                 bbiReloadFromDB.Enabled = bbiNewDatasource.Enabled;
+                // A data set opened before the connector types arrived is now ready.
+                SetUIState();
             }, TaskScheduler.FromCurrentSynchronizationContext());
 
         }

@@ -72,6 +72,7 @@ namespace GenXPlotUI.Tests
 
         private static void Report(MainForm main)
         {
+            if (Field<System.Collections.Generic.Dictionary<string, Type>>(main, "_connectorTypes").Count == 0) return;
             var data = Field<DataSourceManager>(main, "_dataMan");
             if (_scenario == "Plugin")
             {
@@ -83,7 +84,8 @@ namespace GenXPlotUI.Tests
                 Console.WriteLine("plot: " + plot?.DataSourceName + " demo=" + (plot != null && Field<bool>(plot, "m_bDemoMode")));
                 if (plot != null) plot.DoNotAskToSaveTemplate = true;
             }
-            Console.WriteLine("ready=" + data.DataSetIsReady() + " file=" + data.Filename + " sources=" + string.Join(",", data.DataSetIsReady() ? data.DataSources() : new System.Collections.Generic.List<string>()));
+            Console.WriteLine("ready=" + data.DataSetIsReady() + " file=" + data.Filename + " sources=" + string.Join(",", data.DataSetIsReady() ? data.DataSources() : new System.Collections.Generic.List<string>())
+                + " add=" + main.bbiNewDatasource.Enabled + " view=" + main.bbiViewData.Enabled);
             Console.Out.Flush();
             Environment.Exit(0);
         }

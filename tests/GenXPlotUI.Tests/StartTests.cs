@@ -63,7 +63,7 @@ namespace GenXPlotUI.Tests
         public void AFileArgumentIsOpenedAtStart()
         {
             string file = MakeSet("fruit.xdb", "Fruit", Fruit, "Sales", Sales);
-            Assert.Contains("ready=True file=" + file + " sources=Fruit,Sales", Run("", file));
+            Assert.Contains("ready=True file=" + file + " sources=Fruit,Sales add=True view=True", Run("", file));
         }
 
         [Fact]
