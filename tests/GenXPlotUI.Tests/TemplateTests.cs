@@ -1,8 +1,14 @@
+using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.IO;
 using System.Linq;
+using System.Reflection;
+using System.Threading;
+using System.Windows.Forms;
 using DevExpress.XtraTreeList;
+using Melvevan.Libraries.VelviTia.ApplicationFeedback;
+using Melvevan.Libraries.VelviTia.UI.ErrorHandling;
 using SOLVEREX.Libraries.GenXToolsCommon;
 using SOLVEREX.Libraries.GenXToolsCommon.XToolsTemplates;
 using SOLVEREX.Libraries.PlotAnythingCommon.PluginBase;
@@ -45,6 +51,37 @@ namespace GenXPlotUI.Tests
             message();
             Assert.Contains("not available", text);
             Assert.Empty(Main.MdiChildren);
+        }
+
+        [Fact]
+        public void AnErrorWhileTheFavouriteDialogOpensEndsInTheErrorDialogAndTheMainWindowGoesOn()
+        {
+            Start(MakeSet("fruit.xdb", "Fruit", Fruit));
+            Call("SetupNewPlot", null, _pies);
+            var plot = Assert.Single(Main.MdiChildren);
+            // As Program.Main hooks them; the new plot has no title yet, which the favourite dialog's Shown adds to its list.
+            var programHandler = (ThreadExceptionEventHandler)Delegate.CreateDelegate(typeof(ThreadExceptionEventHandler), typeof(MainForm).Assembly.GetType("GenXPlotUI.Program").GetMethod("Application_ThreadException", BindingFlags.Static | BindingFlags.NonPublic));
+            Application.ThreadException += programHandler;
+            ExceptionHelper.CustomErrorHandler += DefaultErrorDialog.DefaultErrorDialogHandler;
+            ExceptionHelper.Silent = false;
+            string message = null;
+            try
+            {
+                var ok = Ui.When<DefaultErrorDialog>(f => { message = Ui.Find<Label>(f, l => l.Name == "lblMessage").Text; return Ui.Click(f, "OK"); });
+                var cancel = Ui.When(f => f is frmNewFav && !Application.OpenForms.OfType<DefaultErrorDialog>().Any(), f => Ui.Click(f, "Cancel"));
+                Ui.Field<DevExpress.XtraBars.BarItem>(plot, "_bbiFavs").PerformClick();
+                ok();
+                cancel();
+            }
+            finally
+            {
+                Application.ThreadException -= programHandler;
+                ExceptionHelper.CustomErrorHandler -= DefaultErrorDialog.DefaultErrorDialogHandler;
+                ExceptionHelper.Silent = true;
+            }
+            Assert.StartsWith("Value cannot be null", message);
+            Assert.True(Main.Enabled);
+            Assert.Empty(Application.OpenForms.Cast<Form>().Where(f => f.Modal));
         }
 
         [Fact]

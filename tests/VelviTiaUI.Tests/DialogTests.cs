@@ -43,12 +43,14 @@ namespace VelviTiaUI.Tests
         public void ErrorDialogShowsTheMessageAndTheReport()
         {
             string message = null, details = null;
-            var check = OnDialog(f => { message = Find<Label>(f, "lblMessage").Text; details = Find<TextBox>(f, "txtDetails").Visible ? Find<TextBox>(f, "txtDetails").Text : null; Find<Button>(f, "cmdOK").PerformClick(); });
+            bool okInside = false;
+            var check = OnDialog(f => { message = Find<Label>(f, "lblMessage").Text; details = Find<TextBox>(f, "txtDetails").Visible ? Find<TextBox>(f, "txtDetails").Text : null; var ok = Find<Button>(f, "cmdOK"); okInside = f.RectangleToScreen(f.ClientRectangle).Contains(ok.RectangleToScreen(ok.ClientRectangle)); ok.PerformClick(); });
             WithHandler(() => ExceptionHelper.HandleError(new InvalidOperationException("disk full"), "while saving"));
             check();
             Assert.StartsWith("disk full", message);
             Assert.EndsWith("while saving", message);
             Assert.Contains("Message   : disk full", details);
+            Assert.True(okInside);
         }
 
         [Fact]

@@ -22,7 +22,7 @@ namespace Melvevan.Libraries.VelviTia.UI.ErrorHandling
             var details = new TextBox { Name = "txtDetails", Multiline = true, ReadOnly = true, ScrollBars = ScrollBars.Both, WordWrap = false, Dock = DockStyle.Fill, Text = e.ExceptionMessageText, Visible = !e.Friendly };
             var message = new Label { Name = "lblMessage", Dock = DockStyle.Top, Height = 80, Padding = new Padding(8), Text = e.Message + (string.IsNullOrEmpty(e.ExtraInformation) ? "" : Environment.NewLine + Environment.NewLine + e.ExtraInformation) };
             var buttons = new Panel { Dock = DockStyle.Bottom, Height = 40 };
-            var cmdOK = new Button { Name = "cmdOK", Text = "OK", DialogResult = DialogResult.OK, Anchor = AnchorStyles.Top | AnchorStyles.Right, Location = new Point(ClientSize.Width - 87, 8) };
+            var cmdOK = new Button { Name = "cmdOK", Text = "OK", DialogResult = DialogResult.OK, Anchor = AnchorStyles.Top | AnchorStyles.Right, Location = new Point(buttons.Width - 87, 8) };
             buttons.Controls.Add(cmdOK);
             Controls.AddRange(new Control[] { details, message, buttons });
             AcceptButton = CancelButton = cmdOK;
