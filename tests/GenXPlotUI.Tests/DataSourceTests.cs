@@ -115,6 +115,8 @@ namespace GenXPlotUI.Tests
             Ui.Pump(() => reloaded && !Field<bool>("_iAmBusy"));
             Assert.Equal(4, Rows("Fruit"));
             Assert.True(Data.AutoReload("Fruit"));
+            Main.bbiAutoReload.PerformClick();
+            Assert.False(Data.AutoReload("Fruit"));
         }
 
         [Fact]
