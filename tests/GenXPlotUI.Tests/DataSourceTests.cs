@@ -2,7 +2,6 @@ using System;
 using System.Linq;
 using System.Windows.Forms;
 using SOLVEREX.Libraries.GenXConnectors;
-using SOLVEREX.Libraries.GenXConnectors.UI;
 using SOLVEREX.Libraries.PlotAnythingCommon.UI;
 using Xunit;
 
@@ -20,21 +19,9 @@ namespace GenXPlotUI.Tests
         public void AddingBySourceTypeTakesThePickedConnectorItsSettingsAndACheckedName()
         {
             Start(MakeSet("fruit.xdb", "Fruit", Fruit));
-            Clipboard.SetText(Sales);
             string[] offered = null;
             string refusal = null;
-            var picker = Ui.When<frmCreateConnector>(f =>
-            {
-                var list = Ui.Field<ListView>(f, "lvConnectors");
-                offered = list.Items.Cast<ListViewItem>().Select(i => i.Text).ToArray();
-                list.Items.Cast<ListViewItem>().Single(i => i.Text == "Clipboard").Selected = true;
-                return Ui.Click(f, "OK");
-            });
-            var settings = Ui.When<frmConnectorProperties>(f => Ui.Click(f, "Finish"));
-            var name = Ui.Name("Data Source Name", r => refusal = r, "Fruit", "Sales");
-            Main.bbiNewDatasource.PerformClick();
-            Ui.Pump(() => Sources.Contains("Sales"));
-            picker(); settings(); name();
+            AddClipboardSource(Sales, o => offered = o, r => refusal = r, "Fruit", "Sales");
             Assert.DoesNotContain("LAS 2.0 File", offered);
             Assert.Contains("already exists", refusal);
             Assert.Equal("Sales", Main.kkcboTables.SelectedItem);

@@ -1,7 +1,6 @@
 using System.IO;
 using System.Linq;
 using System.Windows.Forms;
-using SOLVEREX.Libraries.GenXConnectors.UI;
 using Xunit;
 
 namespace GenXPlotUI.Tests
@@ -18,17 +17,7 @@ namespace GenXPlotUI.Tests
             Assert.True(Main.bbiNewDatasource.Enabled);
             Assert.Empty(Sources);
 
-            Clipboard.SetText(Sales);
-            var picker = Ui.When<frmCreateConnector>(f =>
-            {
-                Ui.Field<ListView>(f, "lvConnectors").Items.Cast<ListViewItem>().Single(i => i.Text == "Clipboard").Selected = true;
-                return Ui.Click(f, "OK");
-            });
-            var settings = Ui.When<frmConnectorProperties>(f => Ui.Click(f, "Finish"));
-            var name = Ui.Name("Data Source Name", null, "Sales");
-            Main.bbiNewDatasource.PerformClick();
-            Ui.Pump(() => Sources.Contains("Sales"));
-            picker(); settings(); name();
+            AddClipboardSource(Sales, null, null, "Sales");
             Assert.True(Main.bbiViewData.Enabled);
             Assert.True(Main.bbiRefresh.Enabled);
         }

@@ -9,6 +9,7 @@ using System.Threading.Tasks;
 using System.Windows.Forms;
 using Melvevan.Libraries.VelviTia.ApplicationFeedback;
 using SOLVEREX.Libraries.GenXConnectors;
+using SOLVEREX.Libraries.GenXConnectors.UI;
 using SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources;
 using Xunit;
 
@@ -80,6 +81,27 @@ namespace GenXPlotUI.Tests
             }
             dm.FinalizeDataSources(true, false);
             return PathOf(file);
+        }
+
+        /// <summary>
+        /// Adds the text as a clipboard source through New Datasource: the picker (its offered connectors handed to the
+        /// check), the connector's settings and the name prompt (each name in turn, refusals handed on).
+        /// </summary>
+        protected void AddClipboardSource(string text, Action<string[]> offered, Action<string> refused, params string[] names)
+        {
+            Clipboard.SetText(text);
+            var picker = Ui.When<frmCreateConnector>(f =>
+            {
+                var list = Ui.Field<ListView>(f, "lvConnectors");
+                offered?.Invoke(list.Items.Cast<ListViewItem>().Select(i => i.Text).ToArray());
+                list.Items.Cast<ListViewItem>().Single(i => i.Text == "Clipboard").Selected = true;
+                return Ui.Click(f, "OK");
+            });
+            var settings = Ui.When<frmConnectorProperties>(f => Ui.Click(f, "Finish"));
+            var name = Ui.Name("Data Source Name", refused, names);
+            Main.bbiNewDatasource.PerformClick();
+            Ui.Pump(() => Sources.Contains(names.Last()));
+            picker(); settings(); name();
         }
 
         /// <summary>Shows the main window, waits for its connector list, and opens the file as the command line does.</summary>
