@@ -254,8 +254,7 @@ namespace DevExpress.XtraCharts
     public class PointSeriesView : XYDiagramSeriesViewBase
     {
         public MarkerOptions PointMarkerOptions { get; } = new MarkerOptions();
-        public DefaultBoolean MarkerVisibility { get; set; } = DefaultBoolean.Default;
-        internal virtual bool MarkersShown => MarkerVisibility != DefaultBoolean.False;
+        internal virtual bool MarkersShown => true;
     }
     public class BubbleSeriesView : PointSeriesView
     {
@@ -270,6 +269,7 @@ namespace DevExpress.XtraCharts
         public LineStyle LineStyle { get; } = new LineStyle();
         public DefaultBoolean EnableAntialiasing { get; set; } = DefaultBoolean.Default;
         public bool ShowIsolatedPoints { get; set; }
+        public DefaultBoolean MarkerVisibility { get; set; } = DefaultBoolean.Default;
         internal override bool MarkersShown => MarkerVisibility == DefaultBoolean.True;
     }
     public class StackedLineSeriesView : LineSeriesView { }
@@ -277,6 +277,7 @@ namespace DevExpress.XtraCharts
     public class AreaSeriesView : PointSeriesView
     {
         public byte Transparency { get; set; } = 100;
+        public DefaultBoolean MarkerVisibility { get; set; } = DefaultBoolean.Default;
         internal override bool MarkersShown => MarkerVisibility == DefaultBoolean.True;
     }
     public class StackedAreaSeriesView : AreaSeriesView { }

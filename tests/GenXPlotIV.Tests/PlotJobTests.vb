@@ -22,6 +22,17 @@ Public Class PlotJobTests
             Curve(f).GraphType = kv.Key
             Assert.IsType(kv.Value, DataSeries(f).Single().View)
         Next
+        ' A scatter draws its points whether Show Markers is on or off.
+        Curve(f).GraphType = Enums.GraphType.Scatter
+        Dim picture = Function()
+                          Using ms As New MemoryStream()
+                              f.chrt.ExportToImage(ms, Imaging.ImageFormat.Png)
+                              Return ms.ToArray()
+                          End Using
+                      End Function
+        Dim shown = picture()
+        Curve(f).ShowMarkers = Not Curve(f).ShowMarkers
+        Assert.Equal(shown, picture())
         Assert.Equal("Depth vs Rate", f.chrt.Titles(0).Text)
     End Sub
 
