@@ -3,6 +3,8 @@ Imports SOLVEREX.Libraries.PlotAnythingCommon.PluginBase
 
 Imports Melvevan.Libraries.VelviTia
 
+Imports System.ComponentModel
+
 Public Class LabelSettings
 	Inherits NotifyPropertyChangedHelper
 
@@ -41,9 +43,18 @@ Public Class LabelSettings
 		Set(value As FontSettings)
 			' When SetField reports a change, subscribing to the new font's PropertyChanged makes
 			' edits inside the font surface as a LabelFont change.
-			If SetField(_labelFont, value) Then AddHandler LabelFont.PropertyChanged, Sub(s, e) OnPropertyChanged("LabelFont")
+			' The previous font is unsubscribed.
+			Dim oldFont As FontSettings = _labelFont
+			If SetField(_labelFont, value) Then
+				If oldFont IsNot Nothing Then RemoveHandler oldFont.PropertyChanged, AddressOf LabelFont_PropertyChanged
+				AddHandler LabelFont.PropertyChanged, AddressOf LabelFont_PropertyChanged
+			End If
 		End Set
 	End Property
+
+	Private Sub LabelFont_PropertyChanged(sender As Object, e As PropertyChangedEventArgs)
+		OnPropertyChanged("LabelFont")
+	End Sub
 
 	Private m_eSLiceLabelMode As SliceLabelModeEnum = SliceLabelModeEnum.Inside
 	Public Property SliceLabelMode As SliceLabelModeEnum
