@@ -371,6 +371,8 @@ Public Class cChartCreator
     ''' </summary>
     Public Shared Sub ShowEmptyChart(chrt As ChartControl)
         chrt.EmptyChartText.Text = "To get started, Drag attributes to the Control Panel."
+        chrt.DataSource = Nothing
+        chrt.SeriesDataMember = ""
         chrt.Series.Clear()
         chrt.Titles(0).Text = ""
         chrt.Invalidate()
