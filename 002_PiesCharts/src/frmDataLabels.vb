@@ -1,6 +1,7 @@
 Public Class frmDataLabels
 
     Private _labelSettings As PiesCharts.LabelSettings
+    Private _dropDownFont As System.Drawing.Font
 
     Public Sub Initialize(labelSettings As LabelSettings)
         _labelSettings = labelSettings
@@ -62,6 +63,9 @@ Public Class frmDataLabels
 
     Private Sub nudFontSize_ValueChanged(sender As System.Object, e As System.EventArgs) Handles nudFontSize.ValueChanged
         ' Only the size of the drop-down font changes. Its family stays the default control font.
-        feFontFamily.Properties.AppearanceDropDown.Font = New System.Drawing.Font(Control.DefaultFont.Name, CInt(nudFontSize.Value))
+        Dim oldFont As System.Drawing.Font = _dropDownFont
+        _dropDownFont = New System.Drawing.Font(Control.DefaultFont.Name, CInt(nudFontSize.Value))
+        feFontFamily.Properties.AppearanceDropDown.Font = _dropDownFont
+        If oldFont IsNot Nothing Then oldFont.Dispose()
     End Sub
 End Class
