@@ -470,7 +470,9 @@ Public Class frmMain
 
     Private Sub bbiCopyToClipboard_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiCopyToClipboard.ItemClick
 
-        Clipboard.SetDataObject(chrt.GetChartVectorImage(), True)
+        Using oImage = chrt.GetChartVectorImage()
+            Clipboard.SetDataObject(oImage, True)
+        End Using
 
     End Sub
 
@@ -493,6 +495,7 @@ Public Class frmMain
             Next
         End Using
         Clipboard.SetDataObject(oImage, True)
+        oImage.Dispose()
 
     End Sub
 
@@ -521,6 +524,7 @@ Public Class frmMain
         End With
         oTitle.Initialize(m_oPlotSettings.TitleSettings)
         oTitle.ShowDialog()
+        oTitle.Dispose()
     End Sub
 
     Private Sub bbiLabels_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiLabels.ItemClick
@@ -530,6 +534,7 @@ Public Class frmMain
         End With
         oDataLabels.Initialize(m_oPlotSettings.LabelSettings)
         oDataLabels.ShowDialog()
+        oDataLabels.Dispose()
 
     End Sub
 
