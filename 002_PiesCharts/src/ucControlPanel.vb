@@ -199,14 +199,14 @@ Public Class ucControlPanel
 
     ''' <summary>
     ''' The offset is in the button's client coordinates and is then converted to screen
-    ''' coordinates. Example: Left 3 and Width 268 give x = 251, and a height of 30 with a 200-pixel
+    ''' coordinates. Example: Width 268 gives x = 248, and a height of 30 with a 200-pixel
     ''' form gives y = -170. The dialog's bottom edge therefore lines up with the button's bottom,
-    ''' and the dialog starts 17 pixels before the button's right end. The dialog is modal and is
+    ''' and the dialog starts 20 pixels before the button's right end. The dialog is modal and is
     ''' disposed when the Using block ends.
     ''' </summary>
     Private Sub ddbLabels_Click(sender As Object, e As EventArgs) Handles ddbLabels.Click
         Using oFrm As New frmDataLabels
-            Dim pt As Point = New Point(ddbLabels.Left + ddbLabels.Width - 20, ddbLabels.Size.Height - oFrm.Height)
+            Dim pt As Point = New Point(ddbLabels.Width - 20, ddbLabels.Size.Height - oFrm.Height)
             pt = ddbLabels.PointToScreen(pt)
             oFrm.Location = pt
             oFrm.Initialize(_plotSettings.LabelSettings)
