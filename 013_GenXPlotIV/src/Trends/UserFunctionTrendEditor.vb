@@ -24,6 +24,7 @@ Public Class UserFunctionTrendEditor
                 End If
             End If
         End If
+        ExpressionEditor.Dispose()
         Return value
     End Function
 
