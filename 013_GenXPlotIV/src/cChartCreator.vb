@@ -49,8 +49,8 @@ Public Class cChartCreator
 
         If ChartDiagram() IsNot Nothing Then
             ' Only the primary axis keeps its constant lines between rebuilds, so they are cleared
-            ' here. ApplyYAxisOptions adds a new zero line on every rebuild, and without this
-            ' clear those lines would pile up. Secondary axes need no such step because they are
+            ' here. ApplyYAxisOptions then adds a new zero line on every rebuild, as the axis
+            ' starts without one. Secondary axes need no such step because they are
             ' removed whole on the next line.
             ChartDiagram.AxisY.ConstantLines.Clear()
             ChartDiagram.SecondaryAxesY.Clear()
@@ -559,7 +559,7 @@ Public Class cChartCreator
                 oLabel.Visible = True
             Next
         Else
-            oChartDiagram.AxisX.DateTimeScaleOptions.ScaleMode = ScaleMode.Automatic
+            oChartDiagram.AxisX.DateTimeScaleOptions.ScaleMode = ScaleMode.Manual
             oChartDiagram.AxisX.Tickmarks.MinorVisible = False
             oChartDiagram.AxisX.DateTimeScaleOptions.AutoGrid = False
             ' The mapping is one to one. An aggregate value not listed here leaves the previous
@@ -788,6 +788,7 @@ Public Class cChartCreator
 
         If oTrend.Smooth = True Then
             oSer.ChangeView(ViewType.Spline)
+            oView = oSer.View
         End If
 
         ' Only the five common GDI+ dash styles are mapped. Any other style keeps the view's
@@ -815,8 +816,8 @@ Public Class cChartCreator
 
     ''' <summary>
     ''' Builds the enabled trends of one curve. Trends without split data are computed once over the
-    ''' whole CurrentPlotData. Split-data trends are computed separately for each series already on
-    ''' the chart whose Tag is a CurveProperties, and each such trend is coloured and placed like
+    ''' whole CurrentPlotData. Split-data trends are computed separately for each series of this
+    ''' curve that was on the chart before its trends were added, and each such trend is coloured and placed like
     ''' its source series. A curve with no trends returns at once.
     ''' </summary>
     Private Sub CreateTrends(yAxis As AxisYBase, oY As CurveProperties, oAxisDataManager As AxisDataManager)
@@ -825,6 +826,7 @@ Public Class cChartCreator
         End If
 
         Dim plotData As IEnumerable(Of PlotDataResult) = oAxisDataManager.CurrentPlotData
+        Dim curveSeries As List(Of Series) = m_oChart.Series.Cast(Of Series).Where(Function(s) s.Tag Is oY).ToList
         Dim oEnabledTrends = From oT In oY.Trends Where oT.Enabled = True
         For Each oT In From oI In oEnabledTrends Where oI.SplitData = False
             Dim xVals As List(Of Object)
@@ -851,7 +853,7 @@ Public Class cChartCreator
             ' Split Series Type
 
 
-            For Each oSer As Series In m_oChart.Series.Cast(Of Series).ToList
+            For Each oSer As Series In curveSeries
                 If TypeOf oSer.Tag Is CurveProperties Then
                     Dim yvals = oT.CalculateTrend((From pt In oSer.Points Select pt.NumericalValue))
                     Dim xValus = (From pt In oSer.Points Select pt.Argument).ToList
@@ -1381,7 +1383,7 @@ Public Class cChartCreator
 
         Next
 
-        If trackCount = 1 Then
+        If trackCount <= 1 Then
             ChartDiagram.Panes.Clear()
             ChartDiagram.DefaultPane.Name = "Track 1"
         Else
@@ -1636,8 +1638,8 @@ Public Class cChartCreator
     End Sub
 
     ''' <summary>
-    ''' Each option flag maps straight to an axis property. Every call also adds a black zero line
-    ''' behind the series, hidden from the legend.
+    ''' Each option flag maps straight to an axis property. Every call also makes sure the axis has
+    ''' a black zero line behind the series, hidden from the legend.
     ''' </summary>
     Private Sub ApplyYAxisOptions(oAxisY As AxisYBase, oY As YAxisProperties)
         oAxisY.WholeRange.AlwaysShowZeroLevel = oY.Options.HasFlag(Enums.YAxisOptions.ZeroBased)
@@ -1659,7 +1661,9 @@ Public Class cChartCreator
             oAxisY.Alignment = AxisAlignment.Near
         End If
 
-        oAxisY.ConstantLines.Add(New ConstantLine() With {.AxisValue = 0, .ShowBehind = True, .Color = Color.Black, .ShowInLegend = False})
+        If Not oAxisY.ConstantLines.Cast(Of ConstantLine).Any(Function(c) Equals(c.AxisValue, 0)) Then
+            oAxisY.ConstantLines.Add(New ConstantLine() With {.AxisValue = 0, .ShowBehind = True, .Color = Color.Black, .ShowInLegend = False})
+        End If
 
     End Sub
 
