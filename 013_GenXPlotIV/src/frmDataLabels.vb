@@ -5,6 +5,7 @@ Public Class frmDataLabels
     ''' into this object.
     ''' </summary>
     Private m_oSettings As LabelSettings
+    Private m_oDropDownFont As System.Drawing.Font
 
 
     Public Sub New()
@@ -56,6 +57,9 @@ Public Class frmDataLabels
     Private Sub nudFontSize_ValueChanged(sender As Object, e As EventArgs) Handles nudFontSize.ValueChanged
         ' The font list's drop-down text uses the default control font at the chosen size, which
         ' the spinner limits to 5 through 90.
-        feFontFamily.Properties.AppearanceDropDown.Font = New System.Drawing.Font(System.Windows.Forms.Control.DefaultFont.Name, CInt(nudFontSize.Value))
+        Dim oOldFont As System.Drawing.Font = m_oDropDownFont
+        m_oDropDownFont = New System.Drawing.Font(System.Windows.Forms.Control.DefaultFont.Name, CInt(nudFontSize.Value))
+        feFontFamily.Properties.AppearanceDropDown.Font = m_oDropDownFont
+        If oOldFont IsNot Nothing Then oOldFont.Dispose()
     End Sub
 End Class
