@@ -502,7 +502,7 @@ Partial Public Class frmPlot
             Case "DevExpress.XtraTreeList.IDragNodesProvider"
 
             Case Else
-                Dim oAttribute As cDisplayAttribute = DirectCast(e.Data.GetData(sNameSpace, True), cDisplayAttribute)
+                Dim oAttribute As cDisplayAttribute = TryCast(e.Data.GetData(sNameSpace, True), cDisplayAttribute)
                 Dim bAllowable As Boolean
                 CheckYAttribute(Me, oAttribute, bAllowable)
                 If bAllowable Then
