@@ -168,6 +168,7 @@ Public Class frmStatisitcalAnalysis
 
 		'begin the init
 		chrt2.BeginInit()
+		Try
 
 		'set the chart defaults
 		SetPlotDefaults()
@@ -258,11 +259,13 @@ Public Class frmStatisitcalAnalysis
 
 		End If
 
+		Finally
 		'end the init
 		chrt2.EndInit()
 
 		'set the flag
 		m_bInitalising = False
+		End Try
 
 	End Sub
 
@@ -501,18 +504,20 @@ Public Class frmStatisitcalAnalysis
 	Private Sub bbiPopToImage_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiPopToImage.ItemClick
 
 		' The population plot is rendered at a fixed 800×800 pixels, whatever the panel size.
-		Dim bmImage = popPlot.GetBitmap(800, 800)
+		Using bmImage = popPlot.GetBitmap(800, 800)
 		' Uses the analysis title as the suggested name, which requires a completed refresh to
 		' have added Titles(0).
 		SOLVEREX.Controls.DevExpressExtensions.Utils.Imaging.SaveImageWithDialog(bmImage, CType(chrt2.Titles(0), DevExpress.XtraCharts.ChartTitle).Text)
+		End Using
 
 	End Sub
 
 	Private Sub bbiPopToClip_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiPopToClip.ItemClick
 
-		Dim bmImage = popPlot.GetBitmap(800, 800)
+		Using bmImage = popPlot.GetBitmap(800, 800)
 		' Passing True keeps the image on the clipboard after the application exits.
 		Clipboard.SetDataObject(bmImage, True)
+		End Using
 
 	End Sub
 
@@ -548,6 +553,7 @@ Public Class frmStatisitcalAnalysis
 		Dim oImage As Image
 		oImage = SOLVEREX.Controls.DevExpressExtensions.Chart.ChartExtensions.GetChartVectorImage(chrt2, Nothing)
 		Clipboard.SetDataObject(oImage, True)
+		oImage.Dispose()
 
 	End Sub
 
