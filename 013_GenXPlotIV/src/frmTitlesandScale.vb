@@ -12,6 +12,11 @@ Public Class frmTitlesandScale
     Private m_oProps As SOLVEREX.Libraries.GenXPlotCommon.AxisPropertiesBase
 
     ''' <summary>
+    ''' The drop-down font last created by the size slider; disposed when it is replaced.
+    ''' </summary>
+    Private m_oDropDownFont As Font
+
+    ''' <summary>
     ''' Call once before showing the form: the labels' designer texts hold a {0} placeholder, so a
     ''' second call finds no placeholder and keeps the first axis name, e.g. "X" gives "X Axis
     ''' Title".
@@ -146,7 +151,12 @@ Public Class frmTitlesandScale
     Private Sub tbcFontSize_EditValueChanged(sender As Object, e As EventArgs) Handles tbcFontSize.EditValueChanged
         ' The size slider (5 to 90) also sets the font of the family drop-down list, using the
         ' default control font at that size.
-        feFontFamily.Properties.AppearanceDropDown.Font = New Font(Control.DefaultFont.Name, Convert.ToInt32(tbcFontSize.EditValue))
+        Dim oOldFont As Font = m_oDropDownFont
+        m_oDropDownFont = New Font(Control.DefaultFont.Name, Convert.ToInt32(tbcFontSize.EditValue))
+        feFontFamily.Properties.AppearanceDropDown.Font = m_oDropDownFont
+        If oOldFont IsNot Nothing Then
+            oOldFont.Dispose()
+        End If
     End Sub
 
     Private Sub ktxtLabel_ButtonClick(sender As Object, e As ButtonPressedEventArgs) Handles ktxtLabel.ButtonClick
