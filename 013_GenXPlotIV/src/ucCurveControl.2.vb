@@ -40,7 +40,7 @@ Partial Public Class ucCurveControl
         Next
         ' The list is bound to the binders ordered by Description, so the items appear
         ' alphabetically by their text while m_lstOptions keeps the enum order.
-        lstOptions.DataSource = m_lstOptions.OrderBy(Function(x) x.Description)
+        lstOptions.DataSource = m_lstOptions.OrderBy(Function(x) x.Description).ToList()
         ' Each item shows its Description, its check box is bound to Enabled, and its value is the
         ' CurveOptions flag. The check box state and the binder's Enabled value therefore stay
         ' linked through the data binding.
