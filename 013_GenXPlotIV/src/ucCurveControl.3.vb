@@ -106,6 +106,7 @@ Partial Public Class ucCurveControl
             Return _curveSettings
         End Get
         Set(value As CurveProperties)
+            If _curveSettings IsNot Nothing Then RemoveHandler _curveSettings.PropertyChanged, AddressOf YAxisSettingsPropertyChanged
             _curveSettings = value
             AddHandler _curveSettings.PropertyChanged, AddressOf YAxisSettingsPropertyChanged
             ' Changing EditValue leads to seTrackIndex_EditValueChanged, which writes the value
@@ -549,6 +550,7 @@ Partial Public Class ucCurveControl
         ' The dialog is given the curve's own Trends reference.
         oFrm.ExistingTrends = _curveSettings.Trends
         oFrm.ShowDialog()
+        oFrm.Dispose()
     End Sub
 
     Private Sub kcmAnalysis_Execute(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles bbiStatAnalysis.ItemClick
