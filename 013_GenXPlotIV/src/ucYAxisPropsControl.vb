@@ -42,7 +42,7 @@ Public Class ucYAxisPropsControl
 
         ' Sorting yields the same binder instances, so SetOptionsList can update m_lstOptions and
         ' the rows follow after a refresh.
-        lstOptions.DataSource = m_lstOptions.OrderBy(Function(x) x.Description)
+        lstOptions.DataSource = m_lstOptions.OrderBy(Function(x) x.Description).ToList()
         lstOptions.DisplayMember = "Description"
         lstOptions.CheckMember = "Enabled"
         lstOptions.ValueMember = "Flag"
@@ -74,6 +74,7 @@ Public Class ucYAxisPropsControl
         ' through YAxisPropertyChanged.
         frm.Initialize("Value", _yAxisProperties)
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     Private Function IsValidOption(e As Enums.YAxisOptions) As Boolean
