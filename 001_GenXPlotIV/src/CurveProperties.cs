@@ -173,19 +173,32 @@ namespace GenXPlotIV
             get => _main; 
             set
             {
+                var old = _main;
                 if(SetField(ref _main, value))
+                {
+                    if(old != null) old.PropertyChanged -= Main_PropertyChanged;
                     if(_main != null)
-                        _main.PropertyChanged += (s, e) => OnPropertyChanged("Main");
+                        _main.PropertyChanged += Main_PropertyChanged;
+                }
             }
         }
+
+        private void Main_PropertyChanged(object s, PropertyChangedEventArgs e) => OnPropertyChanged("Main");
+        private void Color_PropertyChanged(object s, PropertyChangedEventArgs e) => OnPropertyChanged("Color");
+        private void Symbol_PropertyChanged(object s, PropertyChangedEventArgs e) => OnPropertyChanged("Symbol");
+        private void Size_PropertyChanged(object s, PropertyChangedEventArgs e) => OnPropertyChanged("Size");
 
         public PlotAttributeSetting Color { 
             get => _color; 
             set
             {
+                var old = _color;
                 if(SetField(ref _color, value))
+                {
+                    if(old != null) old.PropertyChanged -= Color_PropertyChanged;
                     if(_color != null)
-                        _color.PropertyChanged += (s, e) => OnPropertyChanged("Color");
+                        _color.PropertyChanged += Color_PropertyChanged;
+                }
             }
         }
 
@@ -193,9 +206,13 @@ namespace GenXPlotIV
             get => _symbol;
             set
             {
+                var old = _symbol;
                 if(SetField(ref _symbol, value))
+                {
+                    if(old != null) old.PropertyChanged -= Symbol_PropertyChanged;
                     if(_symbol != null)
-                        _symbol.PropertyChanged += (s, e) => OnPropertyChanged("Symbol");
+                        _symbol.PropertyChanged += Symbol_PropertyChanged;
+                }
             }
         }
 
@@ -203,8 +220,13 @@ namespace GenXPlotIV
             get => _size; 
             set
             {
+                var old = _size;
                 if(SetField(ref _size, value))
-                    if(_size != null) _size.PropertyChanged += (s, e) => OnPropertyChanged("Size");
+                {
+                    if(old != null) old.PropertyChanged -= Size_PropertyChanged;
+                    if(_size != null)
+                        _size.PropertyChanged += Size_PropertyChanged;
+                }
             }
         }
 
