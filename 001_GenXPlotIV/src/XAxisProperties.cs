@@ -15,6 +15,7 @@ namespace GenXPlotIV
         public XAxisProperties(XAxisProperties oObject) : base(oObject)
         {
             LabelRotation     = oObject.LabelRotation;
+            Alignment         = oObject.Alignment;
         }
 
         public int? LabelRotation
