@@ -252,12 +252,12 @@ namespace SOLVEREX.Libraries.GenAnalysis.BoxAnalysis {
 
             // Higest Ranked Box
             sb.Append(Formatting.SectionHeader(iIndent, "Higest Ranked Box"));
-            sb.AppendLine(this.HighestRankedBox.Export(iIndent + 1, bVerbose));
+            sb.AppendLine(this.HighestRankedBox?.Export(iIndent + 1, bVerbose));
             sb.AppendLine();
 
             // Lowest Ranked Box
             sb.Append(Formatting.SectionHeader(iIndent, "Lowest Ranked Box"));
-            sb.AppendLine(this.LowestRankedBox.Export(iIndent + 1, bVerbose));
+            sb.AppendLine(this.LowestRankedBox?.Export(iIndent + 1, bVerbose));
 
             // Return the output
             sb.Append(Formatting.ObjectFooter(iIndent));
