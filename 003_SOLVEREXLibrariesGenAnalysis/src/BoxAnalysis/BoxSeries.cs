@@ -83,7 +83,7 @@ namespace SOLVEREX.Libraries.GenAnalysis.BoxAnalysis {
                 string sPop = "";
                 // Joins the values with " , " at two decimals; for example, 1.234 and 5 give "1.23
                 // , 5.00".
-                foreach (double d in this.Data) {
+                foreach (double d in this.Data ?? new double[0]) {
                     if (sPop != "")
                         sPop += " , ";
                     sPop += d.ToString("0.00");
