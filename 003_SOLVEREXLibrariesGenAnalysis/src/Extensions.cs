@@ -34,12 +34,12 @@ namespace SOLVEREX.Libraries.GenAnalysis{
             // The scale is the integer digit count minus two, which keeps two leading digits. For
             // 1234 the count is 4, so pow is 100 and Ceiling gives 13*100 = 1300, while
             // CleverFloor gives 1200.
-            pow = Math.Pow(10, Convert.ToInt64(val).ToString().Length - 2);
+            pow = Math.Pow(10, Convert.ToInt64(val).ToString().TrimStart('-').Length - 2);
             return Math.Ceiling(val / pow) * pow;
         }
         public static double CleverFloor(this double val){
             double pow;
-            pow = Math.Pow(10, Convert.ToInt64(val).ToString().Length - 2);
+            pow = Math.Pow(10, Convert.ToInt64(val).ToString().TrimStart('-').Length - 2);
             return Math.Floor(val / pow) * pow;
         }
 
