@@ -166,7 +166,7 @@ namespace SOLVEREX.Libraries.GenAnalysis {
         /// every pass through the body, even when fAction is null.
         /// </summary>
         public void Recurse(Node<TGraph> oNode, System.Action<Node<TGraph>> fAction, ref int iNodesVisited){
-            if ((!oNode.HasPrevious) || (oNode.Previous.TrueForAll(n => n.Visited))){
+            if ((!oNode.Visited) && ((!oNode.HasPrevious) || (oNode.Previous.TrueForAll(n => n.Visited)))){
                 fAction?.Invoke(oNode);
                 iNodesVisited++;
                 oNode.Visited = true;
