@@ -556,6 +556,7 @@ namespace SOLVEREX.Libraries.GenAnalysis.MonteCarloSimulation
                     //Mark 'Critical Path' sample set here
                     lstEndNodes[ind].Critical = true;
                 }
+                else oFinalSampleSet = lstEndNodes[0].Value;
             }
             else
             {
@@ -634,8 +635,8 @@ namespace SOLVEREX.Libraries.GenAnalysis.MonteCarloSimulation
         public PValue GetPValue(string sSampleSetKey, int iPercentage, Enums.PValueType eType)
         {
             PValues oPValues = GetPValues(sSampleSetKey, eType);
-            PValue oPValue;
-            oPValues.TryGetValue(iPercentage, out oPValue);
+            PValue oPValue = null;
+            if (oPValues != null) oPValues.TryGetValue(iPercentage, out oPValue);
             return oPValue;
         }
 
@@ -768,7 +769,7 @@ namespace SOLVEREX.Libraries.GenAnalysis.MonteCarloSimulation
         public object Tag { get; set; }
 
         public TimeSpan SimulationTime { get; private set; }
-        public TimeSpan GenerationTime { get { return SimulationTime; } }
+        public TimeSpan GenerationTime { get { return m_tsGenerationTime; } }
         public TimeSpan FinalizationTime { get; private set; }
 
         /// <summary>
