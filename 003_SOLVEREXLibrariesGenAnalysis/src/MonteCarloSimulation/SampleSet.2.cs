@@ -127,14 +127,15 @@ namespace SOLVEREX.Libraries.GenAnalysis.MonteCarloSimulation
             InitializeArrays(iSampleSize);
             double[] adSample;
 
-            // Both calls share adSample, which ProcessSampleArray rewrites in place, so the total
-            // pass starts from the first pass's output. With the default PopulationAdjustment of
-            // zero, every array ends up all zero.
+            // Each call gets its own zero array, since ProcessSampleArray rewrites it in place, so
+            // the total pass does not start from the first pass's output. With the default
+            // PopulationAdjustment of zero, every array ends up all zero.
             if (SkipSimulation)
             {
                 // Setup an empty array.  populations will be set to zero but not affected by normal.
                 adSample = new double[iSampleSize - 1 + 1];
                 ProcessSampleArray(m_oNormalSample, adSample, eTotalsMethod, AccumulateNormalArray);
+                adSample = new double[iSampleSize - 1 + 1];
                 ProcessSampleArray(m_oTotalSample, adSample, eTotalsMethod, AccumulateTotalArray);
             }
             else
@@ -190,7 +191,7 @@ namespace SOLVEREX.Libraries.GenAnalysis.MonteCarloSimulation
             {
                 // no outlyer treatment
 
-                if (oSample.IsRate) adSample[i] = (adSample[i] * oSample.RateToTimeFactor);
+                if (oSample != null && oSample.IsRate) adSample[i] = (adSample[i] * oSample.RateToTimeFactor);
 
                 if (m_dScalingFactor > 0.0) adSample[i] *= m_dScalingFactor;
 
@@ -218,11 +219,13 @@ namespace SOLVEREX.Libraries.GenAnalysis.MonteCarloSimulation
                 oSSClone.CustomValues.Add(kv.Key, kv.Value);
 
             Sample oNormalSample = NormalSample;
-            oSSClone.CreateNormalSample(oNormalSample.Key, oNormalSample.Mu, oNormalSample.Sigma, oNormalSample.Mean, oNormalSample.StdDev,
+            if (oNormalSample != null)
+                oSSClone.CreateNormalSample(oNormalSample.Key, oNormalSample.Mu, oNormalSample.Sigma, oNormalSample.Mean, oNormalSample.StdDev,
                 oNormalSample.IsRate, oNormalSample.RateToTimeFactor);
 
             Sample oTotalSample = TotalSample;
-            oSSClone.CreateTotalSample(oTotalSample.Key, oTotalSample.Mu, oTotalSample.Sigma, oTotalSample.Mean, oTotalSample.StdDev,
+            if (oTotalSample != null)
+                oSSClone.CreateTotalSample(oTotalSample.Key, oTotalSample.Mu, oTotalSample.Sigma, oTotalSample.Mean, oTotalSample.StdDev,
                 oTotalSample.IsRate, oTotalSample.RateToTimeFactor);
 
             foreach (KeyValuePair<string, Sample> kv in TroubleSamples())
