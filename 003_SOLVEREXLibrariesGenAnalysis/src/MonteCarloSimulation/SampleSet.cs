@@ -79,7 +79,7 @@ namespace SOLVEREX.Libraries.GenAnalysis.MonteCarloSimulation
         /// </summary>
         public void GeneratePopulations(int iSampleSize, bool bLogNormal, Enums.OutlyerMethod eOutlyerMethod, Enums.TotalsMethod eTotalsMethod)
         {
-            Random oNumGen = new Random();
+            Random oNumGen = new Random(Guid.NewGuid().GetHashCode());
             //Generate Normal population //if Normal = 0 Or we do not have mean or stdev then generate zeroes
             SOLVEREX.Libraries.GenAnalysis.Statistics.StatisticalBase oStats = SOLVEREX.Libraries.GenAnalysis.Statistics.StatisticalBase.StatisticsFactory(bLogNormal); 
             // AdjustStatsBy configures the statistics object from this set before any samples are
