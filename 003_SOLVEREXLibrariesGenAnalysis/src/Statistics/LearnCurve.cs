@@ -205,7 +205,7 @@ namespace SOLVEREX.Libraries.GenAnalysis.Statistics
 				if (xtemp[z] < min)
 				{
 					min = xtemp[z];
-					iMinimaIndex = z + 1;
+					iMinimaIndex = z;
 				}
 			}
 
@@ -253,7 +253,7 @@ namespace SOLVEREX.Libraries.GenAnalysis.Statistics
 					tError_temp[c] = CalculateTError(Y, capabilitylimit_temp[c], ref dSubDecayPotential, ref dSubDecayRate );
 
 					//Base on minimum unfit, return values used
-					if (dErrorMin == 0 || dErrorMin > tError_temp[c])
+					if (c == cfitrate.Count() - 1 || dErrorMin > tError_temp[c])
 					{
 						dErrorMin = tError_temp[c];
 						oResult.CapabilityLimit = capabilitylimit_temp[c];
