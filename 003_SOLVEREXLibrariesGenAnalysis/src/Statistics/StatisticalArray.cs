@@ -386,7 +386,7 @@ namespace SOLVEREX.Libraries.GenAnalysis.Statistics
 				if (!binSize.HasValue)
 				{
 					//sturgess
-					var sturgessBins = Math.Log(this.Count) + 1;
+					var sturgessBins = Math.Log(this.Count, 2) + 1;
 					var sturgessBinSize = (localMax - localMin) / sturgessBins;
 					result.BinSize = sturgessBinSize.Ceiling(decimalPlaces);
 				}
