@@ -62,6 +62,9 @@ namespace SOLVEREX.Libraries.GenAnalysis.TimeAnalysis
         {
             m_oNormalStats.Clear();
             m_oTotalStats.Clear();
+            foreach (TAMetricStatistics oOldStat in m_dicTroubleStats.Values)
+                oOldStat.Dispose();
+            m_dicTroubleStats.Clear();
             foreach (TACase oCase in m_lstCases)
             {
                 // Excluded cases feed no statistics, which matches the IncludedCases count used by
