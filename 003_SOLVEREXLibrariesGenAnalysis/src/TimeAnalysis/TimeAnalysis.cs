@@ -468,9 +468,10 @@ namespace SOLVEREX.Libraries.GenAnalysis.TimeAnalysis
             }
             sbBuffer.AppendLine();
 
-            sbBuffer.Append(Formatting.CollectionHeader(iIndent, "Output Reports", this.m_dicReports.Count));
-            foreach (TAReport oItem in m_dicReports.Values)
-                sbBuffer.Append(oItem.Export(iIndent + 1, bVerbose));
+            sbBuffer.Append(Formatting.CollectionHeader(iIndent, "Output Reports", this.m_dicReports?.Count ?? 0));
+            if (m_dicReports != null)
+                foreach (TAReport oItem in m_dicReports.Values)
+                    sbBuffer.Append(oItem.Export(iIndent + 1, bVerbose));
             sbBuffer.AppendLine();
 
             sbBuffer.Append(Formatting.ObjectFooter(iIndent));
