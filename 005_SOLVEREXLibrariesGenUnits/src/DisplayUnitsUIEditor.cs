@@ -15,7 +15,7 @@ namespace SOLVEREX.Libraries.GenUnits
 
         public override Object EditValue(ITypeDescriptorContext context, IServiceProvider provider, Object value)
         {
-            var oFrmDisplayUnits = new frmDisplayUnits();
+            using (var oFrmDisplayUnits = new frmDisplayUnits())
             // Without a context instance, a provider or an editor service the dialog is never
             // shown and the incoming value is returned unchanged; Cancel also returns it as is.
             if ((context != null && context.Instance != null) && (provider != null))
