@@ -60,22 +60,22 @@ namespace SOLVEREX.Libraries.GenUnits
 
         public string SIUnitFormat
         {
-            get { return GetUnitFormat(_conversion.SIUnit); }
+            get { return GetUnitFormat(_conversion == null ? null : _conversion.SIUnit); }
         }
 
         public string FieldUnitFormat
         {
-            get { return GetUnitFormat(_conversion.FieldUnit); }
+            get { return GetUnitFormat(_conversion == null ? null : _conversion.FieldUnit); }
         }
 
         public string SIUnitCaption
         {
-            get { return GetUnitCaption(_conversion.SIUnit); }
+            get { return GetUnitCaption(_conversion == null ? null : _conversion.SIUnit); }
         }
 
         public string FieldUnitCaption
         {
-            get { return GetUnitCaption(_conversion.FieldUnit); }
+            get { return GetUnitCaption(_conversion == null ? null : _conversion.FieldUnit); }
         }
 
         private string GetUnitFormat(Unit unit)
