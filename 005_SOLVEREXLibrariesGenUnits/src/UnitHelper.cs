@@ -46,22 +46,24 @@ namespace SOLVEREX.Libraries.GenUnits
         public static void InitializeUnits(string sUserId,
             cGlobals.LanguageCallback_Delegate fLanguageCallback = null)
         {
-            var stream = new StreamReader(Assembly.GetExecutingAssembly().GetManifestResourceStream(@"SOLVEREX.Libraries.GenUnits.Units.xml"));
-            var reader = new XmlTextReader(stream);
-            // Assigned before the data is read, so passing null clears any callback set by an
-            // earlier call.
-            cGlobals.g_fLanguageCallback = fLanguageCallback;
-            dsUnits dsU = new dsUnits();
-            dsU.Clear();
-            dsU.ReadXml(reader);
+            using (var stream = new StreamReader(Assembly.GetExecutingAssembly().GetManifestResourceStream(@"SOLVEREX.Libraries.GenUnits.Units.xml")))
+            using (var reader = new XmlTextReader(stream))
+            {
+                // Assigned before the data is read, so passing null clears any callback set by an
+                // earlier call.
+                cGlobals.g_fLanguageCallback = fLanguageCallback;
+                dsUnits dsU = new dsUnits();
+                dsU.Clear();
+                dsU.ReadXml(reader);
 
-            _units = dsU.DDUnitCodes.Select(dr => new Unit(dr)).OrderBy(x => x.Description).ToList();
-            _groups = dsU.DDGroups.Select(dr => new Group(dr)).OrderBy(x => x.DisplayName).Where(x => x.SIUnit != null && x.FieldUnit != null).ToList();
-            // Rows whose field unit cannot be resolved are dropped, here and in the two lists
-            // below.
-            _groupUnits = dsU.DDGroupUnits.Select(dr => new GroupUnit(dr)).Where(x => x.FieldUnit != null).ToList(); ;
-            _userUnits = dsU.UserUnits.Select(dr => new UserUnit(dr)).Where(x => x.FieldUnit != null).ToList();
-            _conversions = dsU.DDConversions.Select(dr => new Conversion(dr)).Where(x => x.SIUnit != null && x.FieldUnit != null).ToList();
+                _units = dsU.DDUnitCodes.Select(dr => new Unit(dr)).OrderBy(x => x.Description).ToList();
+                _groups = dsU.DDGroups.Select(dr => new Group(dr)).OrderBy(x => x.DisplayName).Where(x => x.SIUnit != null && x.FieldUnit != null).ToList();
+                // Rows whose field unit cannot be resolved are dropped, here and in the two lists
+                // below.
+                _groupUnits = dsU.DDGroupUnits.Select(dr => new GroupUnit(dr)).Where(x => x.FieldUnit != null).ToList(); ;
+                _userUnits = dsU.UserUnits.Select(dr => new UserUnit(dr)).Where(x => x.FieldUnit != null).ToList();
+                _conversions = dsU.DDConversions.Select(dr => new Conversion(dr)).Where(x => x.SIUnit != null && x.FieldUnit != null).ToList();
+            }
         }
 
         public static List<Group> GetGroups() { return _groups; }
