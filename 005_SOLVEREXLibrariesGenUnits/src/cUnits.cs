@@ -46,10 +46,10 @@ namespace SOLVEREX.Libraries.GenUnits
             get
             {
                 string sRet = LongCaption;
-                // With no callback set, the null-conditional call yields null. A null or empty
+                // With no callback set, the long caption is kept. A null or empty
                 // result falls back to Caption, so a unit with no translation and no long caption
                 // still shows its short caption.
-                sRet = cGlobals.g_fLanguageCallback?.Invoke(ResourceId, LongCaption);
+                if (cGlobals.g_fLanguageCallback != null) sRet = cGlobals.g_fLanguageCallback(ResourceId, LongCaption);
                 if (string.IsNullOrEmpty(sRet)) sRet = Caption;
                 return sRet;
             }
