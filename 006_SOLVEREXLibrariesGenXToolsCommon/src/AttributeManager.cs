@@ -184,7 +184,7 @@ namespace SOLVEREX.Libraries.GenXToolsCommon
                 {
                     var enumerator = oAttrs.GetEnumerator();
 
-                    if (enumerator.MoveNext())
+                    while (enumerator.MoveNext())
                     {
                         oAttr = enumerator.Current.Value;
                         oAttr.DataSourceName = sNewName;
