@@ -131,7 +131,7 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.CustomProperties
 		public PropertyDescriptorCollection GetProperties(Attribute[] attributes)
 		{
 
-			PropertyDescriptor[] arrPDs = new PropertyDescriptor[this.Count + 1];
+			PropertyDescriptor[] arrPDs = new PropertyDescriptor[this.Count];
 			int iCount = 0;
 
 			IDictionaryEnumerator oEnum = this.GetEnumerator();
@@ -147,7 +147,7 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.CustomProperties
 
 		public PropertyDescriptorCollection GetProperties()
 		{
-			return TypeDescriptor.GetProperties(this, true);
+			return this.GetProperties(new Attribute[0]);
 		}
 
 		public object GetPropertyOwner(PropertyDescriptor pd)
@@ -177,9 +177,10 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.CustomProperties
 			string strReturn = "";
 			oForm.Properties = this;
 			eResult = oForm.ShowDialog();
+			oForm.Dispose();
 
 
-			return DialogResult.None;
+			return eResult;
 		}
 
         public void EditCollection(PropertiesChanged_Deletegate oHandler)
