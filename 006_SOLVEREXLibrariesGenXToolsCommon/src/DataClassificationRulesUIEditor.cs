@@ -23,7 +23,7 @@ namespace SOLVEREX.Libraries.GenXToolsCommon
         /// </summary>
         public override object EditValue(ITypeDescriptorContext context, IServiceProvider provider, object value)
         {
-            frmDataClassificationRules form = new frmDataClassificationRules();
+            using frmDataClassificationRules form = new frmDataClassificationRules();
 
             if (context != null && context.Instance is not null && provider is not null)
             {
