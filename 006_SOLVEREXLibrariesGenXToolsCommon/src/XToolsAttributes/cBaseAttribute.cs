@@ -136,7 +136,7 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsAttributes
         /// <summary>
         /// Converts a value to the type named by DisplayDataType. A value that IsAnyNull reports
         /// comes back unchanged, as does any value when DisplayDataType is outside the five handled
-        /// cases. The fallbacks handed to SafeCType differ per type: false, DateTime.Now, 0.0, 1
+        /// cases. The fallbacks handed to SafeCType differ per type: false, DateTime.Now, 0.0, 0
         /// for Integer, and an empty string.
         /// </summary>
         public object GetTypedValue(object oValue)
@@ -160,7 +160,7 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsAttributes
                         break;
 
                     case AttributeDataTypeEnum.Integer:
-                        oResult = oValue.SafeCType<int>(1);
+                        oResult = oValue.SafeCType<int>(0);
                         break;
 
                     case AttributeDataTypeEnum.String:
