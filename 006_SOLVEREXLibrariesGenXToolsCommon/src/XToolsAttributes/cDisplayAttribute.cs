@@ -593,13 +593,13 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsAttributes
         {
             string sMessage;
 
-            // Only a set unit type prints the "internal => display" caption pair; the unit ids are
-            // looked up without checking them.
+            // Only a set unit type prints the "internal => display" caption pair; a unit id that
+            // UnitHelper cannot find gives an empty caption.
             if (!(m_iUnitTypeId == -1))
             {
-                sMessage = UnitHelper.GetUnit(InternalUnitId).Caption;
+                sMessage = UnitHelper.GetUnit(InternalUnitId)?.Caption;
                 sMessage += " => ";
-                sMessage += UnitHelper.GetUnit(DisplayUnitId).Caption;
+                sMessage += UnitHelper.GetUnit(DisplayUnitId)?.Caption;
             }
             else
             {
