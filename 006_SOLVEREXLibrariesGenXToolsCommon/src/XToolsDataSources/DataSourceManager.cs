@@ -64,6 +64,7 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources
         {
             _attrMan = new AttributeManager();
             _attrMan.RebuildAttributes += OnRebuildAttributes;
+            _ctx?.Dispose();
             _ctx = ORM.DataContext.CreateFromConnection(Connection);
 
             _dataSources = new Dictionary<string, SingleDataSourceManager>();
@@ -181,6 +182,8 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources
             InitializeHelpers();
 
             ResetDataSetManager(true);
+
+            GenerateAutoReloadTimers();
         }
 
         // Just like calling FinalizeDataSources(_filename, bSkipReload, bSkipNoData);
@@ -324,6 +327,7 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources
             System.Data.SQLite.SQLiteCommand cmRecordExists = null;
 
             List<string> idents = null;
+            int[] identIdx = null;
             long lCnt = 0;
 
             try
@@ -343,6 +347,7 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources
                     {
                         // get the list of identity columns for this table
                         idents = _attrMan.Attributes(sNewTableName).Where(a => a.Value.Identity).Select(a => a.Value.ColumnName).ToList();
+                        identIdx = idents.Select(n => headers.FindIndex(h => string.Equals(cDbUtils.CleanColumnName(h.ColumnName), cDbUtils.CleanColumnName(n), StringComparison.OrdinalIgnoreCase))).ToArray();
                         if (idents.Count > 0)
                         {
                             cmRecordExists = _dbHelper.GetExistsCommand(sNewTableName, idents);
@@ -366,7 +371,7 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources
 
                                 int nulls = values.Where(v => v is DBNull).Count();
 
-                                if (nulls != headers.Count && !RecordExists(cmRecordExists, idents, values))
+                                if (nulls != headers.Count && !RecordExists(cmRecordExists, idents, cmRecordExists == null ? values : identIdx.Select(k => k < 0 ? DBNull.Value : values[k]).ToArray()))
                                 {
 
                                     foreach (System.Data.SQLite.SQLiteParameter p in cm.Parameters)
@@ -412,6 +417,10 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources
 
                 result.Errors.AppendLine(ex.Message);
 
+            }
+            finally
+            {
+                cmRecordExists?.Dispose();
             }
 
             return result;
@@ -591,9 +600,10 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources
 
                     oStr.WriteLine();
 
+                    using (var cn = new System.Data.SQLite.SQLiteConnection(Connection))
                     using (var cm = new System.Data.SQLite.SQLiteCommand())
                     {
-                        cm.Connection = new System.Data.SQLite.SQLiteConnection(Connection);
+                        cm.Connection = cn;
                         cm.CommandText = "SELECT * FROM [" + sTableName + "]";
 
                         cm.Connection.Open();
@@ -1285,8 +1295,9 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources
                         sqlFilter = CombineFilter(sqlFilter, extraQuery);
                 }
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                throw new DataSourceManagerException(ex.Message);
             }
 
             return sqlFilter;
@@ -1586,11 +1597,13 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources
                 // SQLITE does not really support the TEXT type for a Primary Key, so we need to change it
                 if (ContainsDataTable("__GLOBALTEMPLATES"))
                 {
+                    bool bRenamed = false;
                     try
                     {
                         // Rename __GLOBALTEMPLATES table to __REPLACE
                         string sql = "ALTER TABLE __GLOBALTEMPLATES RENAME TO ___REPLACE";
                         _dbHelper.RunSQL(sql);
+                        bRenamed = true;
 
                         // Create new  __GLOBALTEMPLATES schema
                         sql = "CREATE TABLE [__GLOBALTEMPLATES] ( ";
@@ -1661,6 +1674,12 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources
                     catch (Exception ex)
                     {
                         Logging.LogError(ex.ToString());
+                        // restore the original table, whole
+                        if (bRenamed)
+                        {
+                            _dbHelper.DropDataTable("__GLOBALTEMPLATES");
+                            _dbHelper.RenameTable("___REPLACE", "__GLOBALTEMPLATES");
+                        }
                     }
                 }
             }
@@ -1771,7 +1790,10 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources
             {
                 // rename orig table
                 if (lstExistSchema.Any())
+                {
+                    _dbHelper.DropDataTable(sNewTableName);
                     _dbHelper.RenameTable(tempTableName, sNewTableName);
+                }
                 throw new DataSourceManagerException(e.Message);
             }
 
@@ -1845,7 +1867,10 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources
             {
                 // rename orig table
                 if (existCols != null)
+                {
+                    _dbHelper.DropDataTable(sNewTableName);
                     _dbHelper.RenameTable(tempTableName, sNewTableName);
+                }
                 throw new DataSourceManagerException(e.Message);
             }
 
@@ -2083,7 +2108,7 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources
             finally
             {
                 // Fire AllConnector refresh complete event with list of who works and didn't
-                bool bSuccess = result != null && result.Success;
+                bool bSuccess = result != null && dicErrors.Values.All(string.IsNullOrEmpty);
                 AllConnectorsRefreshCompleteEventArgs oArgs = new AllConnectorsRefreshCompleteEventArgs(bSuccess, dicErrors);
                 oArgs.Success = bSuccess;
                 oArgs.Errors = dicErrors;
