@@ -108,15 +108,15 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources
         public TimeSpan get_AutoReloadInterval(string tableName)
         {
             // A missing row means 3000 seconds, which is 50 minutes. long.Parse accepts only whole
-            // numbers, so set_AutoReloadInterval must be given whole seconds for the value to read
-            // back; 90 seconds is stored as "90" and returns 90 seconds.
+            // numbers, so set_AutoReloadInterval stores whole seconds and drops any fraction;
+            // 90 seconds is stored as "90" and returns 90 seconds.
             var value = long.Parse(GetDataSourceProperty(tableName, "AUTO_RELOAD_SECS", 3000.ToString()), System.Globalization.CultureInfo.CreateSpecificCulture("en-GB"));
             return TimeSpan.FromSeconds(value);
         }
 
         public void set_AutoReloadInterval(string tableName, TimeSpan value)
         {
-            SetDataSourceProperty(tableName, "AUTO_RELOAD_SECS", value.TotalSeconds.ToString(CultureInfo.CreateSpecificCulture("en-GB")));
+            SetDataSourceProperty(tableName, "AUTO_RELOAD_SECS", ((long)value.TotalSeconds).ToString(CultureInfo.CreateSpecificCulture("en-GB")));
         }
 
         public TimeSpan get_DataValidityPeriod(string tableName)
@@ -129,7 +129,7 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources
 
         public void set_DataValidityPeriod(string tableName, TimeSpan value)
         {
-            SetDataSourceProperty(tableName, "DATA_VALID_MINUTES", value.TotalMinutes.ToString(CultureInfo.CreateSpecificCulture("en-GB")));
+            SetDataSourceProperty(tableName, "DATA_VALID_MINUTES", ((long)value.TotalMinutes).ToString(CultureInfo.CreateSpecificCulture("en-GB")));
         }
 
         public string get_OriginalFilename(string tableName)
