@@ -113,7 +113,7 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources
 
         public int GetHashCode((string, Type) obj)
         {
-            return obj.Item1.GetHashCode();
+            return StringComparer.OrdinalIgnoreCase.GetHashCode(obj.Item1);
         }
     }
 
