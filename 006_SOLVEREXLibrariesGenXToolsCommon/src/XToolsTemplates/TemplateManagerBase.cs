@@ -446,7 +446,7 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsTemplates
                 {
                     if ((oImage.Width > ((System.Drawing.Size)(szMax)).Width) || (oImage.Height > ((System.Drawing.Size)(szMax)).Height))
                     {
-                        oImage = oImage.GetThumbnailImage(((System.Drawing.Size)(szMax)).Height, ((System.Drawing.Size)(szMax)).Width, null, new IntPtr());
+                        oImage = oImage.GetThumbnailImage(((System.Drawing.Size)(szMax)).Width, ((System.Drawing.Size)(szMax)).Height, null, new IntPtr());
                     }
                 }
 
@@ -516,6 +516,7 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsTemplates
                         // The binder lets only System.Drawing.Bitmap through, so data naming any
                         // other type fails and ends in the error box below.
                         oFormatter.Binder = new BitmapOnlyBinder();
+                        ms.Position = 0;
                         oRetVal = (System.Drawing.Bitmap)oFormatter.Deserialize(ms);
                     }
                 }
