@@ -367,15 +367,15 @@ namespace SOLVEREX.Libraries.GenXToolsCommon
                             }
                             else
                             {
-                                // Each value gives a NOT LIKE test and the tests are ORed, so a
-                                // row passes when it lacks at least one of the values.
+                                // Each value gives a NOT LIKE test and the tests are ANDed, so a
+                                // row passes when it lacks all of the values.
                                 foreach (string sData in aDirtyValues)
-                                    sRule = sRule + "({0} NOT LIKE '%" + EscapeSqlValue(sData) + "%') OR ";
+                                    sRule = sRule + "({0} NOT LIKE '%" + EscapeSqlValue(sData) + "%') AND ";
 
-                                if (sRule.EndsWith("OR "))
-                                    sRule = sRule.Substring(0, sRule.Length - 3);
+                                if (sRule.EndsWith("AND "))
+                                    sRule = sRule.Substring(0, sRule.Length - 4);
 
-                                // With the marker, IS NOT NULL is ANDed after the ORed tests.
+                                // With the marker, IS NOT NULL is ANDed after the ANDed tests.
                                 // Without it, OR IS NULL is added, because NOT LIKE is never true
                                 // for a null column.
                                 if (bOrNull)
