@@ -238,6 +238,8 @@ namespace SOLVEREX.Libraries.GenXToolsCommon
                     // empty catch discards such an exception.
                     _loading = false;
                 }
+                ValidateReplacementValue();
+                ValidateSearchValues();
             }
         }
 
@@ -279,10 +281,10 @@ namespace SOLVEREX.Libraries.GenXToolsCommon
             if (!_loading)
             {
                 // SetValuesList turns the text into the rule's Values, which ValidateSearchValues
-                // counts. The next line writes to the first selected item, so a rule must be
-                // selected in lvRules.
+                // counts. The label is updated only when a rule is selected in lvRules.
                 _rule.SetValuesList(txtRule.Text);
-                lvRules.SelectedItems[0].Text = _rule.ToString();
+                if (lvRules.SelectedItems.Count > 0)
+                    lvRules.SelectedItems[0].Text = _rule.ToString();
                 ValidateSearchValues();
             }
         }
@@ -339,8 +341,10 @@ namespace SOLVEREX.Libraries.GenXToolsCommon
             else
             {
                 lblReplaceStatus.Text = "";
+                OK_Button.Enabled = _dataClassifier.GetRules().TrueForAll(r => r.VariableType != cDataClassifier.cClassificationRule.eVariableType.vt_Number || double.TryParse(r.ReplacementData, out _));
             }
-            // With no rule, this returns true and leaves OK_Button's enabled state as it was.
+            // With no rule, this returns true and enables OK_Button when every numeric rule's
+            // replacement is a number.
             return isOk;
         }
 
@@ -496,8 +500,11 @@ namespace SOLVEREX.Libraries.GenXToolsCommon
                     }
                     // Updates the current rule's label and icon with the same +1 image offset used
                     // by AddRule.
-                    lvRules.SelectedItems[0].Text = _rule.ToString();
-                    lvRules.SelectedItems[0].ImageIndex = (int)_rule.RuleType + 1;
+                    if (lvRules.SelectedItems.Count > 0)
+                    {
+                        lvRules.SelectedItems[0].Text = _rule.ToString();
+                        lvRules.SelectedItems[0].ImageIndex = (int)_rule.RuleType + 1;
+                    }
                 }
         }
 
