@@ -127,9 +127,9 @@ namespace SOLVEREX.Libraries.GenXToolsCommon {
             bbiProperties.Enabled = false;
             bbiRestore.Enabled = false;
 
-            bbiDelete.Enabled = nd != null;
+            bbiDelete.Enabled = nd != null && !_readOnly;
             
-            bbiExport.Enabled = nd != null;
+            bbiExport.Enabled = nd?.Tag is XToolsTemplates.cTemplate;
             bbiImport.Enabled = !_readOnly;
             bbiRefresh.Enabled = true;
 
@@ -258,7 +258,7 @@ namespace SOLVEREX.Libraries.GenXToolsCommon {
 
 
         private void bbiProperties_ItemClick(object sender, DevExpress.XtraBars.ItemClickEventArgs e) {
-            var fm = new frmNewFav();
+            using (var fm = new frmNewFav()) {
 
             ArrayList favGroups = new ArrayList();
             string id;
@@ -282,6 +282,7 @@ namespace SOLVEREX.Libraries.GenXToolsCommon {
                 fav.ShortDescription = fm.ShortDescription;
                 fav.LongDescription = fm.LongDescription;
                 _templateMan.UpdateTemplate(id, fav);
+            }
             }
         }
 
@@ -328,9 +329,9 @@ namespace SOLVEREX.Libraries.GenXToolsCommon {
             if (_templateMan == null) throw new Exception("Programmer Error : The TemplateManager is not set");
 
             try {
-                fav = (XToolsTemplates.cTemplate)tlvTemplates.FocusedNode.Tag;
+                fav = tlvTemplates.FocusedNode.Tag as XToolsTemplates.cTemplate;
 
-                if (!string.IsNullOrEmpty(fav.PluginId)) {
+                if (fav != null && !string.IsNullOrEmpty(fav.PluginId)) {
                     sdlg.Filter = "KDAS Template (*.xpp)|*.xpp|All files (*.*)|*.* ";
                     sdlg.DefaultExt = "xpp";
                     sdlg.Title = "Choose a filename for the Exported Template";
