@@ -183,7 +183,7 @@ namespace SOLVEREX.Libraries.GenXConnectors
                 {
                     if (uri.IsFile)
                     {
-                        StringBuilder sb = new StringBuilder(ret);
+                        StringBuilder sb = new StringBuilder(260);
                         string root = ConfigurationFileLocation;
                         PathRelativePathTo(sb, root, FILE_ATTRIBUTE_DIRECTORY, ret, FILE_ATTRIBUTE_DIRECTORY);
                         // Falls back to the original path so that an empty buffer never becomes
