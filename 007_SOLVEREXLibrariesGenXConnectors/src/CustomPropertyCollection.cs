@@ -129,7 +129,7 @@ namespace SOLVEREX.Libraries.GenXConnectors
         //This is what exposes Properties on the collection
         public PropertyDescriptorCollection GetProperties(Attribute[] attributes)
         {
-            PropertyDescriptor[] arrayProperties = new PropertyDescriptor[this.Count + 1];
+            PropertyDescriptor[] arrayProperties = new PropertyDescriptor[this.Count];
             var propEnumerator = this.GetEnumerator();
             int propertyIndex = 0;
             while (propEnumerator.MoveNext())
