@@ -38,7 +38,8 @@ namespace SOLVEREX.Libraries.GenXConnectors.Database
                 {
                     cboTablesView.Items.Add(or.Item2 ?? "");
                 }
-                cboOwner.SelectedIndex = 0;
+                if (cboOwner.Items.Count > 0)
+                    cboOwner.SelectedIndex = 0;
                 cboTablesView.SelectedItem = connector.SelectedObjectName;
 
                 grpDB.Enabled = true;
@@ -111,6 +112,7 @@ namespace SOLVEREX.Libraries.GenXConnectors.Database
         {
             txtSQL.Text = connector.CustomSQL;
             optTables.Checked = (connector.ImportType == BaseDatabaseConnector.ImportTypeEnum.TablesOrViews);
+            optSQL.Checked = !optTables.Checked;
         }
 
         public bool UseTablesOrViews => optTables.Checked;
