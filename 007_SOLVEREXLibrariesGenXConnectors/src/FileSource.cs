@@ -128,12 +128,14 @@ namespace SOLVEREX.Libraries.GenXConnectors
 
                     try
                     {
-                        using (var sftp = new SftpClient(uriResult.Host, username, password))
+                        using (var sftp = uriResult.Port > 0
+                            ? new SftpClient(uriResult.Host, uriResult.Port, username, password)
+                            : new SftpClient(uriResult.Host, username, password))
                         {
                             sftp.Connect();
-                            using (Stream fileStream = File.OpenWrite(_tempFile))
+                            using (Stream fileStream = File.Create(_tempFile))
                             {
-                                sftp.DownloadFile(uriResult.AbsolutePath, fileStream);
+                                sftp.DownloadFile(Uri.UnescapeDataString(uriResult.AbsolutePath), fileStream);
                             }
                             sftp.Disconnect();
                         }
@@ -179,9 +181,9 @@ namespace SOLVEREX.Libraries.GenXConnectors
             {
                 if (disposing)
                 {
-                    // Only a file this instance downloaded is deleted; a local source path
+                    // Only the temporary file this instance created is deleted; a local source path
                     // returned by GetLocalFile is left in place.
-                    if (_isTempFile && !string.IsNullOrEmpty(_tempFile) && File.Exists(_tempFile))
+                    if (!string.IsNullOrEmpty(_tempFile) && File.Exists(_tempFile))
                     {
                         File.Delete(_tempFile);
                     }
