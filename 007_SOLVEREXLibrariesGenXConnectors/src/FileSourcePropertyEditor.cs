@@ -21,7 +21,7 @@ namespace SOLVEREX.Libraries.GenXConnectors
 
             // Without a context instance it falls back to the plain FileNameEditor.
             if (context == default || provider == default || context.Instance == default)
-                return base.EditValue(provider, value);
+                return base.EditValue(context, provider, value);
 
             using (var frm = new FileSourceEditor(value as FileSource, _fileTypeDescription, _fileTypeExtention))
             {
