@@ -50,6 +50,7 @@ namespace SOLVEREX.Libraries.GenXConnectors.UI
             var oFrm = new frmConnectorProperties(dataSourceName, connector, await connector.GetPropertiesControlAsync()); 
             oFrm.ShowNameControls = bShowNameControls;
             oFrm.AllowNameChange = bAllowNameChange;
+            oFrm.DataSourceNameChanged(dataSourceName);
             oFrm.Connector = connector;
             return oFrm;
         }
@@ -143,12 +144,15 @@ namespace SOLVEREX.Libraries.GenXConnectors.UI
 
         private async Task GeneratePreviewGridAsync()
         {
+            if (_loading)
+                return;
             try
             {
                 Cursor.Current = Cursors.WaitCursor;
 
                 if (!_loading)
                 {
+                    _loading = true;
                     // A preview is built only for a valid configuration. Otherwise the grid keeps
                     // whatever it showed before.
                     if (await _connectorUI.ConfigurationSuccessAsync())
