@@ -79,10 +79,10 @@ namespace SOLVEREX.Libraries.GenXConnectors
                     }
                 }
 
-                yield return oneRow;
                 // A null rowLimit makes the comparison false, so every row is yielded.
-                if (y > rowLimit)
+                if (y >= rowLimit)
                     break;
+                yield return oneRow;
             }
         }
 
