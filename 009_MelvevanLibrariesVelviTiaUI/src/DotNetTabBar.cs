@@ -42,7 +42,7 @@ namespace Melvevan.Libraries.VelviTia.UI
         [DefaultValue(typeof(bool), "True")]
         public bool DrawChevron { get; set; } = true;
 
-        [DefaultValue(typeof(int), "15")]
+        [DefaultValue(typeof(int), "16")]
         public int ChevronHeight { get; set; } = 16;
 
         [DefaultValue(typeof(int), "5")]
@@ -174,7 +174,10 @@ namespace Melvevan.Libraries.VelviTia.UI
                             // to 140 and points left into the tab, with its base just past the
                             // content border.
                             var chevron = new Point[] { new Point((ItemSize.Height - ChevronWidth), chevronCenter), new Point(ItemSize.Height + 4, chevronTop), new Point(ItemSize.Height + 4, chevronBottom) };
-                            G.FillPolygon(new SolidBrush(ChevronBackColor), chevron);
+                            using (SolidBrush chevronBrush = new SolidBrush(ChevronBackColor))
+                            {
+                                G.FillPolygon(chevronBrush, chevron);
+                            }
                             G.DrawPolygon(p, chevron);
                         }
 
@@ -250,17 +253,20 @@ namespace Melvevan.Libraries.VelviTia.UI
         {
             // The text is centred vertically and aligned to the near (left) edge of the given
             // rectangle.
-            G.DrawString(
-                TabPages[iTabIndex].Text,
-                fntTabFont,
-                tabTextBrush,
-                rt,
-                new StringFormat()
+            using (StringFormat textFormat = new StringFormat()
                 {
                     LineAlignment = StringAlignment.Center,
                     Alignment = StringAlignment.Near
-                }
-            );
+                })
+            {
+                G.DrawString(
+                    TabPages[iTabIndex].Text,
+                    fntTabFont,
+                    tabTextBrush,
+                    rt,
+                    textFormat
+                );
+            }
         }
 
         public void Supress(TabPage page)
