@@ -108,7 +108,7 @@ namespace GenXPlotUI
         /// </summary>
         private void _logs_ListChanged(object sender, ListChangedEventArgs e)
         {
-            if (e.ListChangedType == ListChangedType.ItemAdded)
+            if (e.ListChangedType == ListChangedType.ItemAdded || e.ListChangedType == ListChangedType.Reset)
             {
                 this.btnErrors.Text = $"Errors [{this._logs.Where(x => x.Level == LogLevel.Error || x.Level == LogLevel.Critical).Count()}]";
                 this.btnWarnings.Text = $"Warnings [{this._logs.Where(x => x.Level == LogLevel.Warning).Count()}]";
