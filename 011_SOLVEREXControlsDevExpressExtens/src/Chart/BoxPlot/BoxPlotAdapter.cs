@@ -131,12 +131,11 @@ namespace SOLVEREX.Controls.DevExpressExtensions.Chart.BoxPlot
                 _chrt.Series.Remove(s);
 
             // phase 3: create new series
-            WhiskerTopSeries = CreateSeries(seriesNamePrefix + "whiskertopseries" + _id, null, this._whiskerColor, pane);
-            // The normal caps keep the view's default bar width, while their ghosts use the box
-            // width. Setting BoxWidth later makes both sets equal.
+            // The caps, boxes and median lines of both sets take the box width, as BoxWidth sets them.
+            WhiskerTopSeries = CreateSeries(seriesNamePrefix + "whiskertopseries" + _id, this._boxWidth, this._whiskerColor, pane);
             _ghostWhiskerTopSeries = CreateSeries(seriesNamePrefix + "whiskertopseries-ghost" + _id, this._boxWidth, this._baselineColor, pane);
 
-            WhiskerBottomSeries = CreateSeries(seriesNamePrefix + "whiskerbottomseries" + _id, null, this._whiskerColor, pane);
+            WhiskerBottomSeries = CreateSeries(seriesNamePrefix + "whiskerbottomseries" + _id, this._boxWidth, this._whiskerColor, pane);
             _ghostWhiskerBottomSeries = CreateSeries(seriesNamePrefix + "whiskerbottomseries-ghost" + _id, this._boxWidth, this._baselineColor, pane);
 
             WhiskerSeries = CreateSeries(seriesNamePrefix + "whiskerseries" + _id, this._whiskerWidth, this._whiskerColor, pane);
@@ -144,13 +143,13 @@ namespace SOLVEREX.Controls.DevExpressExtensions.Chart.BoxPlot
 
             // Neither box series gets a view color here. Normal boxes take BoxColor per point when
             // it is given, and ghost boxes always take the baseline color per point.
-            BoxSeries = CreateSeries(seriesNamePrefix + "boxseries" + _id, null, null, pane);
+            BoxSeries = CreateSeries(seriesNamePrefix + "boxseries" + _id, this._boxWidth, null, pane);
             _ghostBoxSeries = CreateSeries(seriesNamePrefix + "boxseries-ghost" + _id, this._boxWidth, null, pane);
 
             // Mean markers are bars 0.07 wide. They are unaffected by BoxWidth.
             MeanSeries = CreateSeries(seriesNamePrefix + "meanseries" + _id, 0.07, this._whiskerColor, pane);
             _ghostMeanSeries = CreateSeries(seriesNamePrefix + "meanseries-ghost" + _id, 0.07, this._baselineColor, pane);
-            MidBoxSeries = CreateSeries(seriesNamePrefix + "midboxseries" + _id, null, this._whiskerColor, pane);
+            MidBoxSeries = CreateSeries(seriesNamePrefix + "midboxseries" + _id, this._boxWidth, this._whiskerColor, pane);
             _ghostMidBoxSeries = CreateSeries(seriesNamePrefix + "midboxseries-ghost" + _id, this._boxWidth, this._baselineColor, pane);
 
             ComparisonSeries = CreateCompareSeries(seriesNamePrefix + "compare" + _id, pane);
