@@ -190,7 +190,7 @@ namespace SOLVEREX.Controls.DevExpressExtensions.Chart
           case LOGO_ANNOT:
             break;
           default:
-            oChrt.Annotations.Remove(annot);
+            oChrt.AnnotationRepository.Remove(annot);
             break;
         }
       }
@@ -634,7 +634,10 @@ namespace SOLVEREX.Controls.DevExpressExtensions.Chart
           // SetDataObject keeps the bitmap on the clipboard after the program exits.
           chrtImg = oChrt.GetChartVectorImage(new Size());
           if (chrtImg != null)
+          {
             Clipboard.SetDataObject(chrtImg, true);
+            chrtImg.Dispose();
+          }
           break;
         case TLB_FILE:
           string suggestedName = null;
