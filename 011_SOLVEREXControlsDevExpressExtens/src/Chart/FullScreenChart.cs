@@ -44,7 +44,10 @@ namespace SOLVEREX.Controls.DevExpressExtensions.Chart
 
         private void bbiimageToClip_ItemClick(object sender, ItemClickEventArgs e)
         {
-            Clipboard.SetImage(_chart.GetChartVectorImage());
+            using (var image = _chart.GetChartVectorImage())
+            {
+                Clipboard.SetImage(image);
+            }
         }
 
         private void bbiAsVector_ItemClick(object sender, ItemClickEventArgs e)
