@@ -79,6 +79,10 @@ namespace SOLVEREX.Controls.DevExpressExtensions.TreeList
                         {
                             strFilePathName = dlg.FileName;
                         }
+                        else
+                        {
+                            strFilePathName = string.Empty;
+                        }
                     }
                 }
                 if (!string.IsNullOrEmpty(strFilePathName))
