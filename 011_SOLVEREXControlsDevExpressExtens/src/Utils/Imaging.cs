@@ -102,6 +102,7 @@ namespace SOLVEREX.Controls.DevExpressExtensions.Utils
                 // thumbnail has no transparency.
                 oGraph.FillRectangle(System.Drawing.Brushes.White, 0, 0, iNewWidth, iNewHeight);
                 oGraph.DrawImage(oBMP, 0, 0, iNewWidth, iNewHeight);
+                oGraph.Dispose();
 
                 // The caller's bitmap is disposed here but not when it was returned early, so the
                 // caller must check whether the result is the same object before touching the
@@ -157,6 +158,7 @@ namespace SOLVEREX.Controls.DevExpressExtensions.Utils
                 oGraph.FillRectangle(System.Drawing.Brushes.White, 0, 0, iNewWidth, iNewHeight);
                 // The source is not disposed; it stays owned by the caller.
                 oGraph.DrawImage(oBMP, 0, 0, iNewWidth, iNewHeight);
+                oGraph.Dispose();
 
             }
             catch
