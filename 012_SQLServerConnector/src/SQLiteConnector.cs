@@ -124,9 +124,9 @@ namespace SQLServerConnector
 
                 if (LegacyPre33) cnStr.Append("Legacy Format=True;");
                 // With LegacyPre33 set and Password "pw" the result is Data
-                // Source=<path>;Version=3;Read Only=True;Legacy Format=True;Password=pw; while an
+                // Source=<path>;Version=3;Read Only=True;Legacy Format=True;Password="pw"; while an
                 // empty password adds no Password key.
-                if (!string.IsNullOrEmpty(Password)) cnStr.Append("Password=" + Password + ";");
+                if (!string.IsNullOrEmpty(Password)) cnStr.Append("Password=\"" + Password.Replace("\\", "\\\\").Replace("\"", "\\\"") + "\";");
 
                 return cnStr.ToString();
             }
