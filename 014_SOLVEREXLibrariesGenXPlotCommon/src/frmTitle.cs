@@ -17,6 +17,11 @@ namespace SOLVEREX.Libraries.GenXPlotCommon
         /// </summary>
         private TitleSettings m_oSettings;
 
+        /// <summary>
+        /// The font this form created for the font list's drop-down, if any.
+        /// </summary>
+        private System.Drawing.Font m_oDropDownFont;
+
         private System.ComponentModel.IContainer components;
         internal Krypton.Toolkit.KryptonTextBox ktxtLabel;
         internal Krypton.Toolkit.ButtonSpecAny btnClearCustomAxisTitle;
@@ -97,7 +102,11 @@ namespace SOLVEREX.Libraries.GenXPlotCommon
         {
             // Only the drop-down list's font follows the chosen size; its family stays the default
             // control font.
-            feFontFamily.Properties.AppearanceDropDown.Font = new System.Drawing.Font(Control.DefaultFont.Name, Convert.ToInt32(nudFontSize.Value));
+            System.Drawing.Font oOldFont = m_oDropDownFont;
+            m_oDropDownFont = new System.Drawing.Font(Control.DefaultFont.Name, Convert.ToInt32(nudFontSize.Value));
+            feFontFamily.Properties.AppearanceDropDown.Font = m_oDropDownFont;
+            if (oOldFont != null)
+                oOldFont.Dispose();
         }
 
         [System.Diagnostics.DebuggerNonUserCode]
@@ -110,6 +119,11 @@ namespace SOLVEREX.Libraries.GenXPlotCommon
                 components.Dispose();
             }
             base.Dispose(disposing);
+            if (disposing && m_oDropDownFont != null)
+            {
+                m_oDropDownFont.Dispose();
+                m_oDropDownFont = null;
+            }
         }
 
         [System.Diagnostics.DebuggerStepThrough]
