@@ -293,7 +293,7 @@ namespace FronuisAPI
                 ColumnName = "P_Grid",
                 DataType = typeof(Double)
             };
-            col.ExtendedProperties.Add("_X_INTERNALUNIT", "Wh");
+            col.ExtendedProperties.Add("_X_INTERNALUNIT", "W");
             cols.Add(col);
             
             col = new ColumnDefinition()
@@ -303,7 +303,7 @@ namespace FronuisAPI
                 ColumnName = "P_Load",
                 DataType = typeof(Double)
             };
-            col.ExtendedProperties.Add("_X_INTERNALUNIT", "Wh");
+            col.ExtendedProperties.Add("_X_INTERNALUNIT", "W");
             cols.Add(col);
             
             col = new ColumnDefinition()
@@ -313,7 +313,7 @@ namespace FronuisAPI
                 ColumnName = "P_PV",
                 DataType = typeof(Double)
             };
-            col.ExtendedProperties.Add("_X_INTERNALUNIT", "Wh");
+            col.ExtendedProperties.Add("_X_INTERNALUNIT", "W");
             cols.Add(col);
             
             col = new ColumnDefinition()
@@ -323,7 +323,7 @@ namespace FronuisAPI
                 ColumnName = "PowerBalance",
                 DataType = typeof(Double)
             };
-            col.ExtendedProperties.Add("_X_INTERNALUNIT", "Wh");
+            col.ExtendedProperties.Add("_X_INTERNALUNIT", "W");
             cols.Add(col);
             
             col = new ColumnDefinition()
