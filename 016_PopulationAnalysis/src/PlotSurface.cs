@@ -92,6 +92,7 @@ namespace PopulationAnalysis
             var menu = new ContextMenuStrip();
             menu.Items.Add(new ToolStripMenuItem("Copy to Clipbaord", null, CopyToClipboard));
             menu.Items.Add(new ToolStripMenuItem("Undo Zoom / Pan", null, FitAllInternal));
+            menu.Closed += (s, args) => BeginInvoke(new Action(menu.Dispose));
             menu.Show(Cursor.Position);
         }
 
@@ -104,7 +105,8 @@ namespace PopulationAnalysis
         private void CopyToClipboard(object sender, EventArgs e)
         {
             // Passing true keeps the image on the clipboard after the application exits.
-            Clipboard.SetDataObject(formsPlot.Plot.Render(false), true);
+            using (var bmp = formsPlot.Plot.Render(false))
+                Clipboard.SetDataObject(bmp, true);
         }
 
         #endregion Handlers ----------------------------------------------------
