@@ -59,6 +59,7 @@ namespace SOLVEREX.Libraries.PlotAnythingCommon.PluginBase
         /// </summary>
         protected string _chartTitle;
         private System.ComponentModel.IContainer components;
+        private bool m_bTemplateFailed;
 
         public delegate void RequestRefreshEventHandler(frmPlotAnythingBase sender);
         public event RequestRefreshEventHandler RequestRefresh;
@@ -290,6 +291,7 @@ namespace SOLVEREX.Libraries.PlotAnythingCommon.PluginBase
         protected string GetTemplate(object oObject)
         {
             string sTemplate = "";
+            m_bTemplateFailed = false;
             try
             {
                 // Builds a Template String for later Saving
@@ -301,6 +303,7 @@ namespace SOLVEREX.Libraries.PlotAnythingCommon.PluginBase
             catch (Exception ex)
             {
                 ExceptionHelper.HandleError(ex);
+                m_bTemplateFailed = true;
             }
 
             return sTemplate;
@@ -513,6 +516,8 @@ namespace SOLVEREX.Libraries.PlotAnythingCommon.PluginBase
 
             // Builds a Template String for later Saving
             sData = GetTemplate(oPlotHostObject);
+            if (m_bTemplateFailed)
+                return;
 
             // Saves it to the Database
             m_oPlotTemplate = m_oTemplateMan.SaveTemplate(m_sDataSourceName, ref sChartTitle, m_oPlotTemplate, m_oPlugin.PluginId, imgPlotImage, sData);
