@@ -56,7 +56,7 @@ namespace SOLVEREX.Libraries.PlotAnythingCommon
                 //Compile on first use
                 CSharpCodeProvider codeProvider = new CSharpCodeProvider(new Dictionary<string, string>() { { "CompilerVersion", "v4.0" } });
                 CompilerParameters cp = new CompilerParameters(new string[] { "mscorlib.dll", "System.Core.dll" });
-                cp.OutputAssembly = "ELREVIO.Dynamic." + DateTime.Now.ToString("yyMMddHHmmss") + ".dll";
+                cp.OutputAssembly = "ELREVIO.Dynamic." + DateTime.Now.ToString("yyMMddHHmmss") + "." + Guid.NewGuid().ToString("N") + ".dll";
                 cp.GenerateExecutable = false;
                 CodeCompileUnit compUnit = new CodeCompileUnit();
                 CodeNamespace nameSpace = new System.CodeDom.CodeNamespace("ELREVIO.Dynamic");
