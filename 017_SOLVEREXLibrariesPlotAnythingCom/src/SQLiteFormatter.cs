@@ -57,11 +57,11 @@ namespace SOLVEREX.Libraries.PlotAnythingCommon
                     return string.Format(CultureInfo.InvariantCulture, "({0} is null or length({0}) = 0)", operands[0]);
                 case FunctionOperatorType.StartsWith:
                     OperandValue startsString = (OperandValue)operands[1];
-                    result = string.Format(CultureInfo.InvariantCulture, "{0} like '{1}%'", operands[0], Convert.ToString(startsString.Value, CultureInfo.InvariantCulture).Replace("'", "''"));
+                    result = string.Format(CultureInfo.InvariantCulture, "{0} like '{1}%' escape '\\'", operands[0], EscapeLikeValue(Convert.ToString(startsString.Value, CultureInfo.InvariantCulture)));
                     break;
                 case FunctionOperatorType.EndsWith:
                     OperandValue endString = (OperandValue)operands[1];
-                    result = string.Format(CultureInfo.InvariantCulture, "{0} like '%{1}'", operands[0], Convert.ToString(endString.Value, CultureInfo.InvariantCulture).Replace("'", "''"));
+                    result = string.Format(CultureInfo.InvariantCulture, "{0} like '%{1}' escape '\\'", operands[0], EscapeLikeValue(Convert.ToString(endString.Value, CultureInfo.InvariantCulture)));
                     break;
                 default:
                     result = AccessFormatterHelper.FormatFunction(processParameter, operatorType, operands);
@@ -69,6 +69,10 @@ namespace SOLVEREX.Libraries.PlotAnythingCommon
             }
 
             return result;
+        }
+        private static string EscapeLikeValue(string value)
+        {
+            return value.Replace("'", "''").Replace("\\", "\\\\").Replace("%", "\\%").Replace("_", "\\_");
         }
         public static string FormatBinary(BinaryOperatorType operatorType, string leftOperand, string rightOperand)
         {
