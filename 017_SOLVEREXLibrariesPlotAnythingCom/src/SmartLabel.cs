@@ -52,7 +52,7 @@ namespace SOLVEREX.Libraries.PlotAnythingCommon
                     fmt |= TextFormatFlags.Default | TextFormatFlags.Right;
                     break;
             }
-            TextRenderer.DrawText(e.Graphics, base.Text, base.Font, e.ClipRectangle, base.ForeColor, base.BackColor, fmt);
+            TextRenderer.DrawText(e.Graphics, base.Text, base.Font, base.ClientRectangle, base.ForeColor, base.BackColor, fmt);
         }
 
         [System.Diagnostics.DebuggerNonUserCode]
