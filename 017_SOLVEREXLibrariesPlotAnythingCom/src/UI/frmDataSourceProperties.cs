@@ -169,7 +169,7 @@ public partial class frmDataSourceProperties : XtraForm
 
     private void btnNewConnector_Click(object sender, EventArgs e)
     {
-        var frm = new frmCreateConnector(_connectorTypes, _allowProfessional);
+        using var frm = new frmCreateConnector(_connectorTypes, _allowProfessional);
         // Cancel or a null connector keeps the current connector unchanged.
         if (frm.ShowDialog() == DialogResult.OK)
         {
