@@ -106,7 +106,7 @@ namespace SOLVEREX.Libraries.PlotAnythingCommon
             using (var cnn = new SQLiteConnection(_connection + ";Read Only=True;"))
             {
                 cnn.Open();
-                string cmdText = $@"SELECT DISTINCT {propertyName} FROM ({GetSQL(filter: filter)}) ORDER BY {propertyName}";
+                string cmdText = $@"SELECT DISTINCT [{propertyName}] FROM ({GetSQL(filter: filter)}) ORDER BY [{propertyName}]";
                 using (var cmd = new SQLiteCommand(cmdText, cnn))
                 using (var reader = cmd.ExecuteReader())
                 {
@@ -125,7 +125,7 @@ namespace SOLVEREX.Libraries.PlotAnythingCommon
             using (var cnn = new SQLiteConnection(_connection + ";Read Only=True;"))
             {
                 cnn.Open();
-                string cmdText = $@"SELECT MIN({propertyName}), MAX({propertyName}), AVG({propertyName}) FROM ({GetSQL(filter: filter)})";
+                string cmdText = $@"SELECT MIN([{propertyName}]), MAX([{propertyName}]), AVG([{propertyName}]) FROM ({GetSQL(filter: filter)})";
                 using (var cmd = new SQLiteCommand(cmdText, cnn))
                 using (var reader = cmd.ExecuteReader())
                 {
