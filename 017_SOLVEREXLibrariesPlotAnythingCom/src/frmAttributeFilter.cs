@@ -69,7 +69,7 @@ namespace SOLVEREX.Libraries.PlotAnythingCommon
 		string _actualColumnName;
 
 		/// <summary>
-		/// Plain text replacement over the whole criteria string, e.g. "[Data] = 'A'" with column
+		/// Replaces the bracketed property reference in the criteria string, e.g. "[Data] = 'A'" with column
 		/// Zone becomes "[Zone] = 'A'", which is both stored and turned into an SQL where clause.
 		/// </summary>
 		public FilterDefinition FilterDefinition
@@ -77,7 +77,7 @@ namespace SOLVEREX.Libraries.PlotAnythingCommon
 			get
 			{
 				if (string.IsNullOrEmpty(grvResults.ActiveFilterString)) { return null; }
-				string str = grvResults.ActiveFilterString.Replace("Data", _actualColumnName);
+				string str = grvResults.ActiveFilterString.Replace("[Data]", "[" + _actualColumnName + "]");
 				return new FilterDefinition { ConfigurationString = str, SQL = new SQLiteWhereGenerator().Process((CriteriaOperator)str) };
 			}
 		}
@@ -165,7 +165,7 @@ namespace SOLVEREX.Libraries.PlotAnythingCommon
 			{
 				// Strips the real column name back to Data so the criteria match the model
 				// property in all three filters.
-				filter = filter.Replace(_actualColumnName, "Data"); //strip the column name
+				filter = filter.Replace("[" + _actualColumnName + "]", "[Data]"); //strip the column name
 				fuicMain.FilterCriteria = (CriteriaOperator)filter;
 				attributeFilter.CurrentFilterString = filter;
 				grvResults.ActiveFilterString = filter;
@@ -192,10 +192,12 @@ namespace SOLVEREX.Libraries.PlotAnythingCommon
 			propertyCriteriaControl.Dock = System.Windows.Forms.DockStyle.Fill;
 		}
 		/// <summary>
-		/// Clears only the grid's filter, which makes FilterDefinition return null.
+		/// Clears the basic panel, the custom filter and the grid's filter, which makes FilterDefinition return null.
 		/// </summary>
 		void cmdClearFilter_Click(object sender, EventArgs e)
 		{
+			fuicMain.FilterCriteria = null;
+			attributeFilter.CurrentFilterString = null;
 			grvResults.ActiveFilterString = "";
 		}
 		void cmdOK_Click(object sender, EventArgs e)
