@@ -92,6 +92,7 @@ namespace SOLVEREX.Libraries.PlotAnythingCommon
         {
             //This call is required by the Windows Form Designer.
             InitializeComponent();
+            lvColors.Resize += lvColors_Resize;
         }
 
         private void lvColors_Resize(object sender, EventArgs e)
