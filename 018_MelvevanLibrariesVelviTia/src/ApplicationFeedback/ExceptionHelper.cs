@@ -30,7 +30,7 @@ namespace Melvevan.Libraries.VelviTia.ApplicationFeedback
 
         public static event EventHandler<ErrorHandlerEventArgs> CustomErrorHandler;
 
-        private const string DATE_FORMAT = "dd-MMM-yyy hh:mm:ss";
+        private const string DATE_FORMAT = "dd-MMM-yyy HH:mm:ss";
 
         public static void HandleError(Exception E, string extraInformation = null, bool showVisualErrors = true)
         {
