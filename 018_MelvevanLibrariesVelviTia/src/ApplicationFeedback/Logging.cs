@@ -36,8 +36,8 @@ public static class Logging
             {
                 CompanyName = fileInfo.CompanyName;
                 ProductName = fileInfo.ProductName;
-                ProductVersion = fileInfo.ProductVersion.ToString();
-                FileVersion = fileInfo.FileVersion.ToString();
+                ProductVersion = fileInfo.ProductVersion?.ToString()!;
+                FileVersion = fileInfo.FileVersion?.ToString()!;
                 LegalCopyright = fileInfo.LegalCopyright;
             }
         }
@@ -147,8 +147,8 @@ public static class Logging
     public static string GetFileName(string? impersonatedCompanyName = null, string? impersonatedProductName = null)
     {
         string folderName = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData);
-        folderName = System.IO.Path.Combine(folderName, impersonatedCompanyName ?? CompanyName);
-        folderName = System.IO.Path.Combine(folderName, impersonatedProductName ?? ProductName);
+        folderName = System.IO.Path.Combine(folderName, impersonatedCompanyName ?? CompanyName ?? string.Empty);
+        folderName = System.IO.Path.Combine(folderName, impersonatedProductName ?? ProductName ?? string.Empty);
         folderName = Path.Combine(folderName, "logs");
 
         Directory.CreateDirectory(folderName);
@@ -165,8 +165,8 @@ public static class Logging
     private static void DumpLogHeader()
     {
         string folderName = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData);
-        folderName = System.IO.Path.Combine(folderName, CompanyName);
-        folderName = System.IO.Path.Combine(folderName, ProductName);
+        folderName = System.IO.Path.Combine(folderName, CompanyName ?? string.Empty);
+        folderName = System.IO.Path.Combine(folderName, ProductName ?? string.Empty);
 
         #pragma warning disable CA1416
         
