@@ -109,7 +109,7 @@ namespace Melvevan.Libraries.VelviTia.CustomSettings
         {
             get 
             { 
-                string CompanyName = ((AssemblyCompanyAttribute)Attribute.GetCustomAttribute(Assembly.GetCallingAssembly(), typeof(AssemblyCompanyAttribute), false)).Company;
+                string CompanyName = ((AssemblyCompanyAttribute)Attribute.GetCustomAttribute(Assembly.GetCallingAssembly(), typeof(AssemblyCompanyAttribute), false))?.Company ?? "";
                 return CompanyName;
             }
         }
@@ -162,7 +162,7 @@ namespace Melvevan.Libraries.VelviTia.CustomSettings
                 }
                 else
                 {
-                    returnValue = JsonConvert.DeserializeObject<T>(inputData);
+                    returnValue = JsonConvert.DeserializeObject<T>(inputData) ?? Activator.CreateInstance<T>();
                 }
             }
             else
@@ -203,7 +203,7 @@ namespace Melvevan.Libraries.VelviTia.CustomSettings
                 
                 if (File.Exists(settingsFile)) File.Delete(settingsFile);
 
-                File.WriteAllText(settingsFile, outputData, Encoding.Default );
+                File.WriteAllText(settingsFile, outputData, Encoding.UTF8 );
             }
         }
     }
