@@ -110,13 +110,13 @@ namespace Melvevan.Libraries.VelviTia.EmailHelpers
             if (email == null)
                 throw new ArgumentNullException("email");
 
-            MailMessage msg = GenerateMailMessage(email);
+            using (MailMessage msg = GenerateMailMessage(email))
+            using (_smtp = GenerateClient())
+            {
+                SendingStarted?.Invoke(this, new EventArgs());
 
-            _smtp = GenerateClient();
-
-            SendingStarted?.Invoke(this, new EventArgs());
-
-            _smtp.Send(msg);
+                _smtp.Send(msg);
+            }
 
             SendingComplete?.Invoke(this, new EmailResultEventArgs() { Status = true, Message = "Email Sent Successfully" });
 
@@ -128,13 +128,13 @@ namespace Melvevan.Libraries.VelviTia.EmailHelpers
             if (email == null)
                 throw new ArgumentNullException("email");
 
-            MailMessage msg = GenerateMailMessage(email);
+            using (MailMessage msg = GenerateMailMessage(email))
+            using (_smtp = GenerateClient())
+            {
+                SendingStarted?.Invoke(this, new EventArgs());
 
-            _smtp = GenerateClient();
-
-            SendingStarted?.Invoke(this, new EventArgs());
-
-            await _smtp.SendMailAsync(msg);
+                await _smtp.SendMailAsync(msg);
+            }
 
             return true;
         }
