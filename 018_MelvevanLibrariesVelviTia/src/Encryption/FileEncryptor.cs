@@ -1,6 +1,7 @@
 using System;
 using System.IO;
 using System.Security.Cryptography;
+using System.Text;
 using Melvevan.Libraries.VelviTia.ApplicationFeedback;
 using Melvevan.Libraries.VelviTia.Extensions;
 
@@ -34,6 +35,12 @@ namespace Melvevan.Libraries.VelviTia.Encryption
             byte[] bytPass = new byte[(intPassLen + 1)];
             for (int i = 0; i <= chrPass.GetUpperBound(0); i++)
             {
+                if (chrPass[i] > 255)
+                {
+                    bytPass = Encoding.UTF8.GetBytes(strPassword);
+                    break;
+                }
+
                 bytPass[i] = Convert.ToByte(Convert.ToInt32(chrPass[i]));
             }
 
@@ -55,6 +62,12 @@ namespace Melvevan.Libraries.VelviTia.Encryption
             byte[] bytPass = new byte[(intPassLen + 1)];
             for (int i = 0; i <= chrPass.GetUpperBound(0); i++)
             {
+                if (chrPass[i] > 255)
+                {
+                    bytPass = Encoding.UTF8.GetBytes(strPassword);
+                    break;
+                }
+
                 bytPass[i] = Convert.ToByte(Convert.ToInt32(chrPass[i]));
             }
 
@@ -142,6 +155,10 @@ namespace Melvevan.Libraries.VelviTia.Encryption
                                 oCryptoStream.Write(bytBuffer, 0, intBytesRead);
                                 lngBytesProcessed = lngBytesProcessed + Convert.ToInt64(intBytesRead);
                                 _eventHandler.UpdateProgress(TaskLevel.SubTask, "Encrypting...", (double)(lngBytesProcessed / (double)lngFileLength * 100), ref bAbort);
+                                if (bAbort)
+                                {
+                                    throw new OperationCanceledException();
+                                }
                             }
                         }
                     }
