@@ -34,9 +34,9 @@ namespace Melvevan.Libraries.VelviTia.Encryption
                 cs.FlushFinalBlock();
                 return Convert.ToBase64String(ms.ToArray());
             }
-            catch (Exception ex)
+            catch (Exception)
             {
-                return ex.Message;
+                throw;
             }
         }
 
