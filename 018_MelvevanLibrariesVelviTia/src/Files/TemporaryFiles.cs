@@ -17,7 +17,7 @@ namespace Melvevan.Libraries.VelviTia.Files
         private int m_iCacheSize = 10;
 
         private readonly List<string> m_lstStagingFilesCreated;
-        private readonly Random m_oRnd = new Random(Convert.ToInt32(DateTime.Now.ToOADate()));
+        private readonly Random m_oRnd = new Random(Guid.NewGuid().GetHashCode());
 
         public TemporaryFiles()
         {
@@ -76,6 +76,7 @@ namespace Melvevan.Libraries.VelviTia.Files
         {
             // With the default size of 10, nothing is deleted until the eleventh path is recorded;
             // then all recorded files are deleted and the list is emptied.
+            lock (m_lstStagingFilesCreated)
             if (m_lstStagingFilesCreated.Count > m_iCacheSize)
             {
                 foreach (string sFile in m_lstStagingFilesCreated)
