@@ -21,6 +21,7 @@ namespace Melvevan.Libraries.VelviTia.Files
 		private string sPassword;
 		private string sDomain;
 		private int iLastError;
+		private bool connectionAdded = false;
 
 		// NetUseAdd
 		[DllImport("NetApi32.dll", CharSet = CharSet.Unicode, SetLastError = true)]
@@ -78,9 +79,8 @@ namespace Melvevan.Libraries.VelviTia.Files
 
 		public void Dispose()
 		{
-			// Deletes at most once, even when the share was already reachable and no connection
-			// was added.
-			if (!disposed)
+			// Deletes at most once, and only when this object added the connection.
+			if (!disposed && connectionAdded)
 				NetUseDelete();
 
 			disposed = true;
@@ -137,6 +137,7 @@ namespace Melvevan.Libraries.VelviTia.Files
 				// the USE_INFO_2 layout.
 				returncode = NetUseAdd(null, 2, ref useinfo, out parm_err);
 				iLastError = Convert.ToInt32(returncode);
+				connectionAdded = (returncode == 0);
 				// A nonzero code is logged and thrown rather than returned, so callers only ever
 				// receive true.
 				if (returncode != 0) // 0 = Success
