@@ -70,13 +70,13 @@ namespace Melvevan.Libraries.VelviTia
                 // read.
                 p.WaitForExit();
                 iRetVal = p.ExitCode;
-                p.Close();
-
                 if (fOutputHandler != null)
                     p.CancelOutputRead();
                 
                 if (fErrorHandler != null)
                     p.CancelErrorRead();
+
+                p.Close();
             }
             catch (System.Exception xEx)
             {
@@ -196,7 +196,7 @@ namespace Melvevan.Libraries.VelviTia
             // Trim runs first, so surrounding spaces are dropped before the ending is checked, and
             // a null path throws here.
             string sRetVal = sPath.Trim();
-            if (sRetVal != "" && sRetVal.EndsWith(Path.DirectorySeparatorChar + "") == false)
+            if (sRetVal != "" && sRetVal.EndsWith(Path.DirectorySeparatorChar + "") == false && sRetVal.EndsWith("/") == false)
                 sRetVal =  sRetVal + "/";
             return sRetVal;
         }
