@@ -69,6 +69,8 @@ namespace Melvevan.Libraries.VelviTia.Palettes
         static public Color GetColour(string sPaletteName, ref int iOrdinal, bool isResetOrdinal = true )
         {
             Color[] aPalette = GetPalette(sPaletteName);
+            if (aPalette.Length == 0)
+                throw new System.ApplicationException("The palette '" + sPaletteName + "' was not found");
             
             iOrdinal = iOrdinal % aPalette.Length;
 
