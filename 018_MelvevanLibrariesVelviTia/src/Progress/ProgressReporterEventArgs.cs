@@ -18,13 +18,13 @@ namespace Melvevan.Libraries.VelviTia.Progress
         public bool Abort { get; set; }
         public bool Success { get; set; } = false;
 
-        public bool HasPercentage => TotalWork.HasValue;
+        public bool HasPercentage => TotalWork.HasValue && TotalWork.Value != 0;
 
         public float? PercentComplete
         {
             get
             {
-                if (TotalWork.HasValue)
+                if (TotalWork.HasValue && TotalWork.Value != 0)
                 {
                     var result = (float)(CompletedWork ?? 0) / (float)TotalWork.Value * 100f;
                     return result;
