@@ -11,6 +11,7 @@ namespace Melvevan.Libraries.VelviTia.Serialization
 {
     public class Utils
     {
+        [ThreadStatic]
         static private Exception m_eLastError = null;
         static public Exception LastError { get { return m_eLastError; } }
 
