@@ -100,12 +100,14 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.Palettes
         /// <summary>
         /// The ordinal wraps by modulo, and the wrapped value is written back through ref. With 10
         /// colours, 13 becomes 3. C# keeps the sign of a negative remainder, so -3 stays -3, and
-        /// only negative ordinals reach the check below. The palette must hold at least one colour,
-        /// or the modulo throws.
+        /// only negative ordinals reach the check below. A palette with no colours, such as an
+        /// unknown name, throws before the modulo.
         /// </summary>
         public static Color GetColour(string sPaletteName, ref int iOrdinal, bool isResetOrdinal = true)
         {
             Color[] aPalette = GetPalette(sPaletteName);
+            if (aPalette.Length == 0)
+                throw new ApplicationException("The palette '" + sPaletteName + "' was not found");
 
             iOrdinal = iOrdinal % aPalette.Length;
 
