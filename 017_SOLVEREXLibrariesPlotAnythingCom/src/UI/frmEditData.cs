@@ -112,7 +112,7 @@ namespace SOLVEREX.Libraries.PlotAnythingCommon.UI
                     if (e.ConfigurationInfo.SortInfo is { Length: > 0 })
                     {
                         _orderByClause = e.ConfigurationInfo.SortInfo.Select(x =>
-                                $@"{x.SortPropertyName} {(x.IsDesc ? "DESC" : "ASC")}")
+                                $@"[{x.SortPropertyName}] {(x.IsDesc ? "DESC" : "ASC")}")
                             .AsCommaSeparated();
                     }
 
