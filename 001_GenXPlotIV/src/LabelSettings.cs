@@ -35,12 +35,16 @@ namespace GenXPlotIV
             } 
             set 
             {
+                var old = _labelFont;
                 if (SetField(ref _labelFont, value, "LabelFont"))
                 {
-                    _labelFont.PropertyChanged += (s, e) => { OnPropertyChanged("LabelFont"); };
+                    if (old != null) old.PropertyChanged -= LabelFont_PropertyChanged;
+                    _labelFont.PropertyChanged += LabelFont_PropertyChanged;
                 }
             } 
         }
+
+        private void LabelFont_PropertyChanged(object s, System.ComponentModel.PropertyChangedEventArgs e) => OnPropertyChanged("LabelFont");
         public LabelPositionEnum Position      { get=> _position;      set =>SetField(ref _position, value);} 
         public LabelOrientationEnum Orientation { get => _orientation; set => SetField(ref _orientation, value); } 
     }
