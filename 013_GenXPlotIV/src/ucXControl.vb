@@ -123,6 +123,7 @@ Public Class ucXControl
         frm.Location = ddbTitleandScale.PointToScreen(New Point(ddbTitleandScale.Left - 3, ddbTitleandScale.Size.Height))
         frm.Initialize("Argument", _xAxisSettings.CustomXProperties)
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     ''' <summary>
