@@ -43,7 +43,9 @@ Partial Public Class frmPlot
     End Sub
 
     Private Sub bbiCopyToClipboard_ItemClick(sender As Object, e As ItemClickEventArgs) Handles bbiCopyToClipboard.ItemClick
-        Clipboard.SetDataObject(chrt.GetChartVectorImage(), True)
+        Using oImage = chrt.GetChartVectorImage()
+            Clipboard.SetDataObject(oImage, True)
+        End Using
     End Sub
 
     Private Sub bbiPrint_ItemClick(sender As Object, e As ItemClickEventArgs) Handles bbiPrint.ItemClick
