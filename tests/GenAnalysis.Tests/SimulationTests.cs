@@ -39,6 +39,30 @@ namespace GenAnalysis.Tests
         }
 
         [Fact]
+        public async Task MonteCarlo_StepWithTwoPredecessorsAndTwoEndSteps_CountsEachStepOnce()
+        {
+            var mc = new MonteCarlo(4000, false, Enums.OutlyerMethod.None, Enums.TotalsMethod.Complex);
+            var graph = new GenericGraph<SampleSet>();
+            SampleSet Step(string key, double mean)
+            {
+                var set = new SampleSet(key, key, 1);
+                set.CreateNormalSample(key + ".n", mean, mean / 10, null, null, false, 1);
+                return set;
+            }
+            var nodeA = graph.Add("A", Step("A", 10));
+            var nodeB = graph.Add("B", Step("B", 20), new[] { nodeA });
+            graph.Add("C", Step("C", 5), new[] { nodeA, nodeB });
+            graph.Add("D", Step("D", 1), new[] { nodeA });
+            mc.AssignSampleSetMap(graph);
+            mc.AddPValuePoint(50);
+
+            await mc.RunSimulationAsync(null);
+
+            Assert.Equal(Enums.SimulationState.Ready, mc.SimulationState);
+            Assert.InRange(mc.GetPValue("C", 50, Enums.PValueType.Cumulative).Normal, 14.5, 15.5);   // the first predecessor A, 10, and 5
+        }
+
+        [Fact]
         public async Task MonteCarlo_EmptySchedule_IsInvalid()
         {
             var mc = new MonteCarlo(10, false, Enums.OutlyerMethod.None, Enums.TotalsMethod.Complex);

@@ -71,6 +71,7 @@ namespace GenAnalysis.Tests
             Assert.Equal(10.8, drilling.CapabilityLimit, 9);
             Assert.Equal(29.2, drilling.LearningPotential, 9);
             Assert.Equal(40, drilling.Y[0], 9);
+            Assert.Equal(0, LearnCurve.GenerateLearnCurve(new double[] { 10, 10, 10, 10 }, 0, true, false).LearningRate, 6);
         }
 
         [Fact]

@@ -66,6 +66,7 @@ namespace GenXData.Tests
             await AddSource(dm, "Well", connector);
             var dt = await dm.GetDataTableAsync("Well", null);
             Assert.Equal(3, dt.Rows.Count);
+            Assert.Single(connector.GetData(1));                    // a preview keeps to its row limit
             Assert.Equal(123.45, (double)dt.Rows[0]["DT"], 6);
             Assert.Equal(DBNull.Value, dt.Rows[1]["RHOB"]);
         }

@@ -113,6 +113,12 @@ Public Class PlotJobTests
         Curve(f, 1).AssignedTrackIndex = 2
         Assert.Equal("Track 2", Diagram(f).Panes.Cast(Of XYDiagramPane).Single().Name)
         Assert.Same(Diagram(f).Panes(0), DirectCast(DataSeries(f).Last().View, XYDiagramSeriesViewBase).Pane)
+        ' Track 0, as an emptied track box gives, puts every curve back in the one default pane.
+        For Each c In Settings(f).YAxes.SelectMany(Function(y) y.Curves)
+            c.AssignedTrackIndex = 0
+        Next
+        Assert.Empty(Diagram(f).Panes)
+        Assert.Equal(3, DataSeries(f).Count)
     End Sub
 
     <Fact>

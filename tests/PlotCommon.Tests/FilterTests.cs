@@ -31,6 +31,7 @@ namespace PlotCommon.Tests
 
             Assert.Equal(3, viewing.TotalRows(Where("[Spud] >= #2020-03-05# And [Rate] Is Not Null")));
             Assert.Equal(1, viewing.TotalRows(Where("StartsWith([Well], 'O''Hara')")));
+            Assert.Equal(0, viewing.TotalRows(Where("StartsWith([Well], 'W_')")));    // _ is no wildcard
             Assert.Equal(1, viewing.TotalRows(Where("EndsWith([Well], '4')")));
             Assert.Equal(1, viewing.TotalRows(Where("IsNullOrEmpty([Rate])")));
         }
