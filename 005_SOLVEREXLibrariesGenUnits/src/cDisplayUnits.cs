@@ -165,7 +165,7 @@ namespace SOLVEREX.Libraries.GenUnits
             // the result reads: group name [internal caption => display caption].
             if ((int)UnitTypeId > 0)
             {
-                sRet = UnitHelper.GetGroup(UnitTypeId).DisplayName + " [" + UnitHelper.GetUnit(InternalUnitId).Caption + " => " + UnitHelper.GetUnit(DisplayUnitId).Caption + "]";
+                sRet = UnitHelper.GetGroup(UnitTypeId).DisplayName + " [" + UnitHelper.GetUnit(InternalUnitId)?.Caption + " => " + UnitHelper.GetUnit(DisplayUnitId)?.Caption + "]";
             }
             else
             {
