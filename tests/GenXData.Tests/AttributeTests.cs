@@ -54,6 +54,11 @@ namespace GenXData.Tests
 
             Assert.Equal(new[] { "apple", "apricot", "banana" }, name.GetDistinct(false, false, false, false).Select(d => (string)d.Data).OrderBy(s => s));
             Assert.Equal(new[] { "Stone fruit", "Stone fruit", "banana" }, name.GetDistinct(false, false, false, false, true).Select(d => (string)d.Data).OrderBy(s => s, StringComparer.Ordinal));
+
+            var notLike = new Rule { RuleType = Rule.eRuleType.IsNotLike, ReplacementData = "Other" };
+            notLike.SetValuesList("apple;banana");
+            name.DataClassificationRules = new cDataClassifier(notLike.RuleString()).ToString();
+            Assert.Equal(new[] { "Other", "apple", "banana" }, name.GetDistinct(false, false, false, false, true).Select(d => (string)d.Data).OrderBy(s => s, StringComparer.Ordinal));
         }
 
         [Fact]

@@ -70,6 +70,11 @@ namespace GenXData.Tests
             dm.ConnectDataSource("Well", con);
             await dm.RefreshDataSourceAsync("Well");
             Assert.Equal(6, (await dm.GetDataTableAsync("Well", null)).Rows.Count);
+
+            // With DT, not the first column, as the identity only the row without a DT comes again.
+            dm.DisplayAttributeFromColumn("Well", "DT").Identity = true;
+            await dm.RefreshDataSourceAsync("Well");
+            Assert.Equal(7, (await dm.GetDataTableAsync("Well", null)).Rows.Count);
         }
 
         [Fact]
