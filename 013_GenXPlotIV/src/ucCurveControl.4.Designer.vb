@@ -1,2 +1,0 @@
-Partial Class ucCurveControl
-End Class
