@@ -59,7 +59,6 @@ namespace SOLVEREX.Libraries.PlotAnythingCommon.PluginBase
         /// </summary>
         protected string _chartTitle;
         private System.ComponentModel.IContainer components;
-        private bool m_bTemplateFailed;
 
         public delegate void RequestRefreshEventHandler(frmPlotAnythingBase sender);
         public event RequestRefreshEventHandler RequestRefresh;
@@ -291,19 +290,18 @@ namespace SOLVEREX.Libraries.PlotAnythingCommon.PluginBase
         protected string GetTemplate(object oObject)
         {
             string sTemplate = "";
-            m_bTemplateFailed = false;
             try
             {
                 // Builds a Template String for later Saving
                 SyncUIToSettings(); // Just to be sure!
                 // Because the UI is synced just before, the subclass serialises what the controls
-                // show now. On an exception the error is reported and an empty string is returned.
+                // show now. On an exception the error is reported and null is returned.
                 sTemplate = InternalGetTemplate(oObject);
             }
             catch (Exception ex)
             {
                 ExceptionHelper.HandleError(ex);
-                m_bTemplateFailed = true;
+                sTemplate = null;
             }
 
             return sTemplate;
@@ -516,7 +514,7 @@ namespace SOLVEREX.Libraries.PlotAnythingCommon.PluginBase
 
             // Builds a Template String for later Saving
             sData = GetTemplate(oPlotHostObject);
-            if (m_bTemplateFailed)
+            if (sData == null)
                 return;
 
             // Saves it to the Database
