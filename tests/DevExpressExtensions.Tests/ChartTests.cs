@@ -8,6 +8,8 @@ using SOLVEREX.Controls.DevExpressExtensions.Chart.BoxPlot;
 using SOLVEREX.Controls.DevExpressExtensions.Utils;
 using Xunit;
 
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 namespace DevExpressExtensions.Tests
 {
     public class ChartTests
