@@ -96,6 +96,17 @@ namespace VelviTia.Tests
             Assert.Equal(new long[] { 30, 40, 50 }, db.FindRecords(30L, 50L, r => r.Time, r => true).Select(r => r.Time).ToArray());
             Assert.Equal(new long[] { 0, 10, 20 }, db.FindRecords(0L, 20L, r => r.Time, r => true).Select(r => r.Time).ToArray());
             Assert.Equal(13.5, db.GetLastRecord().Value);
+            Assert.Empty(db.FindRecords(31L, 33L, r => r.Time, r => true));
+            Assert.Empty(db.FindRecords(100L, 200L, r => r.Time, r => true));
+            Assert.Empty(db.FindRecords(-20L, -10L, r => r.Time, r => true));
+            Assert.Equal(new long[] { 70, 80, 90 }, db.GetRecords(3, true, null).Select(r => r.Time).ToArray());
+            Assert.Equal(new long[] { 0, 10 }, db.GetRecords(2, false, null).Select(r => r.Time).ToArray());
+
+            using var one = new GenericDatabase<Reading>(dir.File("one.db"), true);
+            Assert.Equal(0, one.GetLastRecord().Time);
+            Assert.Empty(one.FindRecords(0L, 20L, r => r.Time, r => true));
+            one.AppendRecord(new Reading { Time = 5 });
+            Assert.Equal(0, one.FindRecordNumber(5L, r => r.Time, false, 0));
         }
 
         [Fact]

@@ -233,13 +233,16 @@ namespace Melvevan.Libraries.VelviTia.GenericBinaryDatabase
         /// <summary>
         /// The start search finds the first record whose key is at least startValue. Using it as a
         /// hint, the end search finds the last record whose key is at most endValue. The inclusive
-        /// range is then read and filtered by isMatch. A null from either search makes GetRecords
-        /// fall back to the first or last record.
+        /// range is then read and filtered by isMatch. A range wholly above the last key or below the
+        /// first key gives an empty list; otherwise a null from either search makes GetRecords fall
+        /// back to the first or last record.
         /// </summary>
         public List<T> FindRecords<TValue>(TValue startValue, TValue endValue, Func<T, TValue> valueGetter, Func<T, bool> isMatch) where TValue : IComparable
         {
             var startRecord = FuzzyBinarySearch(startValue, valueGetter, isEndSearch: false);
             var endRecord = FuzzyBinarySearch(endValue, valueGetter, isEndSearch: true, startHint: startRecord);
+            if (valueGetter(GetLastRecord()).CompareTo(startValue) < 0 || valueGetter(GetFirstRecord()).CompareTo(endValue) > 0)
+                return new List<T>();
             return GetRecords(startRecord, endRecord, isMatch);
         }
 
@@ -251,8 +254,8 @@ namespace Melvevan.Libraries.VelviTia.GenericBinaryDatabase
             // This is a bisection over record indexes. pos1 and pos2 close in on each other until
             // they are adjacent. Every probe reopens the file through GetRecord.
             long? resultPosition = null;
-            // Check the edges
-            if (valueGetter(GetFirstRecord()).CompareTo(searchValue) > 0)
+            // Check the edges; an empty file holds no key to find.
+            if (TotalRecords == 0 || valueGetter(GetFirstRecord()).CompareTo(searchValue) > 0)
                 return null;
             // Returns null when the value is below the first key or above the last key, which also
             // relies on ascending order.
@@ -261,8 +264,9 @@ namespace Melvevan.Libraries.VelviTia.GenericBinaryDatabase
                 return null;
 
             // Start search
-            // pos1 starts one before the first index, so a start search can settle on record 0.
-            long pos1 = startHint ?? -1;
+            // pos1 starts one before the first index, or before the hint, so a search can settle on
+            // record 0 or on the hint itself.
+            long pos1 = (startHint ?? 0) - 1;
             // pos2 starts one past the last index, so the final record can still be probed.
             long pos2 = TotalRecords;
             long chkPos = (pos1 + pos2) / 2;
@@ -378,12 +382,12 @@ namespace Melvevan.Libraries.VelviTia.GenericBinaryDatabase
             if (fromEnd)
             {
                 endPos = TotalRecords - 1;
-                startPos = endPos - count;
+                startPos = endPos - count + 1;
             }
             else
             {
                 startPos = 0;
-                endPos = count;
+                endPos = count - 1;
             }
             return GetRecords(startPos, endPos, isMatch);
         }
@@ -425,7 +429,7 @@ namespace Melvevan.Libraries.VelviTia.GenericBinaryDatabase
         }
         public T GetLastRecord()
         {
-            return GetRecord(TotalRecords - 1);
+            return GetRecord(Math.Max(TotalRecords - 1, 0));
         }
 
         /// <summary>
