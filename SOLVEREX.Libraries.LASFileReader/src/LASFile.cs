@@ -8,6 +8,7 @@
  */
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.IO;
 
 namespace SOLVEREX.Libraries.LASFileReader
@@ -19,11 +20,16 @@ namespace SOLVEREX.Libraries.LASFileReader
 		/// structure.
 		/// </summary>
 		private static LASFileStructure _structure;
+		/// <summary>
+		/// The values of a wrapped depth step read so far.
+		/// </summary>
+		private static List<double?> _wrappedRow;
 
 
 		public static LASFileStructure Open(string fileName)
 		{
 			_structure = new LASFileStructure(fileName);
+			_wrappedRow = null;
 			// Lines before the first section marker arrive as None and ~OTHER lines have no case,
 			// so both are skipped.
 			ParseSections(fileName, (s, l) =>
@@ -56,7 +62,7 @@ namespace SOLVEREX.Libraries.LASFileReader
 			_structure.Lines.Add(l);
 			// WRAP is true for any value other than NO, compared in upper case.
 			if (l.Mnemonic == "VERS")
-				_structure.Header.Version = double.Parse(l.Data);
+				_structure.Header.Version = double.Parse(l.Data, CultureInfo.InvariantCulture);
 			else if (l.Mnemonic == "WRAP")
 				_structure.Header.Wrap = l.Data.ToUpper() != "NO";
 
@@ -69,13 +75,13 @@ namespace SOLVEREX.Libraries.LASFileReader
 			// Mnemonics are compared exactly, so case and spelling must match; other well lines
 			// are kept only in Lines.
 			if (l.Mnemonic == "STRT")
-				_structure.Header.StartDepth = double.Parse(l.Data);
+				_structure.Header.StartDepth = double.Parse(l.Data, CultureInfo.InvariantCulture);
 			else if (l.Mnemonic == "STOP")
-				_structure.Header.StopDepth = double.Parse(l.Data);
+				_structure.Header.StopDepth = double.Parse(l.Data, CultureInfo.InvariantCulture);
 			else if (l.Mnemonic == "STEP")
-				_structure.Header.Step = double.Parse(l.Data);
+				_structure.Header.Step = double.Parse(l.Data, CultureInfo.InvariantCulture);
 			else if (l.Mnemonic == "NULL")
-				_structure.Header.NullValue = double.Parse(l.Data);
+				_structure.Header.NullValue = double.Parse(l.Data, CultureInfo.InvariantCulture);
 			else if (l.Mnemonic == "COMP")
 				_structure.Header.Company = l.Data;
 			else if (l.Mnemonic == "WELL")
@@ -105,13 +111,25 @@ namespace SOLVEREX.Libraries.LASFileReader
 		private static void ParseLogData(string line, LASLine.SectionEnum section)
 		{
 			var row = SplitLogLine(line);
+			// A wrapped file spreads one depth step over several lines, which are gathered until
+			// every curve has a value.
+			if (_structure.Header.Wrap)
+			{
+				_wrappedRow = _wrappedRow ?? new List<double?>();
+				_wrappedRow.AddRange(row);
+				if (_wrappedRow.Count < _structure.Curves.Count)
+					return;
+				row = _wrappedRow;
+				_wrappedRow = null;
+			}
 			_structure.LogDataCount++;
 			int c = 0;
 			// Values go to curves by position: the first value to the first curve defined, the
-			// second to the second, and so on.
+			// second to the second, and so on. A row with fewer values leaves the last curves null.
 			foreach(var curve in _structure.Curves )
 			{
-				curve.Values.Add(row[c++]);
+				curve.Values.Add(c < row.Count ? row[c] : null);
+				c++;
 			}
 			
 		}
@@ -132,7 +150,7 @@ namespace SOLVEREX.Libraries.LASFileReader
 					else if (line.StartsWith("~C")) currentSection = LASLine.SectionEnum.CurveInformation;
 					else if (line.StartsWith("~P")) currentSection = LASLine.SectionEnum.ParameterInformation;
 					else if (line.StartsWith("~A")) currentSection = LASLine.SectionEnum.LogData;
-					else if (line.StartsWith("~OTHER")) currentSection = LASLine.SectionEnum.OtherInformation;
+					else if (line.StartsWith("~O")) currentSection = LASLine.SectionEnum.OtherInformation;
 
 					// Marker lines, lines starting with # and blank lines never reach the
 					// callback.
@@ -152,7 +170,7 @@ namespace SOLVEREX.Libraries.LASFileReader
 				double value;
 				// Tokens that don't parse as numbers are dropped, which moves later values one
 				// position left.
-				if (double.TryParse(v, out value))
+				if (double.TryParse(v, NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out value))
 				{
 					// A value exactly equal to the header NULL value is stored as null instead of
 					// the number.

@@ -1,3 +1,4 @@
+using System.Globalization;
 using System.IO;
 using System.Linq;
 using SOLVEREX.Libraries.LASFileReader;
@@ -30,6 +31,27 @@ namespace LASFileReader.Tests
 1669.750   -999.25 2550.000
 ";
 
+        private const string Wrapped = @"~Version
+ VERS.   2.0 : CWLS LOG ASCII STANDARD -VERSION 2.0
+ WRAP.   YES : MULTIPLE LINES PER DEPTH STEP
+~Well
+ NULL.   -999.25 : NULL VALUE
+~Curve
+ DEPT.M    : DEPTH
+ DT  .US/M : SONIC TRANSIT TIME
+ RHOB.K/M3 : BULK DENSITY
+~Parameter
+ BHT .DEGC 35.5 : BOTTOM HOLE TEMPERATURE
+~Other
+Logged with a free text note
+~A
+1670.5
+ 123.45 2550.0
+1669.5
+ -999.25
+ 2551.5
+";
+
         [Fact]
         public void Open_ReadsHeaderAndCurves_NullBecomesNull()
         {
@@ -55,6 +77,27 @@ namespace LASFileReader.Tests
                 Assert.Equal(new double?[] { 123.45, 123.45, null }, las.Curves[1].Values.ToArray());
                 Assert.Equal(new double?[] { 2550.0, null, 2550.0 }, las.Curves[2].Values.ToArray());
                 Assert.Contains(las.Lines, l => l.Mnemonic == "BHT" && l.Section == LASLine.SectionEnum.ParameterInformation && l.Data == "35.5000");
+
+                var culture = CultureInfo.CurrentCulture;
+                CultureInfo.CurrentCulture = new CultureInfo("de-DE");
+                try
+                {
+                    File.WriteAllText(file, Wrapped);
+                    las = LASFile.Open(file);
+                    Assert.Equal(-999.25, las.Header.NullValue);
+                    Assert.Equal(2, las.LogDataCount);
+                    Assert.Equal(new double?[] { 1670.5, 1669.5 }, las.Curves[0].Values.ToArray());
+                    Assert.Equal(new double?[] { 123.45, null }, las.Curves[1].Values.ToArray());
+                    Assert.Equal(new double?[] { 2550.0, 2551.5 }, las.Curves[2].Values.ToArray());
+
+                    File.WriteAllText(file, Sample.Replace("1669.750   -999.25 2550.000", "1669.750   -999.25"));
+                    las = LASFile.Open(file);
+                    Assert.Equal(new double?[] { 2550.0, null, null }, las.Curves[2].Values.ToArray());
+                }
+                finally
+                {
+                    CultureInfo.CurrentCulture = culture;
+                }
             }
             finally
             {
