@@ -131,6 +131,12 @@ namespace GenAnalysis.Tests
             Assert.Equal("high", box.HighestRankedBox.SeriesName);
             Assert.Equal("low", box.LowestRankedBox.SeriesName);
             Assert.Contains("Lowest Ranked Box", box.Export(0, false));
+
+            box.GenerateAllPValues = true;
+            box.Calculate();
+            box.Calculate();
+            Assert.Equal(101, low.PValues.Count);
+            Assert.Equal(low.MidBox, low.PValues["50"]);
         }
     }
 }

@@ -84,7 +84,7 @@ namespace SOLVEREX.Libraries.GenAnalysis.BoxAnalysis {
                     // Do we need to figure out all the PValues?
                     if (this.GenerateAllPValues)
                         for (int i = 0; (i <= 100); i++)
-                            oBox.PValues.Add(i.ToString(), oStats.PValue(i, this.UsePositionalPValues));
+                            oBox.PValues[i.ToString()] = oStats.PValue(i, this.UsePositionalPValues);
 
                     // Figure out the box stats
                     oBox.LowerWhisker = oStats.PValue(this.LowerWhiskerPercent, this.UsePositionalPValues);
