@@ -35,11 +35,23 @@ Public Class ucXControl
     ''' Copies the data panel's filter definition and its enabled flag into Main between BeginUpdate
     ''' and EndUpdate, so both values are written as one update rather than two separate ones.
     ''' </summary>
-    Private Sub pacXAttr_FilterChanged() Handles pacXAttr.FilterChanged, pacSortAttr.FilterChanged
+    Private Sub pacXAttr_FilterChanged() Handles pacXAttr.FilterChanged
         With _xAxisSettings.Main
             .BeginUpdate()
             .FilterDefinition = pacXAttr.FilterDefinition
             .ApplyLocalFilter = pacXAttr.FilterEnabled
+            .EndUpdate(False)
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' The same for the sort panel's filter, into Sort.
+    ''' </summary>
+    Private Sub pacSortAttr_FilterChanged() Handles pacSortAttr.FilterChanged
+        With _xAxisSettings.Sort
+            .BeginUpdate()
+            .FilterDefinition = pacSortAttr.FilterDefinition
+            .ApplyLocalFilter = pacSortAttr.FilterEnabled
             .EndUpdate(False)
         End With
     End Sub
@@ -80,7 +92,7 @@ Public Class ucXControl
     ''' Passes the panel's query on with this control as sender; any value a listener assigns to
     ''' bAllowable is returned through the ByRef parameter.
     ''' </summary>
-    Private Sub pacXAttr_CheckAttribute(ByVal oAttribute As cDisplayAttribute, ByRef bAllowable As Boolean) Handles pacXAttr.CheckAttribute, pacSortAttr.CheckAttribute
+    Private Sub pacXAttr_CheckAttribute(ByVal oAttribute As cDisplayAttribute, ByRef bAllowable As Boolean) Handles pacXAttr.CheckAttribute
         RaiseEvent CheckAttribute(Me, oAttribute, bAllowable)
     End Sub
 
@@ -89,7 +101,7 @@ Public Class ucXControl
     ''' for the previous attribute are not kept. All three writes sit inside one
     ''' BeginUpdate/EndUpdate pair.
     ''' </summary>
-    Private Sub pacXAttr_AttributeChanged() Handles pacXAttr.AttributeChanged, pacSortAttr.AttributeChanged
+    Private Sub pacXAttr_AttributeChanged() Handles pacXAttr.AttributeChanged
         _xAxisSettings.BeginUpdate()
         _xAxisSettings.CustomXProperties.Min = Nothing
         _xAxisSettings.CustomXProperties.Max = Nothing

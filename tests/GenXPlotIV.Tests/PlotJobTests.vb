@@ -61,6 +61,14 @@ Public Class PlotJobTests
         Settings(f).XAxis.SortOrder = EnumsBase.SortOrderEnum.Descending
         Settings(f).XAxis.Sort.Attribute = Attr("Pressure")
         Assert.Equal({140.0, 150, 120, 130, 110, 100}, DataSeries(f).Single().Points.Cast(Of SeriesPoint).Select(Function(p) CDbl(p.Argument)))
+        ' Picking the sort attribute and switching on its filter on the sort panel leave the main axis alone.
+        Settings(f).XAxis.CustomXProperties.Max = 500
+        f.ucXControl.pacSortAttr.InitializeButton(Attr("Pressure"), Nothing, False)
+        Invoke(f.ucXControl.pacSortAttr, "ToggleFilter", True)
+        Assert.Equal(500, Settings(f).XAxis.CustomXProperties.Max)
+        Assert.Equal("Depth", Settings(f).XAxis.Main.Attribute.ColumnName)
+        Assert.True(Settings(f).XAxis.Sort.ApplyLocalFilter)
+        Assert.False(Settings(f).XAxis.Main.ApplyLocalFilter)
 
         ' Both sites classified into one class: one colour series instead of two.
         Curve(f).Color.Attribute = Attr("Site")
