@@ -21,6 +21,7 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources
                 string sSQL;
 
                 sSQL = "CREATE TABLE [" + GLOBAL_TEMPLATE_TABLE + "] ( ";
+                sSQL += " [UniqueId] TEXT  NOT NULL, ";
                 sSQL += " [GroupName] TEXT  NOT NULL, ";
                 sSQL += " [TemplateName] TEXT  NOT NULL, ";
                 sSQL += " [DataSourceName] TEXT  NOT NULL, ";
@@ -36,9 +37,9 @@ namespace SOLVEREX.Libraries.GenXToolsCommon.XToolsDataSources
                 sSQL += " [XMLTemplateDefinition] TEXT  NULL, ";
                 sSQL += " [XpressMappedObject] TEXT  NULL, ";
                 sSQL += " [XpressReportFile] TEXT  NULL, ";
-                // PluginId alone is the key, so the table holds at most one row per plugin id,
-                // whatever its group, template or data source name.
-                sSQL += " PRIMARY KEY ([PluginId]) )";
+                // Each template has its own id as the key, as the schema upgrade to version 18
+                // makes it, so a plugin can hold any number of templates.
+                sSQL += " PRIMARY KEY ([UniqueId]) )";
 
 
                 using (SQLiteConnection cn = new SQLiteConnection(connectionString))
