@@ -248,12 +248,13 @@ Partial Public Class frmPlot
 
     ''' <summary>
     ''' UpgradeJSONData names every saved type after the C# library; the types this plug-in holds
-    ''' itself (the user function trend) are found here first.
+    ''' itself (the user function trend) are found here first; any other type must be one that a
+    ''' template holds.
     ''' </summary>
     Private Class PluginTypeBinder
         Inherits Newtonsoft.Json.Serialization.DefaultSerializationBinder
         Public Overrides Function BindToType(assemblyName As String, typeName As String) As Type
-            Return If(GetType(frmPlot).Assembly.GetType(typeName), MyBase.BindToType(assemblyName, typeName))
+            Return If(GetType(frmPlot).Assembly.GetType(typeName), New Melvevan.Libraries.VelviTia.Serialization.DefaultSerializationBinder(GetType(PlotSettings)).BindToType(assemblyName, typeName))
         End Function
     End Class
 

@@ -142,7 +142,7 @@ Public Class frmMain
         PlotSettingsBase.AttributeGetter = AddressOf AttributeGetter
 
         If Not String.IsNullOrEmpty(sTemplateData) Then
-            Dim oJsonSettings = New JsonSerializerSettings With {.TypeNameHandling = TypeNameHandling.Auto}
+            Dim oJsonSettings = New JsonSerializerSettings With {.TypeNameHandling = TypeNameHandling.Auto, .SerializationBinder = New Melvevan.Libraries.VelviTia.Serialization.DefaultSerializationBinder(GetType(cPlotSettings))}
             m_oPlotSettings = JsonConvert.DeserializeObject(Of cPlotSettings)(sTemplateData, oJsonSettings)
         End If
 

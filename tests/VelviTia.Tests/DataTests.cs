@@ -127,6 +127,12 @@ namespace VelviTia.Tests
             var fromXml = SerializationUtils.DeserializeObject<Point3>("<?xml version=\"1.0\"?><Point3><X>3</X></Point3>");
             Assert.Equal(3, fromXml.X);
 
+            // A type the data can't hold is refused, in JSON and in binary.
+            var other = new Shape { Name = "well", Extra = new System.Collections.Specialized.StringCollection { "a" } };
+            Assert.Null(SerializationUtils.DeserializeObject<Shape>(SerializationUtils.SerializeObject(other)));
+            Assert.Null(SerializationUtils.DeserializeObject<Shape>(SerializationUtils.SerializeObject(other, true)));
+            Assert.ThrowsAny<System.Runtime.Serialization.SerializationException>(() => SerializationUtils.BinaryDeserializeObject<Shape>(SerializationUtils.BinarySerializeObject(other)));
+
             Assert.Null(SerializationUtils.DeserializeObject<Shape>("{ not json"));
             Assert.NotNull(SerializationUtils.LastError);
         }

@@ -2,6 +2,8 @@ using Newtonsoft.Json;
 using System;
 using System.IO;
 using System.IO.Compression;
+using System.Linq;
+using System.Reflection;
 using System.Runtime.Serialization;
 using System.Runtime.Serialization.Formatters.Binary;
 using System.Text;
@@ -147,7 +149,7 @@ namespace Melvevan.Libraries.VelviTia.Serialization
                         var oBinaryFormatter = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter();
 
                         if( binaryBinder == null )
-                            binaryBinder = new DefaultSerializationBinder();
+                            binaryBinder = new DefaultSerializationBinder(oType);
 
                         oBinaryFormatter.Binder = binaryBinder;
                         
@@ -156,7 +158,7 @@ namespace Melvevan.Libraries.VelviTia.Serialization
                 }
                 else
                 {
-                    var warnSerializer = new Newtonsoft.Json.JsonSerializerSettings { TypeNameHandling = TypeNameHandling.Auto };
+                    var warnSerializer = new Newtonsoft.Json.JsonSerializerSettings { TypeNameHandling = TypeNameHandling.Auto, SerializationBinder = new DefaultSerializationBinder(oType) };
                     oObj = Newtonsoft.Json.JsonConvert.DeserializeObject(sStr, oType, warnSerializer);
 
                 }
@@ -215,7 +217,7 @@ namespace Melvevan.Libraries.VelviTia.Serialization
 
                     var bf = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter();
 
-                    bf.Binder = oBinder;
+                    bf.Binder = oBinder ?? new DefaultSerializationBinder(typeof(T));
                     oReturn = (T)bf.Deserialize(ms);
                 }
             }
@@ -236,8 +238,24 @@ namespace Melvevan.Libraries.VelviTia.Serialization
 
     }
 
-    public sealed class DefaultSerializationBinder : SerializationBinder
+    /// <summary>
+    /// Binds the type names in binary and JSON data, after mapping the names older versions wrote.
+    /// As the template manager's image binder does, it refuses any type such data doesn't hold:
+    /// only values, strings, the System.Collections types, the SOLVEREX and Melvevan libraries' types
+    /// and those of the assembly of the type being read come through.
+    /// </summary>
+    public sealed class DefaultSerializationBinder : SerializationBinder, Newtonsoft.Json.Serialization.ISerializationBinder
     {
+        private readonly Assembly _expectedAssembly;
+
+        public DefaultSerializationBinder() { }
+
+        public DefaultSerializationBinder(Type expectedType)
+        {
+            if (expectedType.Assembly != typeof(object).Assembly)
+                _expectedAssembly = expectedType.Assembly;
+        }
+
         public override Type BindToType(string assemblyName, string typeName)
         {
             Type oType = null;
@@ -253,7 +271,23 @@ namespace Melvevan.Libraries.VelviTia.Serialization
             }
 
             oType = Type.GetType(String.Format("{0}, {1}", typeName, assemblyName));
+            if (oType == null || !IsAllowed(oType))
+                throw new SerializationException("Unexpected type in serialized data: " + typeName);
             return oType;
+        }
+
+        private bool IsAllowed(Type oType)
+        {
+            if (oType.IsArray)
+                return IsAllowed(oType.GetElementType());
+            if (oType.IsGenericType && !oType.IsGenericTypeDefinition)
+                return IsAllowed(oType.GetGenericTypeDefinition()) && oType.GetGenericArguments().All(IsAllowed);
+
+            string sAssembly = oType.Assembly.GetName().Name;
+            return oType.IsValueType || oType == typeof(string) || oType == typeof(object)
+                || oType.Namespace == "System.Collections" || oType.Namespace == "System.Collections.Generic"
+                || sAssembly.StartsWith("SOLVEREX.") || sAssembly.StartsWith("Melvevan.") || sAssembly == "Spicy.ORM"
+                || oType.Assembly == _expectedAssembly;
         }
     }
 }
