@@ -132,6 +132,7 @@ namespace SOLVEREX.Libraries.GenXConnectors
                             ? new SftpClient(uriResult.Host, uriResult.Port, username, password)
                             : new SftpClient(uriResult.Host, username, password))
                         {
+                            sftp.HostKeyReceived += (sender, e) => e.CanTrust = IsKnownHostKey(uriResult.Host, uriResult.Port, e.HostKeyName, e.HostKey);
                             sftp.Connect();
                             using (Stream fileStream = File.Create(_tempFile))
                             {
@@ -175,6 +176,42 @@ namespace SOLVEREX.Libraries.GenXConnectors
             }
             return fn;
         }
+
+        /// <summary>
+        /// Checks an sftp server's key against the user's known_hosts file as ssh does: a host
+        /// listed with a key of this type must show that key, and a new host's key is added.
+        /// </summary>
+        private static bool IsKnownHostKey(string host, int port, string keyType, byte[] key)
+        {
+            string knownHosts = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), ".ssh", "known_hosts");
+            string name = port > 0 && port != 22 ? "[" + host + "]:" + port : host;
+            string keyText = Convert.ToBase64String(key);
+            var entries = (File.Exists(knownHosts) ? File.ReadAllLines(knownHosts) : new string[0])
+                .Select(l => l.Split(new[] { ' ', '\t' }, StringSplitOptions.RemoveEmptyEntries))
+                .Where(f => f.Length >= 3 && f[1] == keyType && f[0].Split(',').Any(h => IsHostName(h, name)))
+                .ToList();
+            if (entries.Count > 0)
+                return entries.Any(f => f[2] == keyText);
+
+            Directory.CreateDirectory(System.IO.Path.GetDirectoryName(knownHosts));
+            File.AppendAllText(knownHosts, name + " " + keyType + " " + keyText + "\n");
+            return true;
+        }
+
+        /// <summary>
+        /// A known_hosts host field is the name itself or, hashed, |1|salt|HMAC-SHA1 of the name.
+        /// </summary>
+        private static bool IsHostName(string field, string name)
+        {
+            if (!field.StartsWith("|1|"))
+                return field == name;
+            string[] parts = field.Split('|');
+            using (var hmac = new System.Security.Cryptography.HMACSHA1(Convert.FromBase64String(parts[2])))
+            {
+                return Convert.ToBase64String(hmac.ComputeHash(System.Text.Encoding.ASCII.GetBytes(name))) == parts[3];
+            }
+        }
+
         protected virtual void Dispose(bool disposing)
         {
             if (!disposedValue)

@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Linq;
 using System.Net;
 using System.Net.Sockets;
 using System.Threading;
@@ -80,7 +81,22 @@ namespace Connectors.Tests
         [Fact]
         public async Task SqliteFileIsReadFromSftp()
         {
-            await ImportWellsFrom(SftpSource(SftpPassword));
+            string knownHosts = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), ".ssh", "known_hosts");
+            string saved = File.Exists(knownHosts) ? File.ReadAllText(knownHosts) : null;
+            try
+            {
+                var source = SftpSource(SftpPassword);
+                await ImportWellsFrom(source);
+
+                // The server's key is now known; a server on that address with another key is refused.
+                string[] entry = File.ReadLines(knownHosts).Last(l => l.StartsWith("127.0.0.1 ")).Split(' ');
+                File.WriteAllText(knownHosts, "127.0.0.1 " + entry[1] + " " + Convert.ToBase64String(new byte[51]) + "\n");
+                Assert.Throws<ConnectorException>(() => source.GetLocalFile());
+            }
+            finally
+            {
+                if (saved == null) File.Delete(knownHosts); else File.WriteAllText(knownHosts, saved);
+            }
         }
 
         [Fact]
