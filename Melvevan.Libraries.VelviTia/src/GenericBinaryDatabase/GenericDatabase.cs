@@ -239,10 +239,10 @@ namespace Melvevan.Libraries.VelviTia.GenericBinaryDatabase
         /// </summary>
         public List<T> FindRecords<TValue>(TValue startValue, TValue endValue, Func<T, TValue> valueGetter, Func<T, bool> isMatch) where TValue : IComparable
         {
-            var startRecord = FuzzyBinarySearch(startValue, valueGetter, isEndSearch: false);
-            var endRecord = FuzzyBinarySearch(endValue, valueGetter, isEndSearch: true, startHint: startRecord);
             if (valueGetter(GetLastRecord()).CompareTo(startValue) < 0 || valueGetter(GetFirstRecord()).CompareTo(endValue) > 0)
                 return new List<T>();
+            var startRecord = FuzzyBinarySearch(startValue, valueGetter, isEndSearch: false);
+            var endRecord = FuzzyBinarySearch(endValue, valueGetter, isEndSearch: true, startHint: startRecord);
             return GetRecords(startRecord, endRecord, isMatch);
         }
 
